@@ -1,0 +1,25 @@
+Public Class DataUtilities
+    Public Shared Function GetChildTableFromDataSet(ByVal pDataSet As DataSet, ByVal pRelationName As String, ByVal pParentRowIndex As Integer) As DataTable
+        'Find relation based on relation name
+        Dim Relation As DataRelation = Nothing
+        For Each item As DataRelation In pDataSet.Relations
+            If item.RelationName.Equals(pRelationName, StringComparison.OrdinalIgnoreCase) Then
+                Relation = item
+                Exit For
+            End If
+        Next
+        If Relation Is Nothing Then
+            Return Nothing
+        End If
+
+        'Create help table
+        Using mergeHelpDs As New DataSet
+            'The meregehelp table is used to place the data before merging it into the gui dataset.
+            Dim ParentRow As DataRow = CType(Relation.ParentTable, DataTable).Rows(pParentRowIndex)
+            mergeHelpDs.Merge(ParentRow.GetChildRows(Relation))
+            Return mergeHelpDs.Tables(0)
+        End Using
+
+    End Function
+
+End Class
