@@ -330,7 +330,7 @@ Public Class CriteriaValidator
     Protected Sub MatchSetMemberType()
         ' The first member alone fixes the type of every member of this set. Nothing is
         ' consumed here.
-        gSetMemberType = If(gCriteria.Chars(gPosition).Equals(Chr(39)), SetMemberType.String, SetMemberType.Numeric)
+        gSetMemberType = If(gCriteria.Chars(gPosition).Equals(Chr(39)), SetMemberType.String, SetMemberType.Value)
         gState = ValidatorState.SetMember
     End Sub
 

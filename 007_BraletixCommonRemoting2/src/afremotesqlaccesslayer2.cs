@@ -144,6 +144,15 @@ namespace Braletix.Common.Remoting2
             return proxyObject.SqlGetDataScalar(RecordSource, ConnectionString);
         }
 
+        public int SqlGetRecordCount(string ViewName, string ConnectionString)
+        {
+
+            InitializeRemoting();
+            var proxyObject = new afRemoteSqlAccessLayer();
+
+            return proxyObject.SqlGetRecordCount(ViewName, ConnectionString);
+        }
+
         public Braletix.Common.Data.Utils.DataTableSurrogate SqlGetData(Braletix.Common.Data.afRecordSource RecordSource, string ConnectionString)
         {
 

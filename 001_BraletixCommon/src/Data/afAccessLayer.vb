@@ -20,6 +20,8 @@ Public Class afAccessLayer
         WebService
         SqlServer
         SqlRemoting
+        Sql = SqlServer
+        Remoting = SqlRemoting
     End Enum
     Public Class AccessMethodHelper
         Public Function AccessMethodToString(ByVal pAccessMethod As eAccessMethod) As String
@@ -259,7 +261,7 @@ Public Class afAccessLayer
                 ' switches the service to Windows authentication; otherwise the mode is left
                 ' unchanged.
                 Dim sb As New SqlClient.SqlConnectionStringBuilder(Internal.SharedSession.GetValue())
-                If sb.IntegratedSecurity Then Common.UserSession.Service.AuthenticationMode = Utils.AuthenticationMode.IntegratedSecurity
+                If sb.IntegratedSecurity Then Common.UserSession.Service.AuthenticationMode = Global.Braletix.Common.Utils.AuthenticationMode.IntegratedSecurity
             Catch ex As Exception
                 'GetValue not shared yet
             End Try
@@ -268,10 +270,10 @@ Public Class afAccessLayer
             Common.UserSession.Service.Database = sb2.InitialCatalog
             ' SQL logins come from the connection string. Windows logins come from the identity of
             ' the current request, and no password is stored.
-            If Common.UserSession.Service.AuthenticationMode = Utils.AuthenticationMode.SQLServer Then
+            If Common.UserSession.Service.AuthenticationMode = Global.Braletix.Common.Utils.AuthenticationMode.SQLServer Then
                 Common.UserSession.User.Username = sb2.UserID
                 Common.UserSession.User.Password = sb2.Password
-            ElseIf Common.UserSession.Service.AuthenticationMode = Utils.AuthenticationMode.IntegratedSecurity Then
+            ElseIf Common.UserSession.Service.AuthenticationMode = Global.Braletix.Common.Utils.AuthenticationMode.IntegratedSecurity Then
                 Common.UserSession.User.Username = HttpContext.Current.Request.LogonUserIdentity.Name
             End If
         End If

@@ -1,0 +1,165 @@
+Imports System.Xml.Serialization
+Imports Braletix.Common.Data.Utils
+
+Namespace Global.Braletix.Common.Data.Columns
+
+    <Serializable()>
+    <XmlInclude(GetType(afSelectColumn)), XmlInclude(GetType(afOrderByColumn)), XmlInclude(GetType(afGroupByColumn))>
+    Public Class afColumn
+        Public Property Name As String
+
+        Public Overrides Function ToString() As String
+            Return Name
+        End Function
+    End Class
+
+    <Serializable()>
+    Public Class afSelectColumn
+        Inherits afColumn
+
+        ''' <summary>The caption shown for the column; the SQL uses Name.</summary>
+        Public Property FieldAlias As String
+        Public Property DataType As DbType = DbType.String
+        ''' <summary>-1 is max.</summary>
+        Public Property Size As Double
+        Public Property Nullable As Boolean = True
+        ''' <summary>0 none, else an Aggregates value.</summary>
+        Public Property Aggregate As Integer
+        Public Property DisplayWidth As Integer
+        Public Property DisplayFormatType As Integer
+        Public Property DisplayFormatString As String
+        Public Property DisplayAlignment As Integer
+        Public Property Hidden As Boolean
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal pName As String)
+            Name = pName
+        End Sub
+
+        Public Sub New(ByVal pName As String, ByVal pFieldAlias As String)
+            Name = pName
+            FieldAlias = pFieldAlias
+        End Sub
+    End Class
+
+    ''' <summary>
+    ''' The columns to read; empty means all. PrimKey is read as well unless ExcludePrimKey.
+    ''' Not a list type, so that XmlSerializer keeps ExcludePrimKey beside the items.
+    ''' </summary>
+    <Serializable()>
+    Public Class afSelectColumnCollection
+
+        Public Property Items As New List(Of afSelectColumn)
+        Public Property ExcludePrimKey As Boolean
+
+        Default Public ReadOnly Property Item(ByVal pIndex As Integer) As afSelectColumn
+            Get
+                Return Items(pIndex)
+            End Get
+        End Property
+
+        Default Public ReadOnly Property Item(ByVal pName As String) As afSelectColumn
+            Get
+                Return Items.Find(Function(c) String.Equals(c.Name, pName, StringComparison.OrdinalIgnoreCase))
+            End Get
+        End Property
+
+        Public ReadOnly Property Count As Integer
+            Get
+                Return Items.Count
+            End Get
+        End Property
+
+        Public Sub Add(ByVal pColumn As afSelectColumn)
+            Items.Add(pColumn)
+        End Sub
+
+        Public Sub Add(ByVal pName As String)
+            Items.Add(New afSelectColumn(pName))
+        End Sub
+
+        Public Sub Add(ByVal pName As String, ByVal pFieldAlias As String)
+            Items.Add(New afSelectColumn(pName, pFieldAlias))
+        End Sub
+
+        Public Sub Add(ByVal pName As String, ByVal pFieldAlias As String, ByVal pDataType As DbType)
+            Items.Add(New afSelectColumn(pName, pFieldAlias) With {.DataType = pDataType})
+        End Sub
+
+        Public Sub AddRange(ByVal pNames() As String)
+            For Each lName In pNames
+                Add(lName)
+            Next
+        End Sub
+
+        Public Sub Remove(ByVal pColumn As afSelectColumn)
+            Items.Remove(pColumn)
+        End Sub
+
+        Public Sub Clear()
+            Items.Clear()
+        End Sub
+
+        Public Function Contains(ByVal pName As String) As Boolean
+            Return Item(pName) IsNot Nothing
+        End Function
+
+        Public Function GetEnumerator() As List(Of afSelectColumn).Enumerator
+            Return Items.GetEnumerator()
+        End Function
+
+        Public Overrides Function ToString() As String
+            Return String.Join(",", Items.Select(Function(c) c.Name))
+        End Function
+    End Class
+
+    <Serializable()>
+    Public Class afOrderByColumn
+        Inherits afColumn
+
+        Public Property Direction As eDescAsc = eDescAsc.Asc
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal pName As String, ByVal pDirection As eDescAsc)
+            Name = pName
+            Direction = pDirection
+        End Sub
+    End Class
+
+    <Serializable()>
+    Public Class afOrderByColumnCollection
+        Inherits List(Of afOrderByColumn)
+
+        Public Overloads Sub Add(ByVal pName As String)
+            Add(New afOrderByColumn(pName, eDescAsc.Asc))
+        End Sub
+
+        Public Overloads Sub Add(ByVal pName As String, ByVal pDirection As eDescAsc)
+            Add(New afOrderByColumn(pName, pDirection))
+        End Sub
+
+        Default Public Overloads ReadOnly Property Item(ByVal pName As String) As afOrderByColumn
+            Get
+                Return Find(Function(c) String.Equals(c.Name, pName, StringComparison.OrdinalIgnoreCase))
+            End Get
+        End Property
+
+        Public Overloads Function Contains(ByVal pName As String) As Boolean
+            Return Exists(Function(c) String.Equals(c.Name, pName, StringComparison.OrdinalIgnoreCase))
+        End Function
+
+        Public Overrides Function ToString() As String
+            Return String.Join(",", Me.Select(Function(c) c.Name & If(c.Direction = eDescAsc.Desc, " DESC", "")))
+        End Function
+    End Class
+
+    <Serializable()>
+    Public Class afGroupByColumn
+        Inherits afColumn
+    End Class
+
+End Namespace
