@@ -204,9 +204,9 @@ Partial Public Class LogOn
             ' stored value.
             If (CUser.GetValue("DisableAutoLogon") Is Nothing) Then
                 If cAuthentication.Text = "SQL Server Authentication" Then
-                    CUser.SetValue("DisableAutoLogon", 1, RegistryValueKind.String)
+                    CUser.SetValue("DisableAutoLogon", "1", RegistryValueKind.String)
                 Else
-                    CUser.SetValue("DisableAutoLogon", 0, RegistryValueKind.String)
+                    CUser.SetValue("DisableAutoLogon", "0", RegistryValueKind.String)
                 End If
             End If
 
