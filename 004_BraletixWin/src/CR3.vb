@@ -654,8 +654,8 @@ Public NotInheritable Class CR3
 		ByVal pFilterName As String, ByVal pHeaderText As String, ByVal pReportFooterText As String, _
 		ByVal pProcedureCall As afProcedureCall, ByVal pOrderByColumns As afOrderByColumnCollection, _
 		ByVal pafParameters As Dictionary(Of String, Object), _
-		ByVal pReportLauncherForm As Form, ByVal pPrintDirect As Boolean, _
-		ByVal pParameters As Microsoft.VisualBasic.Collection) As Object
+		ByVal pReportLauncherForm As Form, Optional ByVal pPrintDirect As Boolean = False, _
+		Optional ByVal pParameters As Microsoft.VisualBasic.Collection = Nothing) As Object
 
 		Try
 			SetInternalStatus(String.Format("{0} {1}...", Localization.VelrevanLocalizer.Active.GetLocalizedString(Localization.VelrevanString.afStatusBar_Loading), pReportID), True, False)
@@ -919,7 +919,7 @@ Public NotInheritable Class CR3
 		ByVal pFilterName As String, ByVal pHeaderText As String, ByVal pReportFooterText As String, _
 		ByVal pProcedureCall As afProcedureCall, ByVal pPath As String, _
 		ByVal pReportFormat As ReportFormat, ByVal pParameters As Microsoft.VisualBasic.Collection, _
-		ByVal pafParameters As Dictionary(Of String, Object), ByVal pHideFilterString As Boolean) As Object
+		Optional ByVal pafParameters As Dictionary(Of String, Object) = Nothing, Optional ByVal pHideFilterString As Boolean = False) As Object
 
 		Try
 			SetInternalStatus(String.Format("{0} {1}...", Localization.VelrevanLocalizer.Active.GetLocalizedString(Localization.VelrevanString.afStatusBar_Loading), pReportID), True, False)

@@ -27,18 +27,18 @@ Public Class Sharing
       Dim lIndex As Integer
       Dim lRowView As DataRowView
       Dim lRow As System.Data.DataRow
-      Dim lProcedureCall As Common.Data.afProcedureCall
+      Dim lProcedureCall As Global.Braletix.Common.Data.afProcedureCall
 
       ' One procedure call per selected group, and none with nothing selected. An exception ends
       ' the loop, so earlier groups stay added and the refresh is skipped.
       For Each lIndex In Me.AfGridView1.GetSelectedRows
         lRowView = Me.cGroups.Views(0).GetRow(lIndex)
-        lProcedureCall = New Common.Data.afProcedureCall()
+        lProcedureCall = New Global.Braletix.Common.Data.afProcedureCall()
         lProcedureCall.ProcedureName = "sstp_Database_FiltersPermissions_AddGroup"
         lProcedureCall.Parameters.Add("FilterRef", gFilterRef)
         lProcedureCall.Parameters.Add("GroupRef", lRowView.Item("Primkey").ToString)
         lProcedureCall.Parameters.Add("AccessLevel", pAccessLevel)
-        Common.Data.afAccessLayer.ExecProcedure(lProcedureCall)
+        Global.Braletix.Common.Data.afAccessLayer.ExecProcedure(lProcedureCall)
       Next
 
       Me.sviw_Database_FiltersPermissions.RefreshDataSource()

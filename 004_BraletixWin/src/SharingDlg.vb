@@ -39,7 +39,7 @@ Public Class SharingDlg
                 ' Selected rows are row handles, so GetRow maps each to its DataRowView. Views(0)
                 ' is AfGridView1, the grid's only view.
                 Dim vDataRowView As DataRowView = CType(Me.cGroups.Views(0).GetRow(vRow), DataRowView)
-                Dim vPro As New Common.Data.afProcedureCall
+                Dim vPro As New Global.Braletix.Common.Data.afProcedureCall
                 vPro.ProcedureName = "sstp_WinClient_PivotsPermissions_AddGroup"
                 vPro.Parameters.Add("ProjectName", gProjectName)
                 vPro.Parameters.Add("PivotName", gPivotName)

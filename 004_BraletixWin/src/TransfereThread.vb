@@ -128,6 +128,22 @@ Public Class TransfereThread
     Private gViewName As String
     Private gForm As afFileTransferDialog
 
+    ''' <summary>
+    ''' A job for Form: moves Files in Mode through FileStoreLayer (downloads into
+    ''' SelectedDownloadPath) and reports progress, completed files and errors to the form.
+    ''' </summary>
+    Public Sub New(ByVal pFileStoreLayer As afFileStoreLayer, ByVal pMode As FileMode, ByVal pFiles As FileTransferFiles, ByVal pSelectedDownloadPath As String, ByVal pViewName As String, ByVal pForm As afFileTransferDialog)
+        gFileStoreLayer = pFileStoreLayer
+        gMode = pMode
+        gFiles = pFiles
+        gSelectedDownloadPath = pSelectedDownloadPath
+        gViewName = pViewName
+        gForm = pForm
+        mThread_ReportProgress = AddressOf pForm.Thread_ReportProgress
+        mThread_FileCompleted = AddressOf pForm.Thread_FileCompleted
+        mThread_ErrorThrown = AddressOf pForm.Thread_ErrorThrown
+    End Sub
+
     Private Delegate Sub Thread_ReportProgress(ByVal sender As Object, ByVal e As Object, ByVal pCurrentFileNo As Integer, ByVal pCurrentFileName As String)
     Private Delegate Sub Thread_FileCompleted(ByVal pPath As String)
     Private Delegate Sub Thread_ErrorThrown(ByVal sender As Object, ByVal e As Exception)

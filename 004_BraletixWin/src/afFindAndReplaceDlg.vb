@@ -27,6 +27,7 @@ Public Class afFindAndReplaceDlg
 
     ' the selection in the grid
     Private gSelection
+    Private gDataObject As Braletix.Win.Data.afDataObject
 
     ''' <summary>
     ''' pGrid's DefaultView must be an afGridView or an afBandedGridView. Otherwise no selection is

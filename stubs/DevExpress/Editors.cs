@@ -1286,7 +1286,7 @@ namespace DevExpress.XtraEditors.Filtering
     public enum FilterChangedAction { RebuildWholeTree, AddNode, RemoveNode, FieldNameChange, OperationChange, ValueChanged, ClearAll }
 
     public class Node { public Node ParentNode { get; set; } public LabelInfo LabelInfo { get; } = new LabelInfo(); }
-    public class LabelInfo { public void CreateLabelInfoTexts(bool force) { } }
+    public class LabelInfo { public void CreateLabelInfoTexts(Node node) { } }
     public class ClauseNode : Node
     {
         public DevExpress.Data.Filtering.OperandProperty FirstOperand { get; set; } = new DevExpress.Data.Filtering.OperandProperty();

@@ -113,6 +113,13 @@ namespace DevExpress.XtraGrid
                 e.Control.KeyDown -= OnEditorKeyDown;
                 e.Control.KeyDown += OnEditorKeyDown;
             };
+            Surface.MouseDown += (s, e) => OnMouseDown(e);
+            Surface.MouseUp += (s, e) => OnMouseUp(e);
+            Surface.MouseClick += (s, e) => OnMouseClick(e);
+            Surface.DoubleClick += (s, e) => OnDoubleClick(e);
+            Surface.KeyDown += (s, e) => OnKeyDown(e);
+            Surface.KeyUp += (s, e) => OnKeyUp(e);
+            Surface.KeyPress += (s, e) => OnKeyPress(e);
             RegisterAvailableViewsCore(availableViews);
             MainView = CreateDefaultView();
         }
@@ -583,6 +590,16 @@ namespace DevExpress.XtraGrid.Views.Base
         internal void RaiseLostFocus() { LostFocus?.Invoke(this, EventArgs.Empty); }
         internal void RaiseDataSourceChanged() { DataSourceChanged?.Invoke(this, EventArgs.Empty); }
         public virtual void LayoutChanged() { }
+        public object DataSource
+        {
+            get { return gridControl?.DataSource; }
+            set { if (gridControl != null) gridControl.DataSource = value; }
+        }
+        public virtual BaseEdit ActiveEditor { get { return null; } }
+        public virtual int DataRowCount { get { return 0; } }
+        public virtual object GetRow(int rowHandle) { return null; }
+        public virtual void CloseEditor() { }
+        public virtual void SetRowCellValue(int rowHandle, GridColumn column, object value) { }
         public void Invalidate() { gridControl?.Surface.Invalidate(); }
         public bool IsFocusedView { get { return gridControl != null && gridControl.ContainsFocus; } }
     }
@@ -643,11 +660,6 @@ namespace DevExpress.XtraGrid.Views.Base
         public ColumnViewOptionsFilter OptionsFilter { get; } = new ColumnViewOptionsFilter();
         public ViewFilter ActiveFilter { get { return activeFilter; } }
         public bool ActiveFilterEnabled { get; set; } = true;
-        public object DataSource
-        {
-            get { return GridControl?.DataSource; }
-            set { if (GridControl != null) GridControl.DataSource = value; }
-        }
         internal GridSurface Surface { get { return GridControl == null || GridControl.MainView != this ? null : GridControl.Surface; } }
 
         internal override void SetGridControl(GridControl grid)
@@ -766,7 +778,7 @@ namespace DevExpress.XtraGrid.Views.Base
         public void EndSort() { }
 
         public int RowCount { get { return controller.VisibleCount; } }
-        public int DataRowCount { get { return controller.VisibleCount; } }
+        public override int DataRowCount { get { return controller.VisibleCount; } }
         public int SelectedRowsCount { get { return GetSelectedRows().Length; } }
         public bool IsValidRowHandle(int rowHandle) { return rowHandle >= 0 && rowHandle < RowCount || rowHandle == GridControl.NewItemRowHandle; }
         public bool IsDataRow(int rowHandle) { return rowHandle >= 0 && rowHandle < RowCount; }
@@ -777,7 +789,7 @@ namespace DevExpress.XtraGrid.Views.Base
             return controller.GetListSourceRowIndex(rowHandle);
         }
         public int GetRowHandle(int dataSourceRowIndex) { return controller.GetControllerRow(dataSourceRowIndex); }
-        public object GetRow(int rowHandle)
+        public override object GetRow(int rowHandle)
         {
             if (rowHandle == GridControl.NewItemRowHandle) return currency != null && currency.Position >= 0 && currency.Position < currency.Count ? currency.Current : null;
             return controller.GetRow(rowHandle);
@@ -803,7 +815,7 @@ namespace DevExpress.XtraGrid.Views.Base
         public object GetFocusedRowCellValue(string fieldName) { return GetRowCellValue(focusedRowHandle, fieldName); }
         public string GetFocusedDisplayText() { return GetRowCellDisplayText(focusedRowHandle, focusedColumn); }
         public object GetFocusedValue() { return GetRowCellValue(focusedRowHandle, focusedColumn); }
-        public void SetRowCellValue(int rowHandle, GridColumn column, object value) { if (column != null) SetRowCellValue(rowHandle, column.FieldName, value); }
+        public override void SetRowCellValue(int rowHandle, GridColumn column, object value) { if (column != null) SetRowCellValue(rowHandle, column.FieldName, value); }
         public void SetRowCellValue(int rowHandle, string fieldName, object value)
         {
             var row = GetRow(rowHandle); var pd = PropertyOf(fieldName);
@@ -925,7 +937,6 @@ namespace DevExpress.XtraGrid.Views.Base
                 .OrderBy(c => c.RowIndex).ThenBy(c => c.ColumnIndex)
                 .Select(c => new GridCell(c.RowIndex, (GridColumn)c.OwningColumn.Tag)).ToArray();
         }
-        public GridColumn[] GetSelectedCells(int rowHandle) { return GetSelectedCells().Where(c => c.RowHandle == rowHandle).Select(c => c.Column).ToArray(); }
         public void SelectRow(int rowHandle)
         {
             selectedRows.Add(rowHandle);
@@ -970,7 +981,7 @@ namespace DevExpress.XtraGrid.Views.Base
         public void MovePrev() { if (focusedRowHandle > 0) FocusedRowHandle = focusedRowHandle - 1; }
 
         // ------------------------------------------------------------ editing
-        public BaseEdit ActiveEditor { get { return activeEditor; } }
+        public override BaseEdit ActiveEditor { get { return activeEditor; } }
         public object EditingValue
         {
             get { var s = Surface; return s?.EditingControl is Control c ? c.Text : null; }
@@ -984,7 +995,7 @@ namespace DevExpress.XtraGrid.Views.Base
         public virtual void ShowEditor() { var s = Surface; if (s != null && s.CurrentCell != null && !s.CurrentCell.ReadOnly) s.BeginEdit(true); }
         public void ShowEditorByKey(KeyEventArgs e) { ShowEditor(); }
         public virtual void HideEditor() { Surface?.CancelEdit(); Surface?.EndEdit(); }
-        public virtual void CloseEditor() { Surface?.EndEdit(); }
+        public override void CloseEditor() { Surface?.EndEdit(); }
         public virtual bool PostEditor() { var s = Surface; if (s != null && s.IsCurrentCellDirty) s.CommitEdit(DataGridViewDataErrorContexts.Commit); return true; }
         public bool ValidateEditor() { return true; }
         void OnCellBeginEdit(object sender, DataGridViewCellCancelEventArgs e)

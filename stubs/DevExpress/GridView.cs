@@ -174,7 +174,11 @@ namespace DevExpress.XtraGrid.Views.Grid
         public GridOptionsMenu OptionsMenu { get; } = new GridOptionsMenu();
         public new GridOptionsBehavior OptionsBehavior { get { return behavior ?? (behavior = new GridOptionsBehavior()); } }
         GridOptionsBehavior behavior;
-        public int GroupCount { get { return Columns.Count(c => c.GroupIndex >= 0); } }
+        public int GroupCount
+        {
+            get { return Columns.Count(c => c.GroupIndex >= 0); }
+            set { int i = 0; foreach (var c in VisibleColumns) c.GroupIndex = i++ < value ? i - 1 : -1; }
+        }
         public int DetailHeight { get; set; } = 350;
         public DrawFocusRectStyle FocusRectStyle { get; set; }
         public Rectangle CustomizationFormBounds { get; set; }
@@ -457,6 +461,7 @@ namespace DevExpress.XtraGrid.Views.BandedGrid
         public GridBand OwnerBand { get; set; }
         public int RowIndex { get; set; }
         public int ColVIndex { get; set; }
+        public int ColIndex { get { return VisibleIndex; } }
         public bool AutoFillDown { get; set; }
     }
 

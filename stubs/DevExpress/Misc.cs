@@ -186,12 +186,14 @@ namespace DevExpress.XtraTreeList.Nodes
         }
         public void SetValue(object column, object value)
         {
-            int i = column is int n ? n : column is DevExpress.XtraTreeList.Columns.TreeListColumn c ? c.AbsoluteIndex : 0;
+            int i = column is int n ? n : column is DevExpress.XtraTreeList.Columns.TreeListColumn c ? c.AbsoluteIndex : TreeList.Columns.IndexOf(TreeList.Columns[Convert.ToString(column)]);
+            if (i < 0) return;
             if (i >= values.Length) Array.Resize(ref values, i + 1);
             values[i] = value;
             if (i == 0) view.Text = Convert.ToString(value);
         }
         public string GetDisplayText(object column) { return Convert.ToString(GetValue(column)); }
+        public object this[object column] { get { return GetValue(column); } set { SetValue(column, value); } }
     }
 
     public class TreeListNodes : IEnumerable<TreeListNode>
@@ -442,6 +444,7 @@ namespace DevExpress.XtraNavBar
         public int SmallImageIndex { get; set; } = -1;
         public int LargeImageIndex { get; set; } = -1;
         public string Hint { get; set; }
+        public AppearanceObject Appearance { get; } = new AppearanceObject();
     }
     public class NavBarItem : NavElement
     {
@@ -548,8 +551,6 @@ namespace DevExpress.XtraNavBar
 
 namespace DevExpress.XtraPivotGrid
 {
-    using DevExpress.XtraPivotGrid.Selection;
-
     public enum PivotArea { RowArea, ColumnArea, FilterArea, DataArea }
     public enum PivotSummaryType { Count, Sum, Min, Max, Average }
 
@@ -782,7 +783,7 @@ namespace DevExpress.XtraPivotGrid
     }
 }
 
-namespace DevExpress.XtraPivotGrid.Selection
+namespace DevExpress.XtraPivotGrid
 {
     public class ReadOnlyCells : IEnumerable<Point>
     {
@@ -793,6 +794,7 @@ namespace DevExpress.XtraPivotGrid.Selection
         public IEnumerator<Point> GetEnumerator() { return points.GetEnumerator(); }
         IEnumerator IEnumerable.GetEnumerator() { return GetEnumerator(); }
     }
+    /// <summary>The selected cells of a pivot grid.</summary>
     public class MultiSelection
     {
         readonly DevExpress.XtraPivotGrid.PivotGridControl owner;

@@ -345,7 +345,7 @@ namespace DevExpress.XtraEditors.Repository
         }
     }
 
-    public class RepositoryItemCheckedComboBoxEdit : RepositoryItemPopupBase
+    public class RepositoryItemCheckedComboBoxEdit : RepositoryItemPopupContainerEdit
     {
         public override string EditorTypeName { get { return "CheckedComboBoxEdit"; } }
         public string SeparatorChar { get; set; } = ",";

@@ -136,7 +136,7 @@ namespace DevExpress.Utils
         public Size Size { get { return owner.ImageSize; } }
         public void Add(Image image) { owner.List.Images.Add(image); }
         public void Add(Image image, string key) { owner.List.Images.Add(key, image); }
-        public void AddRange(Image[] images) { owner.List.Images.AddRange(images); }
+        public void AddRange(IEnumerable images) { foreach (var i in images) if (i is Image img) owner.List.Images.Add(img); }
         public void SetKeyName(int index, string name) { owner.List.Images.SetKeyName(index, name); }
         public void Clear() { owner.List.Images.Clear(); }
         public IEnumerator GetEnumerator() { return owner.List.Images.GetEnumerator(); }

@@ -24,6 +24,7 @@ Public Class afDataNavigatorControl
     Private gFields As afFilterTreeFieldsCollection
     Private gRow() As Object = Nothing
     Private gRowPos As Integer
+    Private gDataSource As Braletix.Win.Data.afDataObject
 #Region " Properties "
     <System.ComponentModel.Category("Braletix")> _
     <System.ComponentModel.DesignerSerializationVisibilityAttribute(System.ComponentModel.DesignerSerializationVisibility.Content)> _

@@ -670,13 +670,13 @@ Public Class afFilterBuilder
                                 ' A non-null but empty ValueListRecordSource adds no filter column
                                 ' at all for that field. If deserialisation fails, the field is
                                 ' skipped, the error is reported and the loop moves on.
-                                bOption.RecordSource = Common.Serialization.DeSerializeObject(lRecordSource, GetType(Common.Data.afRecordSource))
+                                bOption.RecordSource = Global.Braletix.Common.Serialization.DeSerializeObject(lRecordSource, GetType(Global.Braletix.Common.Data.afRecordSource))
                                 bOption.RecordSource.SelectColumns.ExcludePrimKey = True
                                 bOption.RecordSource.MaxRecords = -1 ' Reset MaxRecors back to default
 
 
                                 Dim thisFieldName As String
-                                For Each lColum As Common.Data.Columns.afSelectColumn In bOption.RecordSource.SelectColumns
+                                For Each lColum As Global.Braletix.Common.Data.Columns.afSelectColumn In bOption.RecordSource.SelectColumns
                                     thisFieldName = CStr(IIf(String.IsNullOrEmpty(lColum.FieldAlias), lColum.Name, lColum.FieldAlias))
                                     If thisFieldName.Equals(lFieldName, StringComparison.InvariantCultureIgnoreCase) Then
                                         ' The lookup returns the column whose alias, or whose name
@@ -1172,7 +1172,7 @@ Public Class afFilterBuilder
         ' caller instead of returning Nothing.
         Dim vRecorSouce As Braletix.Common.Data.afRecordSource = CType((Braletix.Common.Serialization.DeSerializeObject(pRecordSource, GetType(Braletix.Common.Data.afRecordSource))), Braletix.Common.Data.afRecordSource)
         Try
-            LoadDataFromRecordSource = Common.Data.afAccessLayer.GetData(vRecorSouce)
+            LoadDataFromRecordSource = Global.Braletix.Common.Data.afAccessLayer.GetData(vRecorSouce)
         Catch ex As Exception
             CR3.HandleException(ex)
             Return Nothing

@@ -286,6 +286,14 @@ Namespace Controls
         ''' row above, Ctrl+V and Ctrl+C go to the custom paste and copy, and Escape reverts the
         ''' editor.
         ''' </summary>
+        ''' <summary>
+        ''' Notes whether the mouse went down on the row indicator (the row's header cell).
+        ''' </summary>
+        Private Sub afGrid_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+            Dim lView As GridView = TryCast(Me.MainView, GridView)
+            gIndicatorSelected = lView IsNot Nothing AndAlso lView.CalcHitInfo(e.Location).HitTest = GridHitTest.RowIndicator
+        End Sub
+
         Private Sub afGrid_EditorKeyDown(ByVal sender As Object, ByVal e As System.Windows.forms.KeyEventArgs) Handles Me.EditorKeyDown
             Dim view As GridView = TryCast(Me.Views(0), GridView)
 
@@ -1998,8 +2006,8 @@ Namespace Controls
         ''' </summary>
         Friend Overloads Function TextEditDisabled(ByRef pEditor As Object) As Boolean
 
-            If TypeOf pEditor Is afGridLookup.afGridLookupRepositoryItem Then
-                Return DirectCast(pEditor, afGridLookup.afGridLookupRepositoryItem).TextEditStyle = DevExpress.XtraEditors.Controls.TextEditStyles.DisableTextEditor
+            If TypeOf pEditor Is Utils.afGridLookup.afGridLookupRepositoryItem Then
+                Return DirectCast(pEditor, Utils.afGridLookup.afGridLookupRepositoryItem).TextEditStyle = DevExpress.XtraEditors.Controls.TextEditStyles.DisableTextEditor
 
             ElseIf TypeOf pEditor Is RepositoryItemCheckedComboBoxEdit Then
                 Return DirectCast(CType(pEditor, RepositoryItemCheckedComboBoxEdit), RepositoryItemPopupContainerEdit).TextEditStyle = DevExpress.XtraEditors.Controls.TextEditStyles.DisableTextEditor

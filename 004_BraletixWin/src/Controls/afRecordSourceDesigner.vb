@@ -9,24 +9,24 @@ Partial Public Class afRecordSourceDesigner
 
     Public Event ViewName_EditValueChanged(ByVal sender As Object, ByVal e As System.EventArgs)
 
-    Private gRecordSource As Data.afRecordSource
+    Private gRecordSource As Global.Braletix.Common.Data.afRecordSource
     Private gFieldsTable As DataTable
     Private gObjectName As String
     Private gExcludePrimKey As Boolean = True
     Private gContainsPrimKey As Boolean = False
 
-    Public Property RecordSource() As Data.afRecordSource
+    Public Property RecordSource() As Global.Braletix.Common.Data.afRecordSource
         Get
             ' A record source is created on first read, so callers never get Nothing.
-            If gRecordSource Is Nothing Then gRecordSource = New Data.afRecordSource
+            If gRecordSource Is Nothing Then gRecordSource = New Global.Braletix.Common.Data.afRecordSource
             Return gRecordSource
         End Get
-        Set(ByVal value As Data.afRecordSource)
+        Set(ByVal value As Global.Braletix.Common.Data.afRecordSource)
             gRecordSource = value
         End Set
     End Property
 
-    Public Function GetRecordSourceWithValues() As Data.afRecordSource
+    Public Function GetRecordSourceWithValues() As Global.Braletix.Common.Data.afRecordSource
 
         Dim lDataView As New DataView(gFieldsTable)
 
@@ -36,14 +36,14 @@ Partial Public Class afRecordSourceDesigner
         gRecordSource.SelectColumns.Clear()
 
         For Each lDataRowView As DataRowView In lDataView
-            Dim lSelectColumn As New Data.Columns.afSelectColumn
+            Dim lSelectColumn As New Global.Braletix.Common.Data.Columns.afSelectColumn
             lSelectColumn.Name = lDataRowView.Row("name").ToString()
-            lSelectColumn.DataType = Data.Utils.SQLHelper.GetDbTypeFromSQLType(lDataRowView.Row("TypeName").ToString())
+            lSelectColumn.DataType = Global.Braletix.Common.Data.Utils.SQLHelper.GetDbTypeFromSQLType(lDataRowView.Row("TypeName").ToString())
             ' A DBNull max_length or is_nullable cell makes these casts throw.
             lSelectColumn.Size = CType(lDataRowView.Row("max_length"), Double)
             lSelectColumn.Nullable = CType(lDataRowView.Row("is_nullable"), Boolean)
             lSelectColumn.FieldAlias = lDataRowView.Row("Alias").ToString()
-            lSelectColumn.Aggregate = CInt(Data.Utils.afAggregates.GetAggregateNumeric(lDataRowView.Row("Aggregates").ToString()))
+            lSelectColumn.Aggregate = CInt(Global.Braletix.Common.Data.Utils.afAggregates.GetAggregateNumeric(lDataRowView.Row("Aggregates").ToString()))
             gRecordSource.SelectColumns.Add(lSelectColumn)
         Next
 
@@ -57,13 +57,13 @@ Partial Public Class afRecordSourceDesigner
 
             Dim lDataRowView As DataRowView = lDataView(0)
 
-            Dim lSelectColumn As New Data.Columns.afSelectColumn
+            Dim lSelectColumn As New Global.Braletix.Common.Data.Columns.afSelectColumn
             lSelectColumn.Name = "PrimKey"
-            lSelectColumn.DataType = Data.Utils.SQLHelper.GetDbTypeFromSQLType(lDataRowView.Row("TypeName").ToString())
+            lSelectColumn.DataType = Global.Braletix.Common.Data.Utils.SQLHelper.GetDbTypeFromSQLType(lDataRowView.Row("TypeName").ToString())
             lSelectColumn.Size = CType(lDataRowView.Row("max_length"), Double)
             lSelectColumn.Nullable = CType(lDataRowView.Row("is_nullable"), Boolean)
             lSelectColumn.FieldAlias = lDataRowView.Row("Alias").ToString()
-            lSelectColumn.Aggregate = CInt(Data.Utils.afAggregates.GetAggregateNumeric(lDataRowView.Row("Aggregates").ToString()))
+            lSelectColumn.Aggregate = CInt(Global.Braletix.Common.Data.Utils.afAggregates.GetAggregateNumeric(lDataRowView.Row("Aggregates").ToString()))
             gRecordSource.SelectColumns.Add(lSelectColumn)
 
         End If
@@ -89,15 +89,15 @@ Partial Public Class afRecordSourceDesigner
         For Each lDataRowView As DataRowView In lDataView
             If Not IsDBNull(lDataRowView("SortOrder")) Then
 
-                Dim lOrderByColumn = New Data.Columns.afOrderByColumn
+                Dim lOrderByColumn = New Global.Braletix.Common.Data.Columns.afOrderByColumn
 
                 lOrderByColumn.Name = lDataRowView.Row("name").ToString()
 
                 ' A blank SortType leaves Direction at its default.
                 If lDataRowView.Row("SortType").ToString() = "Asc" Then
-                    lOrderByColumn.Direction = Data.Utils.eDescAsc.Asc
+                    lOrderByColumn.Direction = Global.Braletix.Common.Data.Utils.eDescAsc.Asc
                 ElseIf lDataRowView.Row("SortType").ToString() = "Desc" Then
-                    lOrderByColumn.Direction = Data.Utils.eDescAsc.Desc
+                    lOrderByColumn.Direction = Global.Braletix.Common.Data.Utils.eDescAsc.Desc
                 End If
 
                 gRecordSource.OrderByColumns.Add(lOrderByColumn)
@@ -114,7 +114,7 @@ Partial Public Class afRecordSourceDesigner
 
         For Each lDataRowView As DataRowView In lDataView
 
-            Dim lGroupByColumn = New Data.Columns.afGroupByColumn
+            Dim lGroupByColumn = New Global.Braletix.Common.Data.Columns.afGroupByColumn
 
             lGroupByColumn.Name = lDataRowView.Row("name").ToString()
 
@@ -147,7 +147,7 @@ Partial Public Class afRecordSourceDesigner
         InitializeComponent()
 
         ' Add any initialization after the InitializeComponent() call.
-        Data.afAccessLayer.ClearCache()
+        Global.Braletix.Common.Data.afAccessLayer.ClearCache()
         ' InitViewLookUp must run before InitControls. It reads the RecordSource property, which
         ' creates gRecordSource, and InitControls uses the field directly.
         InitViewLookUp()
@@ -184,7 +184,7 @@ Partial Public Class afRecordSourceDesigner
         Me.cSelectViewLookUp.Properties.RecordSource.SelectColumns.Clear()
 
         Me.cSelectViewLookUp.Properties.RecordSource.SelectColumns.Add("name")
-        Me.cSelectViewLookUp.Properties.RecordSource.OrderByColumns.Add("name", Data.Utils.eDescAsc.Asc)
+        Me.cSelectViewLookUp.Properties.RecordSource.OrderByColumns.Add("name", Global.Braletix.Common.Data.Utils.eDescAsc.Asc)
 
         Me.cSelectViewLookUp.Properties.RecordSource.ViewName = "sviw_System_Views"
         Me.cSelectViewLookUp.Properties.RecordSource.IgnoreDesignTimeMaxRecords = True
@@ -216,7 +216,7 @@ Partial Public Class afRecordSourceDesigner
 
             Dim lFilterRecordSource As New Braletix.Common.Data.afRecordSource
             lFilterRecordSource.SelectColumns.Add("name")
-            lFilterRecordSource.OrderByColumns.Add("column_id", Data.Utils.eDescAsc.Asc)
+            lFilterRecordSource.OrderByColumns.Add("column_id", Global.Braletix.Common.Data.Utils.eDescAsc.Asc)
             lFilterRecordSource.ViewName = "sviw_System_ViewsColumns"
             lFilterRecordSource.MaxRecords = 1500
             ' Single quotes are doubled so the name stays inside the literal. For example, O'Neil
@@ -270,13 +270,13 @@ Partial Public Class afRecordSourceDesigner
     ''' </summary>
     Private Sub LoadFields(ByVal pViewName As String)
 
-        Dim lQuery As New Data.afRecordSource
+        Dim lQuery As New Global.Braletix.Common.Data.afRecordSource
         lQuery.SelectColumns.Add("name")
         lQuery.SelectColumns.Add("TypeName")
         lQuery.SelectColumns.Add("max_length")
         lQuery.SelectColumns.Add("is_nullable")
         lQuery.SelectColumns.ExcludePrimKey = True
-        lQuery.OrderByColumns.Add("column_id", Data.Utils.eDescAsc.Asc)
+        lQuery.OrderByColumns.Add("column_id", Global.Braletix.Common.Data.Utils.eDescAsc.Asc)
         lQuery.ViewName = "sviw_System_ViewsColumns"
         lQuery.WhereClause = "ViewName='" & Replace(pViewName, "'", "''") & "' AND Name NOT IN ('CUT', 'CDL', 'SearchColumn')"
         lQuery.MaxRecords = 1500
@@ -314,11 +314,11 @@ Partial Public Class afRecordSourceDesigner
                     ' Settings are only restored when the stored record source is for this same
                     ' view, so picking another view starts with blank settings. SortOrder is
                     ' 1-based, so the third order-by column gets 3.
-                    If CType(RecordSource.OrderByColumns(i), Data.Columns.afColumn).Name = lDataRow("name").ToString() AndAlso RecordSource.ViewName = pViewName Then
+                    If CType(RecordSource.OrderByColumns(i), Global.Braletix.Common.Data.Columns.afColumn).Name = lDataRow("name").ToString() AndAlso RecordSource.ViewName = pViewName Then
                         lDataRow("SortOrder") = i + 1
-                        If RecordSource.OrderByColumns(i).Direction = Data.Utils.eDescAsc.Asc Then
+                        If RecordSource.OrderByColumns(i).Direction = Global.Braletix.Common.Data.Utils.eDescAsc.Asc Then
                             lDataRow("SortType") = "Asc"
-                        ElseIf RecordSource.OrderByColumns(i).Direction = Data.Utils.eDescAsc.Desc Then
+                        ElseIf RecordSource.OrderByColumns(i).Direction = Global.Braletix.Common.Data.Utils.eDescAsc.Desc Then
                             lDataRow("SortType") = "Desc"
                         Else
                             lDataRow("SortType") = ""
@@ -338,11 +338,11 @@ Partial Public Class afRecordSourceDesigner
                 Dim lFound As Boolean = False
                 For i As Integer = 0 To RecordSource.SelectColumns.Count() - 1
 
-                    If CType(RecordSource.SelectColumns(i), Data.Columns.afColumn).Name = lDataRow("name").ToString() AndAlso RecordSource.ViewName = pViewName Then
+                    If CType(RecordSource.SelectColumns(i), Global.Braletix.Common.Data.Columns.afColumn).Name = lDataRow("name").ToString() AndAlso RecordSource.ViewName = pViewName Then
                         lDataRow("Select") = True
                         lDataRow("Alias") = RecordSource.SelectColumns(i).FieldAlias
 
-                        lDataRow("Aggregates") = Data.Utils.afAggregates.GetAggregateString(RecordSource.SelectColumns(i).Aggregate).ToString()
+                        lDataRow("Aggregates") = Global.Braletix.Common.Data.Utils.afAggregates.GetAggregateString(RecordSource.SelectColumns(i).Aggregate).ToString()
 
                         lFound = True
                     End If
@@ -367,7 +367,7 @@ Partial Public Class afRecordSourceDesigner
 
                 Dim lFound As Boolean = False
                 For i As Integer = 0 To RecordSource.GroupByColumns.Count() - 1
-                    If CType(RecordSource.GroupByColumns(i), Data.Columns.afColumn).Name = lDataRow("name").ToString() AndAlso RecordSource.ViewName = pViewName Then
+                    If CType(RecordSource.GroupByColumns(i), Global.Braletix.Common.Data.Columns.afColumn).Name = lDataRow("name").ToString() AndAlso RecordSource.ViewName = pViewName Then
                         lDataRow("GroupBy") = i + 1
                     End If
                 Next
@@ -451,15 +451,15 @@ Partial Public Class afRecordSourceDesigner
 
     Private Sub SetUniqueTableList()
 
-        Dim lGetBaseTablesCall As Data.afProcedureCall
+        Dim lGetBaseTablesCall As Global.Braletix.Common.Data.afProcedureCall
         Dim lTable As DataTable = Nothing
 
         Try
 
-            lGetBaseTablesCall = New Data.afProcedureCall("sstp_Database_GetBaseTables")
+            lGetBaseTablesCall = New Global.Braletix.Common.Data.afProcedureCall("sstp_Database_GetBaseTables")
             lGetBaseTablesCall.Parameters.Add("ViewName", cSelectViewLookUp.EditValue)
 
-            lTable = Data.afAccessLayer.ExecProcedure(lGetBaseTablesCall).Tables(0)
+            lTable = Global.Braletix.Common.Data.afAccessLayer.ExecProcedure(lGetBaseTablesCall).Tables(0)
         Catch ex As Exception
 
         End Try

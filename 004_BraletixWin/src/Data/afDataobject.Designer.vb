@@ -86,7 +86,7 @@ Namespace Data
                 gRecordSourceXML = value
 
                 If gRecordSourceXML IsNot Nothing Then
-                    Dim vRecordSource As afRecordSource = DirectCast(Common.Serialization.DeSerializeObject(gRecordSourceXML, GetType(afRecordSource)), afRecordSource)
+                    Dim vRecordSource As afRecordSource = DirectCast(Global.Braletix.Common.Serialization.DeSerializeObject(gRecordSourceXML, GetType(afRecordSource)), afRecordSource)
                     Me.RecordSource = vRecordSource
                 Else
                     MessageBox.Show("Please convert " & _
@@ -312,14 +312,14 @@ Namespace Data
             Return True
         End Function
 
-        Private Sub DoChangeDomain(ByVal pDomain As String, ByVal vCloseFormsBehaviour As Common.Utils.VelrevanUser.CloseFormsBehaviour)
-            If vCloseFormsBehaviour = VelrevanUser.CloseFormsBehaviour.Refresh AndAlso Not Me.DisableAutoLoad Then
+        Private Sub DoChangeDomain(ByVal pDomain As String, ByVal vCloseFormsBehaviour As Global.Braletix.Common.Utils.VelrevanUser.CloseFormsBehaviour)
+            If vCloseFormsBehaviour = VelrevanUser.CloseFormsBehaviour.KeepFormsOpenAndReloadDataForNewDomain AndAlso Not Me.DisableAutoLoad Then
                 RefreshDataSource()
             End If
         End Sub
 
         Private gLastParentRecord As New List(Of KeyValuePair(Of String, Object))
-        Private DomainChangedEventHandler As New Common.Utils.VelrevanUser.DomainChangedEventHandler(AddressOf DoChangeDomain)
+        Private DomainChangedEventHandler As New Global.Braletix.Common.Utils.VelrevanUser.DomainChangedEventHandler(AddressOf DoChangeDomain)
         Private gIndex As Integer = 0
         Public Event BeforeSave As EventHandler(Of BeforeSaveEventArgs)
         Public Event AfterSave()
@@ -344,7 +344,7 @@ Namespace Data
 
                 'Geef de accesslayer door dat het design mode is, zodat een localized layer
                 'gebruikt kan worden.
-                Common.Data.afAccessLayer.IsDesignMode = (Me.DesignMode)
+                Global.Braletix.Common.Data.afAccessLayer.IsDesignMode = (Me.DesignMode)
 
                 Dim vNewRecordSource As afRecordSource = Me.RecordSource.Clone()
                 vNewRecordSource.InitMode = gInitMode
@@ -598,7 +598,7 @@ Namespace Data
                 Return Nothing
             End If
 
-            Return DirectCast(Common.Serialization.DeSerializeObject(RecordSourceXML, GetType(afRecordSource)), afRecordSource)
+            Return DirectCast(Global.Braletix.Common.Serialization.DeSerializeObject(RecordSourceXML, GetType(afRecordSource)), afRecordSource)
 
         End Function
 
@@ -905,7 +905,7 @@ Namespace Data
 
                 If Not Me.RecordSource.FilterString Is Nothing Then
                     vFilterString = Me.RecordSource.FilterString
-                    vFilterString = vFilterString.Replace("SUSER_SNAME()", String.Format("'{0}'", Replace(Common.UserSession.User.Username, "'", "''")))
+                    vFilterString = vFilterString.Replace("SUSER_SNAME()", String.Format("'{0}'", Replace(Global.Braletix.Common.UserSession.User.Username, "'", "''")))
                 End If
 
 
@@ -1121,7 +1121,7 @@ Namespace Data
             MyBase.New()
 
             InitializeComponent()
-            AddHandler Common.UserSession.User.DomainChanged, AddressOf Me.DoChangeDomain
+            AddHandler Global.Braletix.Common.UserSession.User.DomainChanged, AddressOf Me.DoChangeDomain
         End Sub
 
         Private Sub afDataObject_CurrentChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.CurrentChanged
@@ -1138,7 +1138,7 @@ Namespace Data
         End Sub
 
         Private Sub afDataObject_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
-            RemoveHandler Common.UserSession.User.DomainChanged, AddressOf Me.DoChangeDomain
+            RemoveHandler Global.Braletix.Common.UserSession.User.DomainChanged, AddressOf Me.DoChangeDomain
         End Sub
         Private gPosition As Integer = -1
         Private Sub afDataObject_PositionChanged(sender As Object, e As EventArgs) Handles Me.PositionChanged

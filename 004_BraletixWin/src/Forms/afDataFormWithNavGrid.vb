@@ -329,7 +329,7 @@ Public Class afDataFormWithNavGrid
     End Function
 
     Private Sub DataNavigator_NavigatorButtonClicked(ByVal sender As Object, ByVal e As Controls.Utils.afDataNavigator.DataNavigatorEventArgs) Handles DataNavigator.NavigatorButtonClicked
-        If e.ButtonType = Controls.Utils.afDataNavigator.ButtonType.RemoveFilter Then
+        If e.ButtonType = Braletix.Win.Controls.Utils.afDataNavigator.ButtonType.RemoveFilter Then
             ' Also clears the navigation grid's column auto-filters.
             NavGridView.ClearColumnsFilter()
         End If

@@ -13,396 +13,396 @@ Public Class NorwegianLocalizer
     ''' caller must fill them in with String.Format. Texts that end or begin with a space are meant
     ''' to have a value joined to them.
     ''' </summary>
-    Public Overrides Function GetLocalizedString(ByVal id As Braletix.Common.Localization.VelrevanString) As String
+    Public Overrides Function GetLocalizedString(ByVal id As VelrevanString) As String
         ' VB Select Case uses the first Case that matches. If an id were listed twice, only its
         ' first branch would ever be returned.
         Select Case id
-			Case Common.Localization.VelrevanString.af_OK
+			Case VelrevanString.af_OK
 				Return "OK"
-			Case Common.Localization.VelrevanString.af_Cancel
+			Case VelrevanString.af_Cancel
 				Return "Avbryt"
-			Case Common.Localization.VelrevanString.af_Confirm
+			Case VelrevanString.af_Confirm
 				Return "Bekreft"
-			Case Common.Localization.VelrevanString.af_ConfirmDelete
+			Case VelrevanString.af_ConfirmDelete
 				Return "Er du sikker på at du vil slette valgte rader?"
-			Case Common.Localization.VelrevanString.af_Ascending
+			Case VelrevanString.af_Ascending
 				Return "Stigende"
-			Case Common.Localization.VelrevanString.af_Decending
+			Case VelrevanString.af_Decending
 				Return "Synkende"
-			Case Common.Localization.VelrevanString.af_Save
+			Case VelrevanString.af_Save
 				Return "Lagre"
-			Case Common.Localization.VelrevanString.af_SaveAs
+			Case VelrevanString.af_SaveAs
 				Return "Lagre som"
-			Case Common.Localization.VelrevanString.af_Advanced
+			Case VelrevanString.af_Advanced
 				Return "Avansert"
-			Case Common.Localization.VelrevanString.af_Delete
+			Case VelrevanString.af_Delete
 				Return "Slett"
-			Case Common.Localization.VelrevanString.af_Rename
+			Case VelrevanString.af_Rename
 				Return "Gi nytt navn"
-			Case Common.Localization.VelrevanString.af_Failed
+			Case VelrevanString.af_Failed
 				Return "Feilet"
-			Case Common.Localization.VelrevanString.af_Close
+			Case VelrevanString.af_Close
 				Return "Lukk"
-			Case Common.Localization.VelrevanString.afForm_SaveCurrentRecord
+			Case VelrevanString.afForm_SaveCurrentRecord
 				' The caller's message replaces {0}, and two CR LF pairs follow it, so a blank
 				' line separates that message from the question. The line breaks are fixed CR LF
 				' characters, not Environment.NewLine.
 				Return "{0}" + Microsoft.VisualBasic.ChrW(13) + Microsoft.VisualBasic.ChrW(10) + Microsoft.VisualBasic.ChrW(13) + Microsoft.VisualBasic.ChrW(10) + "Vil du kansellere endringene dine?"
-			Case Common.Localization.VelrevanString.afForm_SaveCurrentRecordTitle
+			Case VelrevanString.afForm_SaveCurrentRecordTitle
 				Return "Kanseller endringer?"
-			Case Common.Localization.VelrevanString.afDataNavigator_SearchText
+			Case VelrevanString.afDataNavigator_SearchText
 				Return "Søk"
-			Case Common.Localization.VelrevanString.afDataNavigator_FiltersText
+			Case VelrevanString.afDataNavigator_FiltersText
 				Return "Filtre"
-			Case Common.Localization.VelrevanString.afDataNavigator_ButtonMaximumRecord
+			Case VelrevanString.afDataNavigator_ButtonMaximumRecord
 				Return "Sett Max Antall Rader"
-			Case Common.Localization.VelrevanString.afDataNavigator_ButtonEditFilter
+			Case VelrevanString.afDataNavigator_ButtonEditFilter
 				Return "Rediger Filter"
-			Case Common.Localization.VelrevanString.afDataNavigator_ButtonSortOrder
+			Case VelrevanString.afDataNavigator_ButtonSortOrder
 				Return "Sett Sorterings Rekkefølge"
-			Case Common.Localization.VelrevanString.afDataNavigator_ButtonReloadData
+			Case VelrevanString.afDataNavigator_ButtonReloadData
 				Return "Oppdater Data"
-			Case Common.Localization.VelrevanString.afDataNavigator_SetSortOrder_SortBy
+			Case VelrevanString.afDataNavigator_SetSortOrder_SortBy
 				Return "Sorter etter"
-			Case Common.Localization.VelrevanString.afDataNavigator_SetSortOrder_ThenBy
+			Case VelrevanString.afDataNavigator_SetSortOrder_ThenBy
 				Return "Deretter etter"
-			Case Common.Localization.VelrevanString.afDataNavigator_SetSortOrder_Title
+			Case VelrevanString.afDataNavigator_SetSortOrder_Title
 				Return "Sortering"
-			Case Common.Localization.VelrevanString.afDataNavigator_SetMaxRecords_Title
+			Case VelrevanString.afDataNavigator_SetMaxRecords_Title
 				Return "Sett Max Rader"
-			Case Common.Localization.VelrevanString.afDataNavigator_SetMaxRecords_Text
+			Case VelrevanString.afDataNavigator_SetMaxRecords_Text
 				' The trailing space is part of the returned value. Any text placed after it stays
 				' separated.
 				Return "Bruk glideren eller skriv in max antall rader du vil vise. "
-			Case Common.Localization.VelrevanString.afDataNavigator_SetMaxRecords_Suggestlink
+			Case VelrevanString.afDataNavigator_SetMaxRecords_Suggestlink
 				Return "Klikk her for å automatisk bestemme tilkoblings hastigheten."
-			Case Common.Localization.VelrevanString.afDataNavigator_SetMaxRecords_MaxRecordCount
+			Case VelrevanString.afDataNavigator_SetMaxRecords_MaxRecordCount
 				' The trailing space keeps the record count that follows apart from the colon.
 				Return "Max antall rader: "
-			Case Common.Localization.VelrevanString.afDataNavigator_SetMaxRecords_SetAsDefault
+			Case VelrevanString.afDataNavigator_SetMaxRecords_SetAsDefault
 				Return "Sett som standard"
-			Case Common.Localization.VelrevanString.afDataNavigator_SetMaxRecords_NoLimitText
+			Case VelrevanString.afDataNavigator_SetMaxRecords_NoLimitText
 				Return "(ubegrenset)"
-			Case Common.Localization.VelrevanString.afDataNavigator_EditFilter_Title
+			Case VelrevanString.afDataNavigator_EditFilter_Title
 				Return "Rediger Filter"
-			Case Common.Localization.VelrevanString.afDataNavigator_SetDefaultFilterTitle
+			Case VelrevanString.afDataNavigator_SetDefaultFilterTitle
 				Return "Sett Standard Filter"
 			' This is only the first part of a sentence. The caller puts the filter name between
 			' this text and SetDefaultFilterConfirm2. The trailing space here and the leading
 			' space there keep the name apart from the words around it.
-			Case Common.Localization.VelrevanString.afDataNavigator_SetDefaultFilterConfirm1
+			Case VelrevanString.afDataNavigator_SetDefaultFilterConfirm1
 				Return "Ønsker du å sette "
 			' Second part of the sentence begun by SetDefaultFilterConfirm1. The leading space is
 			' needed because the filter name comes just before it.
-			Case Common.Localization.VelrevanString.afDataNavigator_SetDefaultFilterConfirm2
+			Case VelrevanString.afDataNavigator_SetDefaultFilterConfirm2
 				Return " som standard filter?"
-			Case Common.Localization.VelrevanString.afFilterBuilder_FilterInfo
+			Case VelrevanString.afFilterBuilder_FilterInfo
 				Return "Filter Information"
-			Case Common.Localization.VelrevanString.afFilterBuilder_SavedFilters
+			Case VelrevanString.afFilterBuilder_SavedFilters
 				Return "Lagrede Filtre:"
-			Case Common.Localization.VelrevanString.afFilterBuilder_Sharing
+			Case VelrevanString.afFilterBuilder_Sharing
 				Return "Deling..."
-			Case Common.Localization.VelrevanString.afFilterBuilder_FilterBuilderTab
+			Case VelrevanString.afFilterBuilder_FilterBuilderTab
 				Return "Filter Bygger"
-			Case Common.Localization.VelrevanString.afFilterBuilder_SaveDialogTitle
+			Case VelrevanString.afFilterBuilder_SaveDialogTitle
 				Return "Lagre Filter"
-			Case Common.Localization.VelrevanString.afFilterBuilder_SaveDialogEnterFilterName
+			Case VelrevanString.afFilterBuilder_SaveDialogEnterFilterName
 				Return "Skriv inn navn på filteret"
-			Case Common.Localization.VelrevanString.afFilterBuilder_SaveDialogReplaceFilterText
+			Case VelrevanString.afFilterBuilder_SaveDialogReplaceFilterText
 				' {0} is the filter name, and the quotes around it come from this text.
 				Return "Er du sikker på du vil erstatte filteret '{0}'"
-			Case Common.Localization.VelrevanString.afFilterBuilder_SaveDialogAlreadyExistsText
+			Case VelrevanString.afFilterBuilder_SaveDialogAlreadyExistsText
 				' {0} is the filter name. Unlike the replace prompt, this text adds no quotes
 				' around it.
 				Return "Et filter med navnet {0} finnes allerede. Vennligst skriv inn et nytt navn."
-			Case Common.Localization.VelrevanString.afFilterBuilder_FilterRenameFailed
+			Case VelrevanString.afFilterBuilder_FilterRenameFailed
 				Return "Endring av filternavn feilet"
-			Case Common.Localization.VelrevanString.afFilterBuilder_ConfirmDeleteFilter
+			Case VelrevanString.afFilterBuilder_ConfirmDeleteFilter
 				Return "Er du sikker på du vil slette dette filteret?"
-			Case Common.Localization.VelrevanString.afFilterBuilder_ConfirmDeleteTitle
+			Case VelrevanString.afFilterBuilder_ConfirmDeleteTitle
 				Return "Bekreft Sletting"
-			Case Common.Localization.VelrevanString.afFilterBuilder_BlankFilterCriteria
+			Case VelrevanString.afFilterBuilder_BlankFilterCriteria
 				Return "Filter er tom. Vennligst legg til kriterier til filteret før du lagrer."
 			' These two report entries return English text. Because they are listed here, they
 			' override whatever the base class holds for the same ids.
-			Case Common.Localization.VelrevanString.afFilterBuilder_OptionalHeaderText
+			Case VelrevanString.afFilterBuilder_OptionalHeaderText
 				Return "Optional header text (on top of each page):"
-			Case Common.Localization.VelrevanString.afFilterBuilder_OptionalComment
+			Case VelrevanString.afFilterBuilder_OptionalComment
 				Return "Optional comment (at the end of the report):"
-			Case Common.Localization.VelrevanString.afFileHandler_ConfirmDeleteMessage
+			Case VelrevanString.afFileHandler_ConfirmDeleteMessage
 				Return "Er du sikker på du vil slette de valgte filene?"
-			Case Common.Localization.VelrevanString.afFileHandler_UploadIsDisabled
+			Case VelrevanString.afFileHandler_UploadIsDisabled
 				Return "Opplasting av filer er deaktivert"
-			Case Common.Localization.VelrevanString.afFileHandler_UploadButtonHint
+			Case VelrevanString.afFileHandler_UploadButtonHint
 				Return "Last opp"
-			Case Common.Localization.VelrevanString.afFileHandler_DownloadAndOpenButtonHint
+			Case VelrevanString.afFileHandler_DownloadAndOpenButtonHint
 				Return "Last ned og åpne"
-			Case Common.Localization.VelrevanString.afFileHandler_DownloadAndSaveButtonHint
+			Case VelrevanString.afFileHandler_DownloadAndSaveButtonHint
 				Return "Last ned og lagre"
-			Case Common.Localization.VelrevanString.afFileHandler_DeleteButtonHint
+			Case VelrevanString.afFileHandler_DeleteButtonHint
 				Return "Slett"
-			Case Common.Localization.VelrevanString.afFileTransferDialog_NoFilesSelected
+			Case VelrevanString.afFileTransferDialog_NoFilesSelected
 				Return "Ingen filer valgt"
-			Case Common.Localization.VelrevanString.afFileTransferDialog_FileNamePrefix
+			Case VelrevanString.afFileTransferDialog_FileNamePrefix
 				' The trailing space separates the file name that follows from the prefix.
 				Return "Filnavn: "
-			Case Common.Localization.VelrevanString.afFileTransferDialog_Downloading
+			Case VelrevanString.afFileTransferDialog_Downloading
 				Return "Laster ned"
-			Case Common.Localization.VelrevanString.afFileTransferDialog_Uploading
+			Case VelrevanString.afFileTransferDialog_Uploading
 				Return "Laster opp"
 			' {0} is the number of the current file and {1} is the total. With 2 and 5 the text
 			' reads "Laster ned fil 2 av 5". The two arguments must be given in that order.
-			Case Common.Localization.VelrevanString.afFileTransferDialog_DownloadingFileOf
+			Case VelrevanString.afFileTransferDialog_DownloadingFileOf
 				Return "Laster ned fil {0} av {1}"
 			' Same placeholder order as the download text: {0} is the current file and {1} is the
 			' total.
-			Case Common.Localization.VelrevanString.afFileTransferDialog_UploadingFileOf
+			Case VelrevanString.afFileTransferDialog_UploadingFileOf
 				Return "Laster opp fil {0} av {1}"
-			Case Common.Localization.VelrevanString.afFileTransferDialog_FileNotFound
+			Case VelrevanString.afFileTransferDialog_FileNotFound
 				Return "Ingen filer valgt"
-			Case Common.Localization.VelrevanString.afExceptionHandler_UnexpectedErrorOccured
+			Case VelrevanString.afExceptionHandler_UnexpectedErrorOccured
 				Return "En uventet feil oppstod."
-			Case Common.Localization.VelrevanString.afExceptionHandler_ApplicationError
+			Case VelrevanString.afExceptionHandler_ApplicationError
 				Return "Applikasjons feil"
-			Case Common.Localization.VelrevanString.afExceptionHandler_FatalError
+			Case VelrevanString.afExceptionHandler_FatalError
 				Return "Fatal feil"
-			Case Common.Localization.VelrevanString.afExceptionHandler_UnableToWriteToErrorLog
+			Case VelrevanString.afExceptionHandler_UnableToWriteToErrorLog
 				Return "Kunne ikke skrive til error loggen.Vennligst kontakt support med følgende feilmelding:"
-			Case Common.Localization.VelrevanString.afDataObject_LoadingData
+			Case VelrevanString.afDataObject_LoadingData
 				Return "Laster data..."
-			Case Common.Localization.VelrevanString.afStatusBar_Ready
+			Case VelrevanString.afStatusBar_Ready
 				Return "Klar"
-			Case Common.Localization.VelrevanString.afStatusBar_Loading
+			Case VelrevanString.afStatusBar_Loading
 				Return "Laster"
-			Case Common.Localization.VelrevanString.afGrid_PopUpMenu_FilterBySelection
+			Case VelrevanString.afGrid_PopUpMenu_FilterBySelection
 				Return "Filtrer Etter Merking"
-			Case Common.Localization.VelrevanString.afGrid_PopUpMenu_FilterExcludingSelection
+			Case VelrevanString.afGrid_PopUpMenu_FilterExcludingSelection
 				Return "Filtrer Uten Merking"
-			Case Common.Localization.VelrevanString.afGrid_PopUpMenu_FilterFor
+			Case VelrevanString.afGrid_PopUpMenu_FilterFor
 				Return "Filtrer:"
-			Case Common.Localization.VelrevanString.afGrid_PopUpMenu_RemoveFilter
+			Case VelrevanString.afGrid_PopUpMenu_RemoveFilter
 				Return "Fjern Filter"
-			Case Common.Localization.VelrevanString.afGrid_PopUpMenu_SortAscending
+			Case VelrevanString.afGrid_PopUpMenu_SortAscending
 				Return "Sorter Stigende"
-			Case Common.Localization.VelrevanString.afGrid_PopUpMenu_SortDescending
+			Case VelrevanString.afGrid_PopUpMenu_SortDescending
 				Return "Sorter Synkende"
-			Case Common.Localization.VelrevanString.afGrid_PopUpMenu_Copy
+			Case VelrevanString.afGrid_PopUpMenu_Copy
 				Return "Kopier"
-			Case Common.Localization.VelrevanString.afGrid_PopUpMenu_Paste
+			Case VelrevanString.afGrid_PopUpMenu_Paste
 				Return "Lim Inn"
-			Case Common.Localization.VelrevanString.afGrid_PopUpMenu_PasteAppend
+			Case VelrevanString.afGrid_PopUpMenu_PasteAppend
 				Return "Legg til"
-			Case Common.Localization.VelrevanString.afGrid_PopUpMenu_EnableBlockSelection
+			Case VelrevanString.afGrid_PopUpMenu_EnableBlockSelection
 				Return "Aktiver celle utvalg"
-			Case Common.Localization.VelrevanString.afGrid_PopUpMenu_EnableRowSelection
+			Case VelrevanString.afGrid_PopUpMenu_EnableRowSelection
 				Return "Aktiver rad utvalg"
-			Case Common.Localization.VelrevanString.afGrid_PopUpMenu_FindAndReplace
+			Case VelrevanString.afGrid_PopUpMenu_FindAndReplace
 				Return "Søk og erstatt"
-			Case Common.Localization.VelrevanString.afGrid_ColumnMenu_PrintPreview
+			Case VelrevanString.afGrid_ColumnMenu_PrintPreview
 				Return "Forhåndsvis"
-			Case Common.Localization.VelrevanString.afGrid_ColumnMenu_PreviewError
+			Case VelrevanString.afGrid_ColumnMenu_PreviewError
 				Return "En feil oppstod under forhåndsvisning"
-			Case Common.Localization.VelrevanString.afGrid_ColumnMenu_FreezeColumnLeft
+			Case VelrevanString.afGrid_ColumnMenu_FreezeColumnLeft
 				Return "Frys kolonne venstre"
-			Case Common.Localization.VelrevanString.afGrid_ColumnMenu_FreezeColumnRight
+			Case VelrevanString.afGrid_ColumnMenu_FreezeColumnRight
 				Return "Frys kolonne til høyre"
-			Case Common.Localization.VelrevanString.afGrid_ColumnMenu_UnFreezeColumn
+			Case VelrevanString.afGrid_ColumnMenu_UnFreezeColumn
 				Return "Un-frys kolonne"
-			Case Common.Localization.VelrevanString.afGrid_PasteInvalidShapeMessage
+			Case VelrevanString.afGrid_PasteInvalidShapeMessage
 				Return "Det kopierte område stemmer ikke overense med område du limer inn i."
-			Case Common.Localization.VelrevanString.afGrid_PasteError
+			Case VelrevanString.afGrid_PasteError
 				Return "Følgende feil skjedde under innliming av data"
 			' {0} is filled with the assembly the store could not find.
-			Case Common.Localization.VelrevanString.afAssemblyStore_CouldNotFindAssembly
+			Case VelrevanString.afAssemblyStore_CouldNotFindAssembly
 				Return "Kunne ikke finne {0}"
 			' {0} is filled with the assembly name that was rejected.
-			Case Common.Localization.VelrevanString.afAssemblyStore_InvalidAssemblyName
+			Case VelrevanString.afAssemblyStore_InvalidAssemblyName
 				Return "Ugyldig assembly navn: {0}"
-			Case Common.Localization.VelrevanString.afAssemblyStore_AssemblyHasNotBeenPublished
+			Case VelrevanString.afAssemblyStore_AssemblyHasNotBeenPublished
 				Return "Assembly har ikke blitt publisert"
-			Case Common.Localization.VelrevanString.afAssemblyStore_NewVersionAvailableDialogTitle
+			Case VelrevanString.afAssemblyStore_NewVersionAvailableDialogTitle
 				' String.Format runs here, so the returned text already holds the line break and
 				' no placeholder is left. A caller that formats it again gets it back unchanged,
 				' because it contains no braces.
 				Return String.Format("Det finnes en ny versjon tilgjengelig.{0}Start applikasjonen på ny for å bruke siste versjon", Environment.NewLine)
-			Case Common.Localization.VelrevanString.afAssemblyStore_NewVersionAvailableDialogText
+			Case VelrevanString.afAssemblyStore_NewVersionAvailableDialogText
 				Return "Ny versjon tilgjengelig"
 			' {0} is the object name, and it is shown inside single quotes.
-			Case Common.Localization.VelrevanString.afAssemblyEngine_ObjectNotFound
+			Case VelrevanString.afAssemblyEngine_ObjectNotFound
 				Return "Kan ikke finne objekt '{0}'!"
 			' {0} is the type that was not accepted as a form.
-			Case Common.Localization.VelrevanString.afAssemblyEngine_SubClassOfFormError
+			Case VelrevanString.afAssemblyEngine_SubClassOfFormError
 				Return "Ugyldig type. {0} må være en sub klasse af form"
-			Case Common.Localization.VelrevanString.afChangeDomain_Title
+			Case VelrevanString.afChangeDomain_Title
 				Return "Endre Domene"
-			Case Common.Localization.VelrevanString.afChangeDomain_DomainColumnCaption
+			Case VelrevanString.afChangeDomain_DomainColumnCaption
 				Return "Domene"
-			Case Common.Localization.VelrevanString.afChangeDomain_DomainNameColumnCaption
+			Case VelrevanString.afChangeDomain_DomainNameColumnCaption
 				Return "Domene Navn"
-			Case Common.Localization.VelrevanString.afChangeDomain_CloseAllDomainDepentantForms
+			Case VelrevanString.afChangeDomain_CloseAllDomainDepentantForms
 				Return "Lukk alle domene avhengige former"
-			Case Common.Localization.VelrevanString.afChangeDomain_KeepFormsOpenAndReload
+			Case VelrevanString.afChangeDomain_KeepFormsOpenAndReload
 				Return "La formene være åpne og last data for nytt domene"
-			Case Common.Localization.VelrevanString.afChangeDomain_KeepFormsOpenWithoutReload
+			Case VelrevanString.afChangeDomain_KeepFormsOpenWithoutReload
 				Return "La formene være åpne uten å laste data"
-			Case Common.Localization.VelrevanString.afChangeDomain_NoDomainSelected
+			Case VelrevanString.afChangeDomain_NoDomainSelected
 				Return "Ingen domene valgt"
-			Case Common.Localization.VelrevanString.afChangePassword_Title
+			Case VelrevanString.afChangePassword_Title
 				Return "Endre Passord"
-			Case Common.Localization.VelrevanString.afChangePassword_OldPassword
+			Case VelrevanString.afChangePassword_OldPassword
 				Return "Gammel Passord"
-			Case Common.Localization.VelrevanString.afChangePassword_NewPassword
+			Case VelrevanString.afChangePassword_NewPassword
 				Return "Nytt Passord"
-			Case Common.Localization.VelrevanString.afChangePassword_ConfirmPassword
+			Case VelrevanString.afChangePassword_ConfirmPassword
 				Return "Bekreft Passord"
-			Case Common.Localization.VelrevanString.afChangePassword_IncorrectOldPassword
+			Case VelrevanString.afChangePassword_IncorrectOldPassword
 				Return "Gammelt passord er feil"
-			Case Common.Localization.VelrevanString.afChangePassword_PasswordsDoesNotMatch
+			Case VelrevanString.afChangePassword_PasswordsDoesNotMatch
 				Return "Nytt og bekreft passord er ikke like"
 			' The mail entries from here on return English wording. They are matched in this
 			' class, so the base class text is never used for these ids.
-			Case Common.Localization.VelrevanString.af_Mail_AllMyContactLists
+			Case VelrevanString.af_Mail_AllMyContactLists
 				Return "<<All my Contact Lists>>"
-			Case Common.Localization.VelrevanString.af_Mail_Bcc
+			Case VelrevanString.af_Mail_Bcc
 				Return "Bcc:"
-			Case Common.Localization.VelrevanString.af_Mail_Cc
+			Case VelrevanString.af_Mail_Cc
 				Return "Cc:"
-			Case Common.Localization.VelrevanString.af_Mail_To
+			Case VelrevanString.af_Mail_To
 				Return "To:"
-			Case Common.Localization.VelrevanString.af_Mail_PersonsTab
+			Case VelrevanString.af_Mail_PersonsTab
 				Return "Persons (CRM)"
-			Case Common.Localization.VelrevanString.af_Mail_SelectAll
+			Case VelrevanString.af_Mail_SelectAll
 				Return "Select All"
-			Case Common.Localization.VelrevanString.af_Mail_FilterFor
+			Case VelrevanString.af_Mail_FilterFor
 				Return "Filter For:"
-			Case Common.Localization.VelrevanString.af_Mail_SavedFilters
+			Case VelrevanString.af_Mail_SavedFilters
 				Return "Saved Filters:"
-			Case Common.Localization.VelrevanString.af_Mail_EditFilters
+			Case VelrevanString.af_Mail_EditFilters
 				Return "Edit Filters"
-			Case Common.Localization.VelrevanString.af_Mail_LastName
+			Case VelrevanString.af_Mail_LastName
 				Return "Last Name"
-			Case Common.Localization.VelrevanString.af_Mail_FirstName
+			Case VelrevanString.af_Mail_FirstName
 				Return "First Name"
-			Case Common.Localization.VelrevanString.af_Mail_EmailAddress
+			Case VelrevanString.af_Mail_EmailAddress
 				Return "EMail Address"
-			Case Common.Localization.VelrevanString.af_Mail_Contacts
+			Case VelrevanString.af_Mail_Contacts
 				Return "Contacts"
-			Case Common.Localization.VelrevanString.af_Mail_ApplyFilter
+			Case VelrevanString.af_Mail_ApplyFilter
 				Return "Apply Filter"
-			Case Common.Localization.VelrevanString.af_Mail_PostCode
+			Case VelrevanString.af_Mail_PostCode
 				Return "Post Code"
-			Case Common.Localization.VelrevanString.af_Mail_City
+			Case VelrevanString.af_Mail_City
 				Return "City"
-			Case Common.Localization.VelrevanString.af_Mail_PhoneMob
+			Case VelrevanString.af_Mail_PhoneMob
 				Return "Phone Mob."
-			Case Common.Localization.VelrevanString.af_Mail_TDContactLists
+			Case VelrevanString.af_Mail_TDContactLists
 				Return "TD Contact Lists"
-			Case Common.Localization.VelrevanString.af_Mail_MyContactLists
+			Case VelrevanString.af_Mail_MyContactLists
 				Return "My Contact Lists:"
-			Case Common.Localization.VelrevanString.af_Mail_TDFilter
+			Case VelrevanString.af_Mail_TDFilter
 				Return "TeamDoc Filter:"
-			Case Common.Localization.VelrevanString.af_Mail_Groups
+			Case VelrevanString.af_Mail_Groups
 				Return "Groups"
-			Case Common.Localization.VelrevanString.af_Mail_GroupID
+			Case VelrevanString.af_Mail_GroupID
 				Return "GroupID"
-			Case Common.Localization.VelrevanString.af_Mail_DistributionLists
+			Case VelrevanString.af_Mail_DistributionLists
 				Return "Distribution Lists"
-			Case Common.Localization.VelrevanString.af_Mail_DomainGroup
+			Case VelrevanString.af_Mail_DomainGroup
 				Return "Domain Group"
-			Case Common.Localization.VelrevanString.af_Mail_AddressBook
+			Case VelrevanString.af_Mail_AddressBook
 				Return "AddressBook"
-			Case Common.Localization.VelrevanString.af_Mail_SelectContacts
+			Case VelrevanString.af_Mail_SelectContacts
 				Return "Select Contacts"
-			Case Common.Localization.VelrevanString.af_Mail_Company
+			Case VelrevanString.af_Mail_Company
 				Return "Company"
-			Case Common.Localization.VelrevanString.af_Mail_AddressPicker
+			Case VelrevanString.af_Mail_AddressPicker
 				Return "Address Picker"
-			Case Common.Localization.VelrevanString.af_Mail_SelectRecipient
+			Case VelrevanString.af_Mail_SelectRecipient
 				Return "Select Recipient"
-			Case Common.Localization.VelrevanString.af_Mail_SenderEmail
+			Case VelrevanString.af_Mail_SenderEmail
 				Return "Sender Email:"
-			Case Common.Localization.VelrevanString.af_Mail_EditSignature
+			Case VelrevanString.af_Mail_EditSignature
 				Return "Edit Signature"
-			Case Common.Localization.VelrevanString.af_Mail_Open
+			Case VelrevanString.af_Mail_Open
 				Return "Open"
-			Case Common.Localization.VelrevanString.af_Mail_SaveFileStr
+			Case VelrevanString.af_Mail_SaveFileStr
 				Return "Do you want to open or save this file?"
-			Case Common.Localization.VelrevanString.af_Mail_Name
+			Case VelrevanString.af_Mail_Name
 				Return "Name:"
-			Case Common.Localization.VelrevanString.af_Mail_Type
+			Case VelrevanString.af_Mail_Type
 				Return "Type:"
-			Case Common.Localization.VelrevanString.af_Mail_FileDownload
+			Case VelrevanString.af_Mail_FileDownload
 				Return "File Download"
-			Case Common.Localization.VelrevanString.af_Mail_Error
+			Case VelrevanString.af_Mail_Error
 				Return "Error"
 			' {0} is the address that failed validation, and it is shown inside single quotes.
-			Case Common.Localization.VelrevanString.af_Mail_EmailInvalid
+			Case VelrevanString.af_Mail_EmailInvalid
 				Return "Email address '{0}' is not valid."
-			Case Common.Localization.VelrevanString.af_Mail_Warning
+			Case VelrevanString.af_Mail_Warning
 				Return "Warning"
-			Case Common.Localization.VelrevanString.af_Mail_AddRecepientsTo
+			Case VelrevanString.af_Mail_AddRecepientsTo
 				Return "Please add recipient(s)"
-			Case Common.Localization.VelrevanString.af_Mail_SelectSenderAdr
+			Case VelrevanString.af_Mail_SelectSenderAdr
 				Return "This user does not have a mailox created."
-			Case Common.Localization.VelrevanString.af_Mail_SaveToShared
+			Case VelrevanString.af_Mail_SaveToShared
 				Return "Do you want to save a copy to Shared Archive?"
-			Case Common.Localization.VelrevanString.af_Mail_DeleteConfirmation
+			Case VelrevanString.af_Mail_DeleteConfirmation
 				Return "Delete Confirmation"
-			Case Common.Localization.VelrevanString.af_Mail_DeleteThisMessage
+			Case VelrevanString.af_Mail_DeleteThisMessage
 				Return "Are you sure you want to delete this message?"
-			Case Common.Localization.VelrevanString.af_Mail_From
+			Case VelrevanString.af_Mail_From
 				Return "From:"
-			Case Common.Localization.VelrevanString.af_Mail_ReadReceipt
+			Case VelrevanString.af_Mail_ReadReceipt
 				Return "Read Receipt"
-			Case Common.Localization.VelrevanString.af_Mail_ToBtn
+			Case VelrevanString.af_Mail_ToBtn
 				Return "To..."
-			Case Common.Localization.VelrevanString.af_Mail_AttachBtn
+			Case VelrevanString.af_Mail_AttachBtn
 				Return "Attach..."
-			Case Common.Localization.VelrevanString.af_Mail_Subject
+			Case VelrevanString.af_Mail_Subject
 				Return "Subject:"
-			Case Common.Localization.VelrevanString.af_Mail_Send
+			Case VelrevanString.af_Mail_Send
 				Return "Send"
-			Case Common.Localization.VelrevanString.af_Mail_SaveAsDraft
+			Case VelrevanString.af_Mail_SaveAsDraft
 				Return "Save As Draft"
-			Case Common.Localization.VelrevanString.af_Mail_AttachFile
+			Case VelrevanString.af_Mail_AttachFile
 				Return "Attach File"
-			Case Common.Localization.VelrevanString.af_Mail_Print
+			Case VelrevanString.af_Mail_Print
 				Return "Print"
-			Case Common.Localization.VelrevanString.af_Mail_InsertSignature
+			Case VelrevanString.af_Mail_InsertSignature
 				Return "Insert Signature"
-			Case Common.Localization.VelrevanString.af_Mail_Reply
+			Case VelrevanString.af_Mail_Reply
 				Return "Reply"
-			Case Common.Localization.VelrevanString.af_Mail_ReplyAll
+			Case VelrevanString.af_Mail_ReplyAll
 				Return "Reply All"
-			Case Common.Localization.VelrevanString.af_Mail_Forward
+			Case VelrevanString.af_Mail_Forward
 				Return "Forward"
-			Case Common.Localization.VelrevanString.af_Mail_Insert
+			Case VelrevanString.af_Mail_Insert
 				Return "Insert"
-			Case Common.Localization.VelrevanString.af_Mail_File
+			Case VelrevanString.af_Mail_File
 				Return "File"
-			Case Common.Localization.VelrevanString.af_Mail_Tools
+			Case VelrevanString.af_Mail_Tools
 				Return "Tools"
-			Case Common.Localization.VelrevanString.af_Mail_Signature
+			Case VelrevanString.af_Mail_Signature
 				Return "Signature"
-			Case Common.Localization.VelrevanString.af_Mail_ViewPerson
+			Case VelrevanString.af_Mail_ViewPerson
 				Return "View Person"
-			Case Common.Localization.VelrevanString.af_Mail_Message
+			Case VelrevanString.af_Mail_Message
 				Return "Message"
-			Case Common.Localization.VelrevanString.af_Mail_MessageSaved
+			Case VelrevanString.af_Mail_MessageSaved
 				Return "Message Saved"
-			Case Common.Localization.VelrevanString.af_Mail_MessageSavedToDrafts
+			Case VelrevanString.af_Mail_MessageSavedToDrafts
 				Return "Message saved to Drafts folder"
-			Case Common.Localization.VelrevanString.af_Mail_MessageSaveTheMessage
+			Case VelrevanString.af_Mail_MessageSaveTheMessage
 				Return "Save the message?"
-			Case Common.Localization.VelrevanString.af_Mail_Delete
+			Case VelrevanString.af_Mail_Delete
 				Return "Delete"
-			Case Common.Localization.VelrevanString.af_Mail_PriorityHigh
+			Case VelrevanString.af_Mail_PriorityHigh
 				Return "High priority"
-			Case Common.Localization.VelrevanString.af_Mail_PriorityNormal
+			Case VelrevanString.af_Mail_PriorityNormal
 				Return "Normal priority"
-			Case Common.Localization.VelrevanString.af_Mail_PriorityLow
+			Case VelrevanString.af_Mail_PriorityLow
 				Return "Low priority"
-			Case Common.Localization.VelrevanString.af_Mail_ReplyTo
+			Case VelrevanString.af_Mail_ReplyTo
 				Return "Reply To:"
             ' Any id not listed above, including ids added to the enum later, gets the base class
             ' wording. Removing a Case therefore shows the default text and raises no error.

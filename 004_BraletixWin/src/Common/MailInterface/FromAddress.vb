@@ -124,7 +124,7 @@ Public Class FromAddress
             If vName IsNot Nothing And vAddress IsNot Nothing And vName <> "" And vAddress <> "" Then
                 Dim vTitle As String = Localization.VelrevanLocalizer.Active.GetLocalizedString(Localization.VelrevanString.af_Mail_Error)
                 Dim vMsg As String = String.Format(Localization.VelrevanLocalizer.Active.GetLocalizedString(Localization.VelrevanString.af_Mail_EmailInvalid), vAddress)
-                cValue.BackColor = Drawing.Color.LightSalmon
+                cValue.BackColor = System.Drawing.Color.LightSalmon
             ElseIf gAddress Is Nothing Then
                 cValue.Text = ""
             Else

@@ -5,6 +5,7 @@ Imports System.Text
 
 Namespace Data.Utils
 Public Class SystemInfoDlg
+    Private gDataObject As afDataObject
     Private gURL As String
     Private gForm As String
     Public Sub New(ByVal pDataObject As afDataObject, Optional ByVal pURL As String = Nothing, Optional ByVal pForm As String = Nothing)

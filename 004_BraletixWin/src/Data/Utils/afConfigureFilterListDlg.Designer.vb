@@ -28,7 +28,7 @@ Partial Public Class afConfigureFilterListDlg
         Dim SerializableAppearanceObject1 As DevExpress.Utils.SerializableAppearanceObject = New DevExpress.Utils.SerializableAppearanceObject
         Dim SerializableAppearanceObject2 As DevExpress.Utils.SerializableAppearanceObject = New DevExpress.Utils.SerializableAppearanceObject
         Me.cClose = New DevExpress.XtraEditors.SimpleButton
-        Me.sviw_Database_Fields = New Braletix.Win.Data.Utils.afDataObject(Me.components)
+        Me.sviw_Database_Fields = New Braletix.Win.Data.afDataObject(Me.components)
         Me.cFieldsListGrid = New Braletix.Win.Controls.afGrid
         Me.cFieldsListGridView = New Braletix.Win.Controls.Utils.afGrid.afGridView
         Me.colFieldName = New Braletix.Win.Controls.Utils.afGrid.afGridColumn
@@ -213,7 +213,7 @@ Partial Public Class afConfigureFilterListDlg
 
     End Sub
     Friend WithEvents cClose As DevExpress.XtraEditors.SimpleButton
-    Friend WithEvents sviw_Database_Fields As Braletix.Win.Data.Utils.afDataObject
+    Friend WithEvents sviw_Database_Fields As Braletix.Win.Data.afDataObject
     Friend WithEvents cFieldsListGrid As Braletix.Win.Controls.afGrid
     Friend WithEvents cFieldsListGridView As Braletix.Win.Controls.Utils.afGrid.afGridView
     Friend WithEvents colFieldName As Braletix.Win.Controls.Utils.afGrid.afGridColumn

@@ -16,6 +16,7 @@ Imports DevExpress.XtraGrid.Views
 Namespace Data.Utils
 Public Class afConfigureFilterListDlg
     Inherits Braletix.Win.Forms.afDialog
+    Private gDataObject As afDataObject
 
     Public Sub New(ByVal pDataSource As afDataObject)
         MyBase.New()

@@ -15,7 +15,7 @@ Public Class afDataObjectSPDesignerDlg
         cStoredProcedure.Properties.RecordSource.OrderByColumns.Clear()
         cStoredProcedure.Properties.RecordSource.SelectColumns.Clear()
         cStoredProcedure.Properties.RecordSource.SelectColumns.Add("name")
-        cStoredProcedure.Properties.RecordSource.OrderByColumns.Add("name", Common.Data.Utils.eDescAsc.Asc)
+        cStoredProcedure.Properties.RecordSource.OrderByColumns.Add("name", Global.Braletix.Common.Data.Utils.eDescAsc.Asc)
         cStoredProcedure.Properties.RecordSource.ViewName = "sviw_System_Procedures"
         cStoredProcedure.Properties.RecordSource.IgnoreDesignTimeMaxRecords = True
         cStoredProcedure.Properties.RecordSource.MaxRecords = 1500

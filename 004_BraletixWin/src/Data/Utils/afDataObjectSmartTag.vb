@@ -1,7 +1,7 @@
 Namespace Data.Utils
 Public Class afDataObjectSmartTag
     Private gComponentCollection As ComponentModel.ComponentCollection
-    Private gRecordSource As Common.Data.afRecordSource
+    Private gRecordSource As Global.Braletix.Common.Data.afRecordSource
     Private gMasterRecordSource As afDataObject
     Private gLinkFields As System.Collections.Generic.List(Of MasterChild)
     Private gObjectName As String
@@ -20,11 +20,11 @@ Public Class afDataObjectSmartTag
         End Set
     End Property
 
-    Public Property RecordSource() As Common.Data.afRecordSource
+    Public Property RecordSource() As Global.Braletix.Common.Data.afRecordSource
         Get
             Return gRecordSource
         End Get
-        Set(ByVal value As Common.Data.afRecordSource)
+        Set(ByVal value As Global.Braletix.Common.Data.afRecordSource)
             gRecordSource = value
         End Set
     End Property
@@ -177,9 +177,9 @@ Public Class afDataObjectSmartTag
     ''' </summary>
     Private Sub LoadDataIntoLists(ByVal pViewName As String)
         If Not pViewName Is Nothing Then
-            Dim oDataRecordSource As New Common.Data.afRecordSource
+            Dim oDataRecordSource As New Global.Braletix.Common.Data.afRecordSource
             oDataRecordSource.SelectColumns.Add("name")
-            oDataRecordSource.OrderByColumns.Add("column_id", Common.Data.Utils.eDescAsc.Asc)
+            oDataRecordSource.OrderByColumns.Add("column_id", Global.Braletix.Common.Data.Utils.eDescAsc.Asc)
             oDataRecordSource.ViewName = "sviw_System_ViewsColumns"
             oDataRecordSource.MaxRecords = 1500
             ' Single quotes are doubled so the view name stays one SQL string literal.
@@ -189,7 +189,7 @@ Public Class afDataObjectSmartTag
             ' A failed query is swallowed and leaves oTable as Nothing, so the child list ends up
             ' empty.
             Try
-                oTable = Common.Data.afAccessLayer.GetData(oDataRecordSource)
+                oTable = Global.Braletix.Common.Data.afAccessLayer.GetData(oDataRecordSource)
             Catch ex As Exception
             End Try
             Dim aItem1 As DevExpress.XtraEditors.Controls.ListBoxItemCollection = cChildFields.Items
@@ -200,15 +200,15 @@ Public Class afDataObjectSmartTag
                 Next
             End If
 
-            oDataRecordSource = New Common.Data.afRecordSource
+            oDataRecordSource = New Global.Braletix.Common.Data.afRecordSource
             oDataRecordSource.SelectColumns.Add("name")
-            oDataRecordSource.OrderByColumns.Add("column_id", Common.Data.Utils.eDescAsc.Asc)
+            oDataRecordSource.OrderByColumns.Add("column_id", Global.Braletix.Common.Data.Utils.eDescAsc.Asc)
             oDataRecordSource.ViewName = "sviw_System_ViewsColumns"
             oDataRecordSource.MaxRecords = 1500
             oDataRecordSource.WhereClause = "ViewName='" & Replace(pViewName, "'", "''") & "'"
             oDataRecordSource.IgnoreDesignTimeMaxRecords = True
             Try
-                oTable = Common.Data.afAccessLayer.GetData(oDataRecordSource)
+                oTable = Global.Braletix.Common.Data.afAccessLayer.GetData(oDataRecordSource)
             Catch ex As Exception
             End Try
             Dim aItem2 As DevExpress.XtraEditors.Controls.ListBoxItemCollection = cMasterFields.Items

@@ -24,7 +24,7 @@ Namespace Controls.Utils.afBandedGrid
             ' State Normal means no in-place editing or other grid operation is in progress. Grids
             ' flagged IsNavGrid skip Ctrl+Delete entirely.
             If e.KeyData = (Keys.Control Or Keys.Delete) AndAlso View.State = BandedGridState.Normal Then
-                If CType(View.GridControl, afGrid).IsNavGrid = False Then
+                If CType(View.GridControl, Controls.afGrid).IsNavGrid = False Then
                     ' A single cell is cleared only in cell-select mode with more than one visible
                     ' column. Otherwise the key falls through to row deletion.
                     If View.OptionsSelection.MultiSelectMode = GridMultiSelectMode.CellSelect AndAlso View.GetSelectedCells.Length = 1 AndAlso View.VisibleColumns.Count > 1 Then
@@ -69,7 +69,7 @@ Namespace Controls.Utils.afBandedGrid
 
 
                                 Catch ex As Exception
-                                    Dim dlReturn As DialogResult = DirectCast(HandleException(ex, , , MessageBoxButtons.AbortRetryIgnore), DialogResult)
+                                    Dim dlReturn As DialogResult = DirectCast(CR3.HandleException(ex, Nothing, True, MessageBoxButtons.AbortRetryIgnore), DialogResult)
                                     If dlReturn = Windows.Forms.DialogResult.Retry Then
                                         ' Decrementing the counter makes Next revisit the same
                                         ' row, so Retry repeats its delete.

@@ -217,14 +217,14 @@ Namespace Controls.Utils.afBandedGrid
         Protected Overrides Function GetFilterPopupValues(ByVal column As GridColumn, ByVal showAll As Boolean) As Object()
             If TypeOf CType(column.View, GridView).DataSource Is afDataObject Then
 
-                Dim lvRS As Common.Data.afRecordSource = CType(CType(column.View, GridView).DataSource, afDataObject).RecordSource
+                Dim lvRS As Global.Braletix.Common.Data.afRecordSource = CType(CType(column.View, GridView).DataSource, afDataObject).RecordSource
 
                 Try
                     Dim lvFieldName As String = String.Empty
                     If lvRS.SelectColumns.Contains(column.FieldName) Then
                         lvFieldName = column.FieldName
                     Else
-                        For Each lvSC As Common.Data.Columns.afSelectColumn In lvRS.SelectColumns
+                        For Each lvSC As Global.Braletix.Common.Data.Columns.afSelectColumn In lvRS.SelectColumns
                             If column.FieldName.Equals(lvSC.FieldAlias, StringComparison.InvariantCultureIgnoreCase) Then
                                 lvFieldName = column.Name
                                 Exit For
@@ -237,13 +237,13 @@ Namespace Controls.Utils.afBandedGrid
                     End If
 
 
-                    Dim lvRSQuery As New Common.Data.afRecordSource(lvRS.ViewName)
+                    Dim lvRSQuery As New Global.Braletix.Common.Data.afRecordSource(lvRS.ViewName)
 
                     lvRSQuery.SelectColumns.Add(lvFieldName)
                     lvRSQuery.DistinctRows = True
 
                     Dim lvDistinctValues As New List(Of Object)
-                    For Each row As System.Data.DataRow In Common.Data.afAccessLayer.GetData(lvRSQuery).Rows
+                    For Each row As System.Data.DataRow In Global.Braletix.Common.Data.afAccessLayer.GetData(lvRSQuery).Rows
                         lvDistinctValues.Add(row(column.FieldName))
                     Next
 
@@ -798,8 +798,8 @@ Namespace Controls.Utils.afBandedGrid
                 Select Case lvDXMenuItem.Tag
                     Case "PrintPreview"
                         Dim lvPrintdocument As New System.Drawing.Printing.PrintDocument
-                        Dim lvSettings As Drawing.Printing.PageSettings = lvPrintdocument.DefaultPageSettings
-                        Dim lvPaperKind As Drawing.Printing.PaperKind = lvSettings.PaperSize.Kind
+                        Dim lvSettings As System.Drawing.Printing.PageSettings = lvPrintdocument.DefaultPageSettings
+                        Dim lvPaperKind As System.Drawing.Printing.PaperKind = lvSettings.PaperSize.Kind
 
                         Dim lvPrintLink As New DevExpress.XtraPrinting.PrintableComponentLink(New DevExpress.XtraPrinting.PrintingSystem)
 
@@ -889,7 +889,7 @@ Namespace Controls.Utils.afBandedGrid
 
             If TypeOf lvControl.Parent Is afForm OrElse TypeOf lvControl.Parent Is afDialog Then
                 If String.IsNullOrEmpty(gLayoutKey) Then
-                    gLayoutKey = String.Format("{0}\Software\BribeTra\VelrevanR3\ServiceSettings\{1}\Layout\BandedGrids\", Microsoft.Win32.Registry.CurrentUser.Name, Common.UserSession.Service.Name)
+                    gLayoutKey = String.Format("{0}\Software\BribeTra\VelrevanR3\ServiceSettings\{1}\Layout\BandedGrids\", Microsoft.Win32.Registry.CurrentUser.Name, Global.Braletix.Common.UserSession.Service.Name)
                     If TypeOf lvControl.Parent Is afForm Then
                         gLayoutKey &= String.Format("{0}\{1}\{2}\{3}\", CType(lvControl.Parent, Forms.afForm).CR3ProjectName, CType(lvControl.Parent, Forms.afForm).CR3FormName, Me.Name, CType(Me.GridControl, Controls.afGrid).LayoutVersion.ToString())
                     ElseIf TypeOf lvControl.Parent Is afDialog Then

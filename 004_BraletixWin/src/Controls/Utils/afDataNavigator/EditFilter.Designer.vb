@@ -20,7 +20,7 @@ Namespace Controls.Utils.afDataNavigator
 		'Do not modify it using the code editor.
 		<System.Diagnostics.DebuggerStepThrough()> _
 		Private Sub InitializeComponent()
-			Me.AfFilterBuilder1 = New Braletix.Win.afFilterBuilder()
+			Me.AfFilterBuilder1 = New Braletix.Win.Controls.afFilterBuilder()
 			Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel()
 			Me.OK_Button = New DevExpress.XtraEditors.SimpleButton()
 			Me.Cancel_Button = New DevExpress.XtraEditors.SimpleButton()
@@ -88,7 +88,7 @@ Namespace Controls.Utils.afDataNavigator
 			Me.ResumeLayout(False)
 
 		End Sub
-		Friend WithEvents AfFilterBuilder1 As Braletix.Win.afFilterBuilder
+		Friend WithEvents AfFilterBuilder1 As Braletix.Win.Controls.afFilterBuilder
 		Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
 		Friend WithEvents OK_Button As DevExpress.XtraEditors.SimpleButton
 		Friend WithEvents Cancel_Button As DevExpress.XtraEditors.SimpleButton

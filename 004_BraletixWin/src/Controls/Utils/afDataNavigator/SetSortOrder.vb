@@ -6,6 +6,7 @@ Imports Braletix.Common
 Namespace Controls.Utils.afDataNavigator
 Partial Public Class SetSortOrder
     Inherits Win.Forms.afDialog
+    Private gDataSource As Data.afDataObject
     Private gMaxRecords As Long
     Public Property MaxRecords() As Long
         Get

@@ -216,7 +216,7 @@ Namespace Controls.Utils.afGrid
             End If
         End Function
 
-        Protected Overrides Function CreateFilterPopup(ByVal column As GridColumn, ByVal ownerControl As Control, ByVal creator As Object) As ColumnFilterPopup
+        Protected Overrides Function CreateFilterPopup(ByVal column As GridColumn, ByVal ownerControl As System.Windows.Forms.Control, ByVal creator As Object) As ColumnFilterPopup
             Dim fp As ColumnFilterPopup = MyBase.CreateFilterPopup(column, ownerControl, creator)
 
             Return fp
@@ -234,7 +234,7 @@ Namespace Controls.Utils.afGrid
                 Return MyBase.GetFilterPopupValues(column, showAll)
             End If
             ' Resolve the field name
-            Dim recordSource As Common.Data.afRecordSource = CType(Me.DataSource, Data.afDataObject).RecordSource
+            Dim recordSource As Global.Braletix.Common.Data.afRecordSource = CType(Me.DataSource, Data.afDataObject).RecordSource
             Dim fieldName As String
             Try
                 fieldName = String.Empty
@@ -244,7 +244,7 @@ Namespace Controls.Utils.afGrid
                     fieldName = column.FieldName
                 Else
                     ' Searching by alias
-                    For Each c As Common.Data.Columns.afSelectColumn In recordSource.SelectColumns
+                    For Each c As Global.Braletix.Common.Data.Columns.afSelectColumn In recordSource.SelectColumns
                         If column.FieldName.Equals(c.FieldAlias, StringComparison.InvariantCultureIgnoreCase) Then
                             fieldName = column.Name
                             Exit For
@@ -260,7 +260,7 @@ Namespace Controls.Utils.afGrid
                 End If
 
                 ' Build a copy of the dataobject record source
-                Dim rs As New Common.Data.afRecordSource(recordSource.ViewName)
+                Dim rs As New Global.Braletix.Common.Data.afRecordSource(recordSource.ViewName)
                 ' A single column, ordered by itself and made DISTINCT, gives a sorted list of
                 ' unique values.
                 rs.SelectColumns.Add(fieldName)
@@ -292,7 +292,7 @@ Namespace Controls.Utils.afGrid
 
                 ' Get the values
                 Dim dt As New List(Of Object)
-                For Each row As DataRow In Common.Data.afAccessLayer.GetData(rs).Rows
+                For Each row As DataRow In Global.Braletix.Common.Data.afAccessLayer.GetData(rs).Rows
                     ' Values are read by the grid column's FieldName. A failed lookup ends in the
                     ' catch below.
                     dt.Add(row(column.FieldName))
@@ -1113,7 +1113,7 @@ Namespace Controls.Utils.afGrid
 
             Me.SaveLayoutToStream(Me.gOriginalLayoutStream)
 
-            Dim ctrl As Control = Me.GridControl
+            Dim ctrl As System.Windows.Forms.Control = Me.GridControl
             ' Walks up until ctrl's parent is a Form. If the grid sits on no form, ctrl.Parent
             ' ends up Nothing and no key is built.
             While ctrl.Parent IsNot Nothing
@@ -1130,7 +1130,7 @@ Namespace Controls.Utils.afGrid
                     ' The key is per current user and per service, then per project or product,
                     ' form, grid name and LayoutVersion. Raising LayoutVersion leaves older saved
                     ' layouts unused.
-                    gLayoutKey = String.Format("{0}\Software\Example Software\VelrevanR3\ServiceSettings\{1}\Layout\Grids\", Microsoft.Win32.Registry.CurrentUser.Name, Common.UserSession.Service.Name)
+                    gLayoutKey = String.Format("{0}\Software\Example Software\VelrevanR3\ServiceSettings\{1}\Layout\Grids\", Microsoft.Win32.Registry.CurrentUser.Name, Global.Braletix.Common.UserSession.Service.Name)
 
                     If TypeOf ctrl.Parent Is Forms.afForm Then
                         gLayoutKey &= String.Format("{0}\{1}\{2}\{3}\", CType(ctrl.Parent, Forms.afForm).CR3ProjectName, CType(ctrl.Parent, Forms.afForm).CR3FormName, Me.Name, CType(Me.GridControl, Controls.afGrid).LayoutVersion.ToString())

@@ -29,7 +29,7 @@ Namespace Controls.Utils.afGrid
         ''' </summary>
         Protected Overrides Sub DoSortRows()
             If TypeOf Me.DataSource Is afDataObject Then
-                Dim rOrderByColumns As Common.Data.Columns.afOrderByColumnCollection
+                Dim rOrderByColumns As Global.Braletix.Common.Data.Columns.afOrderByColumnCollection
                 Dim rVirtualDataSource As afDataObject = CType(Me.DataSource, afDataObject)
                 If Not rVirtualDataSource Is Nothing Then
                     rOrderByColumns = rVirtualDataSource.RecordSource.OrderByColumns
@@ -42,7 +42,7 @@ Namespace Controls.Utils.afGrid
                     Dim rSortInfo As DevExpress.Data.Helpers.DataColumnSortInfo
                     For Each rSortInfo In MyBase.SortInfo
                         ' Descending maps to Desc; every other sort order maps to Asc.
-                        rOrderByColumns.Add(rSortInfo.ColumnInfo.Name, IIf(rSortInfo.SortOrder = DevExpress.Data.ColumnSortOrder.Descending, Common.Data.Utils.eDescAsc.Desc, Common.Data.Utils.eDescAsc.Asc))
+                        rOrderByColumns.Add(rSortInfo.ColumnInfo.Name, IIf(rSortInfo.SortOrder = DevExpress.Data.ColumnSortOrder.Descending, Global.Braletix.Common.Data.Utils.eDescAsc.Desc, Global.Braletix.Common.Data.Utils.eDescAsc.Asc))
                     Next
                 End If
             End If
@@ -57,7 +57,7 @@ Namespace Controls.Utils.afGrid
         Protected Overrides Sub DoGroupColumn(ByVal sortInfo As DevExpress.Data.Helpers.DataColumnSortInfoCollection, ByVal groupInfo As DevExpress.Data.GroupRowInfoCollection, ByVal controllerRow As Integer, ByVal rowCount As Integer, ByVal parentGroup As DevExpress.Data.GroupRowInfo)
             If TypeOf Me.DataSource Is afDataObject Then
                 If Not gIsRefreshing Then
-                    Dim rOrderByColumns As Common.Data.Columns.afOrderByColumnCollection
+                    Dim rOrderByColumns As Global.Braletix.Common.Data.Columns.afOrderByColumnCollection
                     Dim rVirtualDataSource As afDataObject = CType(Me.DataSource, afDataObject)
                     If Not rVirtualDataSource Is Nothing Then
                         rOrderByColumns = rVirtualDataSource.RecordSource.OrderByColumns
@@ -66,7 +66,7 @@ Namespace Controls.Utils.afGrid
                         End If
                         Dim rSortInfo As DevExpress.Data.Helpers.DataColumnSortInfo
                         For Each rSortInfo In sortInfo
-                            rOrderByColumns.Add(rSortInfo.ColumnInfo.Name, IIf(rSortInfo.SortOrder = DevExpress.Data.ColumnSortOrder.Descending, Common.Data.Utils.eDescAsc.Desc, Common.Data.Utils.eDescAsc.Asc))
+                            rOrderByColumns.Add(rSortInfo.ColumnInfo.Name, IIf(rSortInfo.SortOrder = DevExpress.Data.ColumnSortOrder.Descending, Global.Braletix.Common.Data.Utils.eDescAsc.Desc, Global.Braletix.Common.Data.Utils.eDescAsc.Asc))
                         Next
                         ' This is an exact type-name match. Any other DataClient, including a
                         ' class derived from afGridView, goes to the banded branch and must be an

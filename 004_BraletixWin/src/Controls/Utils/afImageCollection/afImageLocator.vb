@@ -1,5 +1,5 @@
 Imports Braletix.Win.Forms
-Imports Braletix.Win.Forms.CR3
+Imports Braletix.Win.CR3
 Imports System.IO
 Imports Microsoft.Win32
 Imports Braletix.Common

@@ -1,0 +1,69 @@
+Imports System.Data.SqlClient
+Imports System.Diagnostics
+Imports System.IO
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Threading
+
+''' <summary>
+''' Starts the SQL Server stand-in (stubs/SqlServer, copied next to the tests) once per test run on a free port,
+''' loaded with the schema in db/; the stand-in ends when the test process ends (--parent).
+''' </summary>
+Public Module TestDatabase
+    Public Const Login As String = "velrevan"
+    Public Const Password As String = "Velrevan#2026"
+    Public Const Server As String = "127.0.0.1"
+    Private ReadOnly mPort As New Lazy(Of Integer)(AddressOf Start)
+
+    Public ReadOnly Property Port As Integer
+        Get
+            Return mPort.Value
+        End Get
+    End Property
+
+    Public ReadOnly Property ConnectionString As String
+        Get
+            Return New SqlConnectionStringBuilder With {.DataSource = Server & "," & Port, .InitialCatalog = "Braletix", .UserID = Login, .Password = Password}.ConnectionString
+        End Get
+    End Property
+
+    Private Function Start() As Integer
+        Dim lRoot = AppDomain.CurrentDomain.BaseDirectory
+        While Not File.Exists(Path.Combine(lRoot, "Braletix.sln"))
+            lRoot = Path.GetDirectoryName(lRoot.TrimEnd(Path.DirectorySeparatorChar))
+            If lRoot Is Nothing Then Throw New InvalidOperationException("Braletix.sln not found above " & AppDomain.CurrentDomain.BaseDirectory)
+        End While
+        Dim lFree As New TcpListener(IPAddress.Loopback, 0)
+        lFree.Start()
+        Dim lPort = CType(lFree.LocalEndpoint, IPEndPoint).Port
+        lFree.Stop()
+
+        Dim lExe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SqlServer.exe")
+        Dim lInfo As New ProcessStartInfo("mono", String.Format("""{0}"" {1} {2} ""{3}"" --parent {4}", lExe, Server, lPort, Path.Combine(lRoot, "db"), Process.GetCurrentProcess().Id)) With {
+            .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
+        Dim lReady As New ManualResetEventSlim()
+        Dim lErrors As New Text.StringBuilder()
+        Dim lProcess As New Process With {.StartInfo = lInfo}
+        AddHandler lProcess.OutputDataReceived, Sub(s, e) If e.Data IsNot Nothing AndAlso e.Data.StartsWith("listening") Then lReady.Set()
+        AddHandler lProcess.ErrorDataReceived, Sub(s, e)
+                                                   SyncLock lErrors
+                                                       lErrors.AppendLine(e.Data)
+                                                   End SyncLock
+                                               End Sub
+        AddHandler lProcess.Exited, Sub(s, e) lReady.Set()
+        lProcess.EnableRaisingEvents = True
+        lProcess.Start()
+        lProcess.BeginOutputReadLine()
+        lProcess.BeginErrorReadLine()
+        AddHandler AppDomain.CurrentDomain.ProcessExit, Sub(s, e)
+                                                            Try
+                                                                If Not lProcess.HasExited Then lProcess.Kill()
+                                                            Catch
+                                                            End Try
+                                                        End Sub
+        If Not lReady.Wait(TimeSpan.FromSeconds(60)) OrElse lProcess.HasExited Then
+            Throw New InvalidOperationException("The SQL Server stand-in did not start: " & lErrors.ToString())
+        End If
+        Return lPort
+    End Function
+End Module
