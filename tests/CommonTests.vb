@@ -3,6 +3,7 @@ Imports Braletix.Common
 Imports Braletix.Common.Data
 Imports Braletix.Common.Utils
 
+<Collection("Database")>
 Public Class CommonTests
 
     <Fact>

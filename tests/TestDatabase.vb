@@ -27,19 +27,35 @@ Public Module TestDatabase
         End Get
     End Property
 
+    Public ReadOnly Property RepositoryRoot As String
+        Get
+            Dim lRoot = AppDomain.CurrentDomain.BaseDirectory
+            While Not File.Exists(Path.Combine(lRoot, "Braletix.sln"))
+                lRoot = Path.GetDirectoryName(lRoot.TrimEnd(Path.DirectorySeparatorChar))
+                If lRoot Is Nothing Then Throw New InvalidOperationException("Braletix.sln not found above " & AppDomain.CurrentDomain.BaseDirectory)
+            End While
+            Return lRoot
+        End Get
+    End Property
+
     Private Function Start() As Integer
-        Dim lRoot = AppDomain.CurrentDomain.BaseDirectory
-        While Not File.Exists(Path.Combine(lRoot, "Braletix.sln"))
-            lRoot = Path.GetDirectoryName(lRoot.TrimEnd(Path.DirectorySeparatorChar))
-            If lRoot Is Nothing Then Throw New InvalidOperationException("Braletix.sln not found above " & AppDomain.CurrentDomain.BaseDirectory)
-        End While
+        Dim lPort = FreePort()
+        StartServer("SqlServer.exe", String.Format("{0} {1} ""{2}"" --parent {3}", Server, lPort, Path.Combine(RepositoryRoot, "db"), Process.GetCurrentProcess().Id))
+        Return lPort
+    End Function
+
+    Public Function FreePort() As Integer
         Dim lFree As New TcpListener(IPAddress.Loopback, 0)
         lFree.Start()
         Dim lPort = CType(lFree.LocalEndpoint, IPEndPoint).Port
         lFree.Stop()
+        Return lPort
+    End Function
 
-        Dim lExe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SqlServer.exe")
-        Dim lInfo As New ProcessStartInfo("mono", String.Format("""{0}"" {1} {2} ""{3}"" --parent {4}", lExe, Server, lPort, Path.Combine(lRoot, "db"), Process.GetCurrentProcess().Id)) With {
+    ''' <summary>Starts a server program copied next to the tests under mono, waits for its "listening" line and ends it with the tests.</summary>
+    Public Sub StartServer(ByVal pExe As String, ByVal pArguments As String)
+        Dim lExe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, pExe)
+        Dim lInfo As New ProcessStartInfo("mono", """" & lExe & """ " & pArguments) With {
             .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
         Dim lReady As New ManualResetEventSlim()
         Dim lErrors As New Text.StringBuilder()
@@ -62,8 +78,7 @@ Public Module TestDatabase
                                                             End Try
                                                         End Sub
         If Not lReady.Wait(TimeSpan.FromSeconds(60)) OrElse lProcess.HasExited Then
-            Throw New InvalidOperationException("The SQL Server stand-in did not start: " & lErrors.ToString())
+            Throw New InvalidOperationException(pExe & " did not start: " & lErrors.ToString())
         End If
-        Return lPort
-    End Function
+    End Sub
 End Module

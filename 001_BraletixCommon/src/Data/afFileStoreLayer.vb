@@ -58,7 +58,8 @@ Namespace Data
 				Dim clientProvider As New System.Runtime.Remoting.Channels.BinaryClientFormatterSinkProvider()
 
 				Dim channel As New System.Runtime.Remoting.Channels.Http.HttpChannel(channelProperties, clientProvider, serverProvider)
-				System.Runtime.Remoting.Channels.ChannelServices.RegisterChannel(channel, True)
+				' Not secured: Mono's HTTP channel cannot be (setting IsSecured throws).
+				System.Runtime.Remoting.Channels.ChannelServices.RegisterChannel(channel, False)
 			End If
 			System.Runtime.Remoting.RemotingConfiguration.RegisterWellKnownClientType(GetType(RemotingLoader.afFileRemotingLoader), Common.UserSession.Service.RemotingHost & "afFileRemotingLoader.rem")
 		End If

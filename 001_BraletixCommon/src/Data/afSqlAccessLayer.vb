@@ -101,7 +101,8 @@ Public Class afSqlAccessLayer
 
             ' Register Channel
             If ChannelServices.GetChannel(RemotingChannelName) Is Nothing Then
-                ChannelServices.RegisterChannel(CustomHttpChannel, True)
+                ' Not secured: Mono's HTTP channel cannot be (setting IsSecured throws).
+                ChannelServices.RegisterChannel(CustomHttpChannel, False)
             End If
 
             CurrentChannel = CustomHttpChannel
