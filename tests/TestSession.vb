@@ -1,3 +1,4 @@
+Imports System.Diagnostics
 Imports System.IO
 Imports Braletix.Common
 Imports Braletix.Common.Data
@@ -11,7 +12,7 @@ Public Module TestSession
     Private ReadOnly mRemotingHost As New Lazy(Of String)(
         Function()
             Dim lPort = TestDatabase.FreePort()
-            TestDatabase.StartServer("RemotingHost.exe", String.Format("""{0}"" {1} {2}", Path.Combine(TestDatabase.RepositoryRoot, "003_BraletixCommonRemotingLoader", "src"), TestDatabase.Server, lPort))
+            TestDatabase.StartServer("RemotingHost.exe", String.Format("""{0}"" {1} {2} --parent {3}", Path.Combine(TestDatabase.RepositoryRoot, "003_BraletixCommonRemotingLoader", "src"), TestDatabase.Server, lPort, Process.GetCurrentProcess().Id))
             Return String.Format("http://{0}:{1}/", TestDatabase.Server, lPort)
         End Function)
 

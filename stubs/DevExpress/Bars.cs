@@ -371,7 +371,7 @@ namespace DevExpress.XtraBars
         public OptionsBar OptionsBar { get { return optionsBar; } }
         public LinksInfo LinksPersistInfo { get { return linksPersistInfo; } }
         public BarItemLinkCollection ItemLinks { get { return itemLinks; } }
-        public bool Visible { get { return visible; } set { visible = value; if (barControl != null) barControl.Visible = value; } }
+        public bool Visible { get { return visible; } set { visible = value; if (barControl != null) { barControl.Visible = value; (barControl.Parent as BarDockControl)?.Arrange(); } } }
         public BarItemLink AddItem(BarItem item) { return itemLinks.Add(item); }
         public void AddItems(BarItem[] items) { foreach (var i in items) itemLinks.Add(i); }
         internal bool IsMainMenu { get { return Manager != null && Manager.MainMenu == this; } }
@@ -444,7 +444,7 @@ namespace DevExpress.XtraBars
         internal void Arrange()
         {
             int h = 0, w = 0;
-            foreach (Control c in Controls) if (c.Visible) { h += c.PreferredSize.Height; w += c.PreferredSize.Width; }
+            foreach (Control c in Controls) if (c is CustomBarControl cb ? cb.Bar.Visible : c.Visible) { h += c.PreferredSize.Height; w += c.PreferredSize.Width; }
             if (Dock == DockStyle.Top || Dock == DockStyle.Bottom) Height = h;
             else if (Dock == DockStyle.Left || Dock == DockStyle.Right) Width = Controls.Count == 0 ? 0 : w;
         }

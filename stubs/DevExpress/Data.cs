@@ -148,8 +148,10 @@ namespace DevExpress.Data
             if (!string.IsNullOrEmpty(FilterExpression)) pass = ApplyFilter(FilterExpression);
             for (int i = 0; i < list.Count; i++) if (pass == null || pass.Contains(i)) visibleRows.Add(i);
             DoSortRows();
-            DoGroupColumn(sortInfo, new GroupRowInfoCollection(), 0, visibleRows.Count, null);
+            if (GroupCount > 0) DoGroupColumn(sortInfo, new GroupRowInfoCollection(), 0, visibleRows.Count, null);
         }
+        /// <summary>How many columns the client groups by (grouping runs DoGroupColumn).</summary>
+        int GroupCount { get { return (DataClient as DevExpress.XtraGrid.Views.Grid.GridView)?.GroupCount ?? 0; } }
         public void Refresh() { DoRefresh(true); }
 
         HashSet<int> ApplyFilter(string expr)
@@ -218,7 +220,7 @@ namespace DevExpress.Data
         }
         protected virtual void OnEndNewItemRow() { }
         internal void RaiseEndNewItemRow() { OnEndNewItemRow(); }
-        internal void RunDoSortRows() { DoSortRows(); DoGroupColumn(sortInfo, new GroupRowInfoCollection(), 0, visibleRows.Count, null); }
+        internal void RunDoSortRows() { DoSortRows(); if (GroupCount > 0) DoGroupColumn(sortInfo, new GroupRowInfoCollection(), 0, visibleRows.Count, null); }
         internal void RunRefresh() { DoRefresh(true); }
 
         public virtual void Dispose() { DataSource = null; }

@@ -101,6 +101,12 @@ namespace DevExpress.XtraEditors
         public bool AllowFocus { get { return GetStyle(ControlStyles.Selectable); } set { SetStyle(ControlStyles.Selectable, value); } }
         public string ToolTip { get { return toolTip; } set { toolTip = value; tip.SetToolTip(this, value); } }
         public string ToolTipTitle { get { return tip.ToolTipTitle; } set { tip.ToolTipTitle = value; } }
+        object imageList; int imageIndex = -1;
+        /// <summary>An ImageCollection or ImageList; the image at ImageIndex is shown (none when out of range).</summary>
+        public new object ImageList { get { return imageList; } set { imageList = value; ResolveImage(); } }
+        public new int ImageIndex { get { return imageIndex; } set { imageIndex = value; ResolveImage(); } }
+        void ResolveImage() { var img = ImageCollectionHelper.GetImage(imageList, imageIndex); if (img != null) Image = img; }
+        protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); ResolveImage(); }
         protected override void Dispose(bool disposing) { if (disposing) tip.Dispose(); base.Dispose(disposing); }
     }
 

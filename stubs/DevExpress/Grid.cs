@@ -898,7 +898,7 @@ namespace DevExpress.XtraGrid.Views.Base
                 FocusedRowChanged?.Invoke(this, new FocusedRowChangedEventArgs(prev, value));
             }
         }
-        int FirstVisibleSurfaceColumn() { var s = Surface; if (s == null) return -1; foreach (DataGridViewColumn c in s.Columns) if (c.Visible) return c.Index; return -1; }
+        int FirstVisibleSurfaceColumn() { var s = Surface; if (s == null) return -1; return s.Columns.Count > 0 ? 0 : -1; }
         public GridColumn FocusedColumn
         {
             get { return focusedColumn; }

@@ -212,7 +212,7 @@ namespace DevExpress.XtraGrid.Views.Grid
             var grid = GridControl; if (grid == null || grid.MainView != this) return;
             var panel = grid.FilterRow;
             panel.Visible = optionsView.ShowAutoFilterRow;
-            if (!panel.Visible) return;
+            if (!optionsView.ShowAutoFilterRow) return;
             var s = Surface;
             panel.SuspendLayout();
             foreach (var tb in filterBoxes.Values) tb.Dispose();
@@ -221,7 +221,6 @@ namespace DevExpress.XtraGrid.Views.Grid
             int x = s.RowHeadersVisible ? s.RowHeadersWidth : 0;
             foreach (DataGridViewColumn dc in s.Columns)
             {
-                if (!dc.Visible) continue;
                 var col = dc.Tag as GridColumn;
                 var tb = new TextBox { Left = x, Top = 0, Width = dc.Width, Tag = col, Enabled = col != null && col.OptionsFilter.AllowAutoFilter };
                 tb.KeyDown += (o, e) => { if (e.KeyCode == Keys.Enter) { e.SuppressKeyPress = true; OnFilterBoxCommit((TextBox)o); } };

@@ -137,7 +137,12 @@ namespace DevExpress.Utils
         public void Add(Image image) { owner.List.Images.Add(image); }
         public void Add(Image image, string key) { owner.List.Images.Add(key, image); }
         public void AddRange(IEnumerable images) { foreach (var i in images) if (i is Image img) owner.List.Images.Add(img); }
-        public void SetKeyName(int index, string name) { owner.List.Images.SetKeyName(index, name); }
+        /// <summary>Names the image at index; images not loaded from the stream stand as blank ones.</summary>
+        public void SetKeyName(int index, string name)
+        {
+            while (owner.List.Images.Count <= index) owner.List.Images.Add(new Bitmap(owner.ImageSize.Width, owner.ImageSize.Height));
+            owner.List.Images.SetKeyName(index, name);
+        }
         public void Clear() { owner.List.Images.Clear(); }
         public IEnumerator GetEnumerator() { return owner.List.Images.GetEnumerator(); }
     }

@@ -3,7 +3,7 @@
 // well-known services of its system.runtime.remoting section and serves them over HTTP with the
 // binary formatter, in an application domain based in the web application's folder (bin\ holds
 // the libraries), as ASP.NET would.
-//   RemotingHost.exe <web application folder> <address> <port>
+//   RemotingHost.exe <web application folder> <address> <port> [--parent <pid>]  (ends with that process)
 using System;
 using System.Collections;
 using System.IO;
@@ -20,6 +20,12 @@ namespace RemotingHost
     {
         static int Main(string[] args)
         {
+            int parent = Array.IndexOf(args, "--parent");
+            if (parent >= 0)
+            {
+                int pid = int.Parse(args[parent + 1]);
+                new Thread(() => { while (Alive(pid)) Thread.Sleep(1000); Environment.Exit(0); }) { IsBackground = true }.Start();
+            }
             if (args.Length < 3) { Console.Error.WriteLine("usage: RemotingHost.exe <web application folder> <address> <port>"); return 2; }
             string root = Path.GetFullPath(args[0]) + Path.DirectorySeparatorChar;
             var setup = new AppDomainSetup { ApplicationBase = root, PrivateBinPath = "bin", ConfigurationFile = Path.Combine(root, "web.config") };
@@ -46,6 +52,11 @@ namespace RemotingHost
             if (filter != null) formatter.TypeFilterLevel = (TypeFilterLevel)Enum.Parse(typeof(TypeFilterLevel), filter.Value);
             IDictionary properties = new Hashtable { { "port", port }, { "bindTo", address }, { "name", "site" } };
             ChannelServices.RegisterChannel(new HttpChannel(properties, new BinaryClientFormatterSinkProvider(), formatter), false);
+        }
+
+        static bool Alive(int pid)
+        {
+            try { return !System.Diagnostics.Process.GetProcessById(pid).HasExited; } catch (ArgumentException) { return false; }
         }
 
         public override object InitializeLifetimeService() { return null; }
