@@ -227,6 +227,41 @@ Public Class DataAccessTests
     End Sub
 
     <Fact>
+    Public Sub WithAnInternalRemotingHostTheWebApplicationForwardsToTheSecondTier()
+        ' The front web application: 003 with InternalRemotingHost set, and Remoting2 in its bin.
+        Dim lSite = Path.Combine(Path.GetTempPath(), "front-" & Guid.NewGuid().ToString("N"))
+        Dim lOwnSite = Path.Combine(TestDatabase.RepositoryRoot, "003_BraletixCommonRemotingLoader", "src")
+        Directory.CreateDirectory(Path.Combine(lSite, "bin"))
+        For Each lFile In Directory.GetFiles(Path.Combine(lOwnSite, "bin"), "*.dll")
+            File.Copy(lFile, Path.Combine(lSite, "bin", Path.GetFileName(lFile)))
+        Next
+        File.Copy(GetType(Braletix.Common.Remoting2.afRemoteSqlAccessLayer2).Assembly.Location, Path.Combine(lSite, "bin", "Braletix.Common.Remoting2.dll"))
+        File.WriteAllText(Path.Combine(lSite, "web.config"), File.ReadAllText(Path.Combine(lOwnSite, "web.config")).Replace(
+            "key=""InternalRemotingHost"" value=""""", "key=""InternalRemotingHost"" value=""" & TestSession.RemotingHost & """"))
+        Dim lPort = TestDatabase.FreePort()
+        TestDatabase.StartServer("RemotingHost.exe", String.Format("""{0}"" {1} {2} --parent {3}", lSite, TestDatabase.Server, lPort, Diagnostics.Process.GetCurrentProcess().Id))
+
+        Dim lHost = UserSession.Service.RemotingHost
+        afAccessLayer.Initialized = False
+        UserSession.Service.RemotingHost = String.Format("http://{0}:{1}/", TestDatabase.Server, lPort)
+        Try
+            afAccessLayer.InitAccessLayerRemoteSql(UserSession.ConnectionString)
+            Assert.Equal("Vera", UserSession.User.FirstName)
+            Assert.Equal(4, afAccessLayer.GetRecordCount("stbv_Example_Persons"))
+            Dim lRows As New DataTable()
+            lRows.Columns.Add("FirstName", GetType(String))
+            lRows.Columns.Add("LastName", GetType(String))
+            lRows.Rows.Add("Tia", "Tier")
+            afAccessLayer.BulkInsert(lRows, "stbl_Example_Persons")
+            Assert.Equal(1, afAccessLayer.DelData("stbv_Example_Persons", "[LastName] = 'Tier'"))
+        Finally
+            UserSession.Service.RemotingHost = lHost
+            afAccessLayer.Initialized = False
+            TestSession.LogOn()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AFileGoesIntoARowAndComesBackIdentical()
         Dim lData(300 * 1024) As Byte
         Call New Random(7).NextBytes(lData)

@@ -57,6 +57,7 @@ Public Module TestDatabase
         Dim lExe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, pExe)
         Dim lInfo As New ProcessStartInfo("mono", """" & lExe & """ " & pArguments) With {
             .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
+        lInfo.EnvironmentVariables("MONO_IOMAP") = "all"
         Dim lReady As New ManualResetEventSlim()
         Dim lErrors As New Text.StringBuilder()
         Dim lProcess As New Process With {.StartInfo = lInfo}

@@ -132,7 +132,7 @@ Public Class afRemotingLoader
 
     Overloads Function SqlDelData(ByVal RecordSource As String, ByVal PrimKey As Guid, ByVal ConnectionString As String) As Integer
         If gUseDMZRemoting Then
-            Dim mbinfo As MethodInfo = gRemotingLoaderType.GetMethod("SqlDelData")
+            Dim mbinfo As MethodInfo = gRemotingLoaderType.GetMethod("SqlDelData", New Type() {GetType(String), GetType(Guid), GetType(String)})
             Dim inputs(2) As Object
             inputs(0) = RecordSource
             inputs(1) = PrimKey
@@ -147,7 +147,7 @@ Public Class afRemotingLoader
 
     Overloads Function SqlDelData(ByVal RecordSource As String, ByVal Filter As String, ByVal ConnectionString As String) As Integer
         If gUseDMZRemoting Then
-            Dim mbinfo As MethodInfo = gRemotingLoaderType.GetMethod("SqlDelData")
+            Dim mbinfo As MethodInfo = gRemotingLoaderType.GetMethod("SqlDelData", New Type() {GetType(String), GetType(String), GetType(String)})
             Dim inputs(2) As Object
             inputs(0) = RecordSource
             inputs(1) = Filter
@@ -163,9 +163,12 @@ Public Class afRemotingLoader
     Function SqlBulkCopy(ByVal Data As DataTableSurrogate, ByVal DestinationTableName As String, ByVal ConnectionString As String, ByVal afRecordSource As Braletix.Common.Data.afRecordSource, ByVal Timeout As Integer) As DataTableSurrogate
         If gUseDMZRemoting Then
             Dim mbinfo As MethodInfo = gRemotingLoaderType.GetMethod("SqlBulkCopy")
-            Dim inputs(1) As Object
+            Dim inputs(4) As Object
             inputs(0) = Data
             inputs(1) = DestinationTableName
+            inputs(2) = ConnectionString
+            inputs(3) = afRecordSource
+            inputs(4) = Timeout
 
             Return CType(mbinfo.Invoke(gRemotingLoader, inputs), DataTableSurrogate)
         Else
@@ -178,9 +181,11 @@ Public Class afRemotingLoader
         If gUseDMZRemoting Then
             Dim mbinfo As MethodInfo = gRemotingLoaderType.GetMethod("SqlBulkInsert")
 
-            Dim inputs(1) As Object
+            Dim inputs(3) As Object
             inputs(0) = Data
             inputs(1) = DestinationTableName
+            inputs(2) = ConnectionString
+            inputs(3) = Timeout
 
             mbinfo.Invoke(gRemotingLoader, inputs)
         Else
@@ -212,11 +217,8 @@ Public Class afRemotingLoader
         If gUseDMZRemoting Then
             Dim mbinfo As MethodInfo = gRemotingLoaderType.GetMethod("SqlExecProcedures")
             Dim inputs(1) As Object
-            ' The forwarded arguments put the procedure array first and the connection string
-            ' second. The local call below keeps this method's own order, with the connection
-            ' string first.
-            inputs(0) = ProcedureCalls
-            inputs(1) = ConnectionString
+            inputs(0) = ConnectionString
+            inputs(1) = ProcedureCalls
 
             Return CType(mbinfo.Invoke(gRemotingLoader, inputs), DataSetSurrogate)
         Else

@@ -16,7 +16,7 @@ namespace Braletix.Common.Remoting2
                 XmlNode settingsSection;
                 NameValueCollection ret;
 
-                xmlFile = AppDomain.CurrentDomain.BaseDirectory.Replace("bin\\", "web.config");
+                xmlFile = AppDomain.CurrentDomain.BaseDirectory.Replace("bin" + Path.DirectorySeparatorChar, "web.config");
                 ret = new NameValueCollection();
 
                 if (File.Exists(xmlFile) == false)
