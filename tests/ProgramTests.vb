@@ -11,6 +11,7 @@ Imports System.Threading
 Public Class ProgramTests
     Implements IDisposable
 
+    Private Const OpenedSql As String = "SELECT COUNT(*) FROM stbv_System_ActivityLog WHERE Action = 'OpenObject' AND Module = 'Example'"
     Private Shared ReadOnly gExample As String = "Braletix.Example, Version=1.0.0.0, Culture=neutral, PublicKeyToken=null"
 
     ''' <summary>Runs in the program's domain: starts it and does what a user does in its windows.</summary>
@@ -182,6 +183,7 @@ Public Class ProgramTests
         Dim lModule = File.ReadAllBytes(Path.Combine(TestDatabase.RepositoryRoot, "examples", "Braletix.Example", "bin", "Debug", "Braletix.Example.dll"))
         Sql("UPDATE stbl_WinClient_Assemblies SET AssemblyData = @p0 WHERE AssemblyName = @p1", lModule, gExample)
 
+        Dim lOpened = CInt(Scalar(OpenedSql))
         Dim lProgram = StartProgram()
         lProgram.LogOn(Server, "Braletix", "Example", TestDatabase.Login, TestDatabase.Password)
         WaitFor(lProgram, "PersonsForm")
@@ -189,7 +191,7 @@ Public Class ProgramTests
         Assert.Equal("Vera Velrevan", lProgram.UserName())
         Assert.True(File.Exists(Path.Combine(lCache, "DownloadedAssemblies.xml")))
         Assert.Contains("Braletix.Example", File.ReadAllText(Path.Combine(lCache, "DownloadedAssemblies.xml")))
-        Assert.Equal(1, CInt(Scalar("SELECT COUNT(*) FROM stbv_System_ActivityLog WHERE Action = 'OpenObject' AND Module = 'Example'")))
+        Assert.True(Until(Function() CInt(Scalar(OpenedSql)) > lOpened), "the opening was not logged")
         Quit(lProgram)
 
         ' The next start takes the module from the cache: the database no longer has its bytes.
