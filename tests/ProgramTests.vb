@@ -18,11 +18,13 @@ Public Class ProgramTests
     Public Class ProgramDriver
         Inherits MarshalByRefObject
 
+        Private mThread As Thread
+
         Public Sub Start(ByVal pExe As String)
-            Dim lThread As New Thread(Sub() AppDomain.CurrentDomain.ExecuteAssembly(pExe))
-            lThread.SetApartmentState(ApartmentState.STA)
-            lThread.IsBackground = True
-            lThread.Start()
+            mThread = New Thread(Sub() AppDomain.CurrentDomain.ExecuteAssembly(pExe))
+            mThread.SetApartmentState(ApartmentState.STA)
+            mThread.IsBackground = True
+            mThread.Start()
         End Sub
 
         Private Shared Function FindForm(ByVal pTypeName As String) As Form
@@ -93,9 +95,11 @@ Public Class ProgramTests
             Return Assembly.Load(pOldName).GetName().Name
         End Function
 
+        ''' <summary>Ends the program and waits for its thread, as closing it would.</summary>
         Public Sub Quit()
             Dim lForm = Application.OpenForms.Cast(Of Form).FirstOrDefault()
             If lForm IsNot Nothing Then lForm.BeginInvoke(Sub() Application.Exit())
+            mThread.Join(10000)
         End Sub
 
         Public Overrides Function InitializeLifetimeService() As Object
@@ -112,21 +116,35 @@ Public Class ProgramTests
         Return True
     End Function
 
-    Private mDomains As New List(Of AppDomain)
+    Private mPrograms As New List(Of KeyValuePair(Of ProgramDriver, AppDomain))
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        ' Unloading ends the program's domain as the end of its process would (Mono writes the
-        ' registry then).
-        For Each lDomain In mDomains
-            AppDomain.Unload(lDomain)
+        ' Ends what is left of the programs' domains, as the end of their processes would.
+        For Each lProgram In mPrograms.ToArray()
+            Quit(lProgram.Key)
         Next
     End Sub
 
+    ''' <summary>Unloads a program's domain, waiting ten seconds at most for its threads to end.</summary>
+    Private Shared Sub Unload(ByVal pDomain As AppDomain)
+        Dim lThread As New Thread(Sub()
+                                      Try
+                                          AppDomain.Unload(pDomain)
+                                      Catch
+                                      End Try
+                                  End Sub) With {.IsBackground = True}
+        lThread.Start()
+        lThread.Join(10000)
+    End Sub
+
     Private Sub Quit(ByVal pProgram As ProgramDriver)
-        pProgram.Quit()
-        Thread.Sleep(500)
-        AppDomain.Unload(mDomains.Last())
-        mDomains.RemoveAt(mDomains.Count - 1)
+        Dim lEntry = mPrograms.First(Function(p) p.Key Is pProgram)
+        mPrograms.Remove(lEntry)
+        Try
+            pProgram.Quit()
+        Catch
+        End Try
+        Unload(lEntry.Value)
     End Sub
 
     Private Function StartProgram() As ProgramDriver
@@ -134,8 +152,8 @@ Public Class ProgramTests
         Dim lExe = Path.Combine(lFolder, "Sys.WinClient.Login.exe")
         Dim lSetup As New AppDomainSetup With {.ApplicationBase = lFolder, .ConfigurationFile = lExe & ".config"}
         Dim lDomain = AppDomain.CreateDomain("Program" & Guid.NewGuid().ToString("N"), Nothing, lSetup)
-        mDomains.Add(lDomain)
         Dim lDriver = CType(lDomain.CreateInstanceFromAndUnwrap(GetType(ProgramDriver).Assembly.Location, GetType(ProgramDriver).FullName), ProgramDriver)
+        mPrograms.Add(New KeyValuePair(Of ProgramDriver, AppDomain)(lDriver, lDomain))
         lDriver.Start(lExe)
         Assert.True(Until(Function() lDriver.HasForm("LogOn")), "the log-on window did not open")
         Return lDriver
@@ -192,12 +210,14 @@ Public Class ProgramTests
         Assert.True(File.Exists(Path.Combine(lCache, "DownloadedAssemblies.xml")))
         Assert.Contains("Braletix.Example", File.ReadAllText(Path.Combine(lCache, "DownloadedAssemblies.xml")))
         Assert.True(Until(Function() CInt(Scalar(OpenedSql)) > lOpened), "the opening was not logged")
+        ' Mono writes registry changes to disk about three seconds after they are made.
+        Thread.Sleep(3500)
         Quit(lProgram)
 
         ' The next start takes the module from the cache: the database no longer has its bytes.
         Sql("UPDATE stbl_WinClient_Assemblies SET AssemblyData = NULL WHERE AssemblyName = @p0", gExample)
         lProgram = StartProgram()
-        Assert.Equal(TestDatabase.Login, lProgram.Text("LogOn", "cUsername"))
+        Assert.True(Until(Function() lProgram.Text("LogOn", "cUsername") = TestDatabase.Login, 10), "the user name was not kept")
         lProgram.LogOn(Server, "Braletix", "Example", TestDatabase.Login, TestDatabase.Password)
         WaitFor(lProgram, "PersonsForm")
         Quit(lProgram)
