@@ -71,5 +71,5 @@ INSERT INTO dbo.stbl_WinClient_Assemblies (AssemblyName, FileName, MajorVersion,
 VALUES (N'Braletix.Example, Version=1.0.0.0, Culture=neutral, PublicKeyToken=null', N'Braletix.Example.dll', 1, 0, N'Production');
 GO
 INSERT INTO dbo.stbl_WinClient_Projects (ProjectName, AssemblyName, MajorVersion, StartUpForm)
-VALUES (N'Example', N'Braletix.Example, Version=1.0.0.0, Culture=neutral, PublicKeyToken=null', 1, N'PersonsForm');
+VALUES (N'Example', N'Braletix.Example, Version=1.0.0.0, Culture=neutral, PublicKeyToken=null', 1, N'MainForm');
 GO

@@ -325,6 +325,8 @@ Public Class afRemoteSqlAccessLayer
             For Each lParameter As afProcedureParameter In pCall.Parameters
                 Dim lSqlParameter = lCommand.Parameters.AddWithValue("@" & lParameter.Name, If(lParameter.Value, DBNull.Value))
                 If lParameter.SqlDbType.HasValue Then lSqlParameter.SqlDbType = lParameter.SqlDbType.Value
+                ' Keys are passed as text; Mono's SqlClient does not turn text into a uniqueidentifier.
+                If lSqlParameter.SqlDbType = SqlDbType.UniqueIdentifier AndAlso TypeOf lSqlParameter.Value Is String Then lSqlParameter.Value = New Guid(CStr(lSqlParameter.Value))
                 If lParameter.Size > 0 Then lSqlParameter.Size = lParameter.Size
             Next
             Dim lResults As New DataSet

@@ -20,7 +20,7 @@ Partial Public Class LoadedAssemblies
             ' they are skipped.
             If asm.ManifestModule.Name.Equals("<Unknown>") Then Continue For
 
-            Dim _asmX As String = asm.CodeBase.Substring(8).Replace("/"c, "\"c)
+            Dim _asmX As String = New Uri(asm.CodeBase).LocalPath
             Dim _FileVersionInfo As System.Diagnostics.FileVersionInfo = System.Diagnostics.FileVersionInfo.GetVersionInfo(_asmX)
             Dim fi As New System.IO.FileInfo(_asmX)
             Dim FileSize As Double = fi.Length / 1024

@@ -8,4 +8,9 @@ Public Class PersonsForm
         InitializeComponent()
     End Sub
 
+    Private Sub PersonsForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' The department list has no grid to load it; the lookup shows what it reads.
+        dsDepartments.RefreshDataSource()
+    End Sub
+
 End Class

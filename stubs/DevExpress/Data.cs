@@ -147,9 +147,11 @@ namespace DevExpress.Data
             HashSet<int> pass = null;
             if (!string.IsNullOrEmpty(FilterExpression)) pass = ApplyFilter(FilterExpression);
             for (int i = 0; i < list.Count; i++) if (pass == null || pass.Contains(i)) visibleRows.Add(i);
-            DoSortRows();
-            if (GroupCount > 0) DoGroupColumn(sortInfo, new GroupRowInfoCollection(), 0, visibleRows.Count, null);
+            RunDoSortRows();
         }
+        // A list that reloads itself while being sorted or grouped (the reload is part of that
+        // pass) gets its rows taken again, not sorted and grouped once more.
+        bool inSortPass;
         /// <summary>How many columns the client groups by (grouping runs DoGroupColumn).</summary>
         int GroupCount { get { return (DataClient as DevExpress.XtraGrid.Views.Grid.GridView)?.GroupCount ?? 0; } }
         public void Refresh() { DoRefresh(true); }
@@ -220,7 +222,13 @@ namespace DevExpress.Data
         }
         protected virtual void OnEndNewItemRow() { }
         internal void RaiseEndNewItemRow() { OnEndNewItemRow(); }
-        internal void RunDoSortRows() { DoSortRows(); if (GroupCount > 0) DoGroupColumn(sortInfo, new GroupRowInfoCollection(), 0, visibleRows.Count, null); }
+        internal void RunDoSortRows()
+        {
+            if (inSortPass) return;
+            inSortPass = true;
+            try { DoSortRows(); if (GroupCount > 0) DoGroupColumn(sortInfo, new GroupRowInfoCollection(), 0, visibleRows.Count, null); }
+            finally { inSortPass = false; }
+        }
         internal void RunRefresh() { DoRefresh(true); }
 
         public virtual void Dispose() { DataSource = null; }

@@ -212,8 +212,30 @@ namespace DevExpress.XtraEditors
             if (pendingPosition >= 0) { int p = pendingPosition; pendingPosition = -1; try { SplitterPosition = p; } catch (ArgumentException) { } }
         }
         public Rectangle SplitterBounds { get { return SplitterRectangle; } }
+        SplitGroupPanel panel1, panel2;
+        public new SplitGroupPanel Panel1 { get { return panel1 ?? (panel1 = new SplitGroupPanel(this, base.Panel1, true)); } }
+        public new SplitGroupPanel Panel2 { get { return panel2 ?? (panel2 = new SplitGroupPanel(this, base.Panel2, false)); } }
         void ISupportInitialize.BeginInit() { }
         void ISupportInitialize.EndInit() { }
+    }
+
+    /// <summary>One side of a SplitContainerControl; setting its width moves the splitter.</summary>
+    public class SplitGroupPanel
+    {
+        readonly SplitContainerControl owner; readonly SplitterPanel panel; readonly bool first;
+        internal SplitGroupPanel(SplitContainerControl owner, SplitterPanel panel, bool first) { this.owner = owner; this.panel = panel; this.first = first; }
+        public Control.ControlCollection Controls { get { return panel.Controls; } }
+        public string Text { get { return panel.Text; } set { panel.Text = value; } }
+        public string Name { get { return panel.Name; } set { panel.Name = value; } }
+        public int Height { get { return panel.Height; } }
+        public int Width
+        {
+            get { return panel.Width; }
+            set { owner.SplitterPosition = first ? value : (owner.Horizontal ? owner.Width : owner.Height) - value - owner.SplitterWidth; }
+        }
+        public void SuspendLayout() { panel.SuspendLayout(); }
+        public void ResumeLayout(bool performLayout) { panel.ResumeLayout(performLayout); }
+        public static implicit operator SplitterPanel(SplitGroupPanel p) { return p.panel; }
     }
 
     // ---------------------------------------------------------------- editors
@@ -227,6 +249,7 @@ namespace DevExpress.XtraEditors
         object oldEditValue;
         Control inner;
         internal bool syncing;
+        bool fromUser;
         readonly ToolTip tip = new ToolTip();
         string toolTip;
 
@@ -296,9 +319,11 @@ namespace DevExpress.XtraEditors
                 var changing = new ChangingEventArgs(editValue, value);
                 properties.RaiseEditValueChanging(changing);
                 if (changing.Cancel) { UpdateDisplay(); return; }
-                oldEditValue = editValue;
+                // Only the user's input modifies the editor: OldEditValue keeps the value it had
+                // before; a value set in code (or by a binding) is the unmodified value.
+                if (!fromUser) { oldEditValue = value; IsModified = false; }
+                else if (!IsModified) { oldEditValue = editValue; IsModified = true; }
                 editValue = value;
-                IsModified = true;
                 UpdateDisplay();
                 properties.RaiseEditValueChanged(EventArgs.Empty);
             }
@@ -313,8 +338,8 @@ namespace DevExpress.XtraEditors
         internal void SetValueFromUser(object value)
         {
             if (syncing) return;
-            syncing = true;
-            try { EditValue = value; } finally { syncing = false; }
+            syncing = true; fromUser = true;
+            try { EditValue = value; } finally { syncing = false; fromUser = false; }
         }
         internal virtual void OnPropertiesChanged()
         {
@@ -365,6 +390,8 @@ namespace DevExpress.XtraEditors
             if (inner != null && !inner.Focused && inner.CanFocus) inner.Focus();
         }
         protected override void OnEnabledChanged(EventArgs e) { base.OnEnabledChanged(e); if (inner != null) inner.Enabled = Enabled; }
+        /// <summary>A menu given to the editor replaces the hosted control's own menu.</summary>
+        protected override void OnContextMenuChanged(EventArgs e) { base.OnContextMenuChanged(e); if (inner != null) inner.ContextMenu = ContextMenu; }
         protected override void OnFontChanged(EventArgs e) { base.OnFontChanged(e); if (inner != null) inner.Font = Font; }
 
         public virtual void BeginInit() { properties.BeginInit(); }
@@ -421,7 +448,7 @@ namespace DevExpress.XtraEditors
         public override string Text
         {
             get { return Box != null ? Box.Text : base.Text; }
-            set { if (Box != null) Box.Text = value; else base.Text = value; }
+            set { if (Box != null) Box.Text = value ?? ""; else base.Text = value; } // null is "": no change, no TextChanged
         }
         public int SelectionStart { get { return Box.SelectionStart; } set { Box.SelectionStart = value; } }
         public int SelectionLength { get { return Box.SelectionLength; } set { Box.SelectionLength = value; } }
@@ -544,7 +571,7 @@ namespace DevExpress.XtraEditors
         {
             var cu = new CloseUpEventArgs(EditValue, true, mode);
             Properties.RaiseCloseUp(this, cu);
-            if (cu.AcceptValue && !Equals(cu.Value, EditValue)) EditValue = cu.Value;
+            if (cu.AcceptValue && !Equals(cu.Value, EditValue)) SetValueFromUser(cu.Value);
             Properties.RaiseClosed(this, new ClosedEventArgs(mode));
         }
         internal override void OnEditorButtonClick(EditorButton button)
@@ -703,7 +730,7 @@ namespace DevExpress.XtraEditors
         public override void ShowPopup()
         {
             base.ShowPopup();
-            using (var d = new ColorDialog { Color = Color }) if (d.ShowDialog(this) == DialogResult.OK) EditValue = d.Color;
+            using (var d = new ColorDialog { Color = Color }) if (d.ShowDialog(this) == DialogResult.OK) SetValueFromUser(d.Color);
             OnPopupClosed(PopupCloseMode.Normal);
         }
     }
@@ -744,7 +771,7 @@ namespace DevExpress.XtraEditors
         internal System.Windows.Forms.ComboBox Combo { get { return Inner as System.Windows.Forms.ComboBox; } }
         internal override Control CreateInnerControl()
         {
-            var c = new System.Windows.Forms.ComboBox { DropDownStyle = ComboBoxStyle.DropDownList };
+            var c = new System.Windows.Forms.ComboBox { DropDownStyle = ComboBoxStyle.DropDownList, FormattingEnabled = true };
             c.SelectedIndexChanged += (s, e) =>
             {
                 if (syncing) return;
@@ -812,7 +839,18 @@ namespace DevExpress.XtraEditors
         {
             var c = Combo; c.Items.Clear(); if (rows != null) foreach (var r in rows) c.Items.Add(r);
         }
-        public override string Text { get { return Combo != null && Combo.SelectedIndex >= 0 ? DisplayOf(GetSelectedDataRow()) : Properties.GetDisplayText(EditValue); } set { } }
+        /// <summary>The shown text; setting it picks the row that shows that text.</summary>
+        public override string Text
+        {
+            get { return Combo != null && Combo.SelectedIndex >= 0 ? DisplayOf(GetSelectedDataRow()) : Properties.GetDisplayText(EditValue); }
+            set
+            {
+                if (rows == null) rows = DevExpress.Data.BaseGridController.ResolveList(Properties.DataSource, null);
+                int idx = -1;
+                if (rows != null && !string.IsNullOrEmpty(value)) for (int i = 0; i < rows.Count && idx < 0; i++) if (DisplayOf(rows[i]) == value) idx = i;
+                EditValue = idx >= 0 ? ValueOf(idx) : null;
+            }
+        }
         public override void ShowPopup() { base.ShowPopup(); if (Combo != null) Combo.DroppedDown = true; }
         public override void ClosePopup() { if (Combo != null) Combo.DroppedDown = false; }
         public int ItemIndex { get { return Combo != null ? Combo.SelectedIndex : -1; } set { EditValue = ValueOf(value); } }
@@ -828,10 +866,57 @@ namespace DevExpress.XtraEditors
 
     public class GridLookUpEdit : LookUpEditBase
     {
+        DevExpress.XtraGrid.GridControl grid; ToolStripDropDown drop;
         public GridLookUpEdit() { }
         public override string EditorTypeName { get { return "GridLookUpEdit"; } }
         internal override RepositoryItem CreateDefaultRepositoryItem() { return new RepositoryItemGridLookUpEdit(); }
         public new RepositoryItemGridLookUpEdit Properties { get { return (RepositoryItemGridLookUpEdit)base.Properties; } }
+
+        // The popup is a grid of Properties.View over Properties.DataSource; the view's focused and selected
+        // row follow the value. A click on a cell of a bound column picks that row.
+        DevExpress.XtraGrid.GridControl Grid()
+        {
+            var view = Properties.View;
+            if (view == null) return null;
+            if (grid == null)
+            {
+                grid = new DevExpress.XtraGrid.GridControl { Size = new Size(Math.Max(Width, 320), 200) };
+                grid.MainView = view;
+                grid.Surface.CellClick += (s, e) =>
+                {
+                    var col = e.ColumnIndex >= 0 ? grid.Surface.Columns[e.ColumnIndex].Tag as DevExpress.XtraGrid.Columns.GridColumn : null;
+                    var row = view.GetRow(e.RowIndex);
+                    if (col == null || row == null || FieldOf(row, col.FieldName) == null) return;
+                    SetValueFromUser(FieldOf(row, Properties.ValueMember) ?? row);
+                    drop?.Close();
+                };
+            }
+            if (!ReferenceEquals(grid.DataSource, Properties.DataSource)) grid.DataSource = Properties.DataSource;
+            return grid;
+        }
+        internal override void UpdateDisplay()
+        {
+            base.UpdateDisplay();
+            var g = Grid(); var view = Properties.View;
+            if (g == null || Combo == null) return;
+            int h = Combo.SelectedIndex < 0 ? DevExpress.XtraGrid.GridControl.InvalidRowHandle : view.GetRowHandle(Combo.SelectedIndex);
+            view.ClearSelection();
+            view.FocusedRowHandle = h;
+            if (h >= 0) view.SelectRow(h);
+        }
+        internal override Control CreateInnerControl()
+        {
+            var c = (System.Windows.Forms.ComboBox)base.CreateInnerControl();
+            c.DropDownHeight = 1;
+            c.DropDown += (s, e) => BeginInvoke((Action)(() => { c.DroppedDown = false; ShowGrid(); }));
+            return c;
+        }
+        void ShowGrid()
+        {
+            var g = Grid(); if (g == null) return;
+            if (drop == null) { drop = new ToolStripDropDown { Padding = Padding.Empty }; drop.Items.Add(new ToolStripControlHost(g) { Margin = Padding.Empty, AutoSize = false, Size = g.Size }); }
+            drop.Show(this, new Point(0, Height));
+        }
     }
 
     public class CheckEdit : BaseEdit
@@ -1040,6 +1125,11 @@ namespace DevExpress.XtraEditors
         }
         public void BeginInit() { }
         public void EndInit() { }
+        // With SelectionMode None nothing is selected, and selecting (or clearing) is a no-op, not an error.
+        public override int SelectedIndex { get { return base.SelectedIndex; } set { if (SelectionMode != SelectionMode.None) base.SelectedIndex = value; } }
+        public new void SetSelected(int index, bool value) { if (SelectionMode != SelectionMode.None) base.SetSelected(index, value); }
+        // Unbound, the value of an item is the item itself.
+        public new object SelectedValue { get { return DataSource == null ? SelectedItem : base.SelectedValue; } set { if (DataSource == null) SelectedItem = value; else base.SelectedValue = value; } }
 
         public class SelectedItemCollection : IEnumerable
         {
@@ -1200,7 +1290,8 @@ namespace DevExpress.XtraEditors
             {
                 if (!nb.Visible) continue;
                 var img = ImageCollectionHelper.GetImage(buttons.ImageList, nb.ImageIndex);
-                var b = new Button { Size = new Size(24, 22), Margin = new Padding(1, 0, 0, 0), Image = img, Text = img == null ? (nb.DefaultText ?? (nb.Hint ?? "?").Substring(0, Math.Min(2, (nb.Hint ?? "?").Length))) : "", Enabled = nb.Enabled, Tag = nb, FlatStyle = FlatStyle.Flat };
+                var b = new Button { Size = new Size(24, 22), Margin = new Padding(1, 0, 0, 0), Image = img, Text = img == null ? (nb.DefaultText ?? new string((nb.Hint ?? "?").Split(' ').Where(w => w.Length > 0).Select(w => w[0]).Take(3).ToArray())) : "", Enabled = nb.Enabled, Tag = nb, FlatStyle = FlatStyle.Flat };
+                if (b.Text.Length > 1) b.Width = TextRenderer.MeasureText(b.Text, b.Font).Width + 8;
                 b.FlatAppearance.BorderSize = 0;
                 tip.SetToolTip(b, nb.Hint);
                 b.Click += (s, e) => DoClick((NavigatorButtonBase)((Control)s).Tag);
@@ -1247,6 +1338,7 @@ namespace DevExpress.XtraEditors
             int pos = manager == null ? 0 : manager.Position + 1;
             try { text.Text = TextLocation == NavigatorButtonsTextLocation.None ? "" : string.Format(TextStringFormat ?? "{0} / {1}", pos, count); }
             catch (FormatException) { text.Text = pos + " / " + count; }
+            if (Dock == DockStyle.Left || Dock == DockStyle.Right) Width = strip.GetPreferredSize(Size.Empty).Width + 4;
         }
         protected override void Dispose(bool disposing) { if (disposing) tip.Dispose(); base.Dispose(disposing); }
     }
@@ -1265,6 +1357,13 @@ namespace DevExpress.XtraEditors
         {
             Controls.Add(box);
             box.TextChanged += (s, e) => { if (!syncing) FilterChanged?.Invoke(this, new Filtering.FilterChangedEventArgs(Filtering.FilterChangedAction.ValueChanged, null)); };
+            // Right-click offers the filter columns by caption; a pick inserts "[FieldName] = " at the caret.
+            var m = box.ContextMenu = viewInfo.columnMenu = new ContextMenu();
+            m.Popup += (s, e) =>
+            {
+                if (m.MenuItems.Count == 0)
+                    foreach (var c in columns) { var col = c; m.MenuItems.Add(c.ColumnCaption ?? c.FieldName, (o, a) => box.SelectedText = "[" + col.FieldName + "] = "); }
+            };
         }
         public Filtering.FilterColumnCollection FilterColumns { get { return columns; } }
         public Filtering.FilterControlViewInfo FilterViewInfo { get { return viewInfo; } }
@@ -1306,7 +1405,12 @@ namespace DevExpress.XtraEditors.Filtering
     }
     public delegate void FilterChangedEventHandler(object sender, FilterChangedEventArgs e);
 
-    public class FilterControlViewInfo { }
+    public class FilterControlViewInfo
+    {
+        internal System.Windows.Forms.ContextMenu columnMenu;
+        // The column menu is filled on first use; callers clear it when the columns change.
+        void ClearColumnMenu() { columnMenu?.MenuItems.Clear(); }
+    }
 
     public class FilterColumn
     {

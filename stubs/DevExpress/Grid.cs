@@ -112,6 +112,7 @@ namespace DevExpress.XtraGrid
             {
                 e.Control.KeyDown -= OnEditorKeyDown;
                 e.Control.KeyDown += OnEditorKeyDown;
+                ShowEditorButtons(e.Control);
             };
             Surface.MouseDown += (s, e) => OnMouseDown(e);
             Surface.MouseUp += (s, e) => OnMouseUp(e);
@@ -124,6 +125,20 @@ namespace DevExpress.XtraGrid
             MainView = CreateDefaultView();
         }
         void OnEditorKeyDown(object sender, KeyEventArgs e) { EditorKeyDown?.Invoke(this, e); }
+        // A button-edit column's in-place editor shows the column editor's buttons; a click raises its ButtonClick.
+        void ShowEditorButtons(Control editor)
+        {
+            foreach (var old in editor.Controls.OfType<Button>().Where(b => b.Tag is EditorButton).ToArray()) { editor.Controls.Remove(old); old.Dispose(); }
+            var item = (Surface.CurrentCell?.OwningColumn?.Tag as GridColumn)?.ColumnEdit as RepositoryItemButtonEdit;
+            if (item == null || item is RepositoryItemHyperLinkEdit) return;
+            foreach (var eb in item.Buttons.Cast<EditorButton>().Where(b => b.Visible))
+            {
+                var b = new Button { Tag = eb, Text = string.IsNullOrEmpty(eb.Caption) ? "..." : eb.Caption, Dock = DockStyle.Right, Enabled = eb.Enabled, FlatStyle = FlatStyle.Flat, Padding = Padding.Empty, Cursor = Cursors.Default };
+                b.Width = TextRenderer.MeasureText(b.Text, b.Font).Width + 8;
+                b.Click += (s, e) => item.RaiseButtonClick(this, new ButtonPressedEventArgs(eb));
+                editor.Controls.Add(b);
+            }
+        }
 
         protected virtual void RegisterAvailableViewsCore(InfoCollection collection)
         {
@@ -192,9 +207,15 @@ namespace DevExpress.XtraGrid
         protected override void OnHandleCreated(EventArgs e)
         {
             base.OnHandleCreated(e);
-            if (!loaded) { loaded = true; if (initCount == 0) ForceInitialize(); Load?.Invoke(this, EventArgs.Empty); }
+            if (!loaded) { loaded = true; if (initCount == 0) ForceInitialize(); Load?.Invoke(this, EventArgs.Empty); (mainView as ColumnView)?.ApplyServerSort(); }
         }
         protected override void OnGotFocus(EventArgs e) { base.OnGotFocus(e); Surface.Focus(); }
+        /// <summary>Bound before it had a binding context, the views take the source's position now.</summary>
+        protected override void OnBindingContextChanged(EventArgs e)
+        {
+            base.OnBindingContextChanged(e);
+            if (dataSource != null && BindingContext != null) foreach (var v in views.OfType<ColumnView>()) v.OnDataSourceChanged();
+        }
         protected override void Dispose(bool disposing)
         {
             if (disposing) foreach (var v in views.ToArray()) v.Dispose();
@@ -306,7 +327,8 @@ namespace DevExpress.XtraGrid.Columns
         }
         public int VisibleIndex
         {
-            get { return visible ? visibleIndex : -1; }
+            // The position among the visible columns, as hiding or showing a column renumbers the others.
+            get { return !visible ? -1 : view == null || view.loadingColumns ? visibleIndex : view.Columns.Where(c => c.visible).OrderBy(c => c.visibleIndex).ToList().IndexOf(this); }
             set { visibleIndex = value; visible = value >= 0; view?.LayoutChanged(); }
         }
         public int Width { get { return width; } set { width = value; view?.LayoutChanged(); } }
@@ -655,7 +677,9 @@ namespace DevExpress.XtraGrid.Views.Base
         public BaseGridController DataController { get { return controller; } }
         public GridColumnCollection Columns { get { return columns; } }
         public GridColumnSortInfoCollection SortInfo { get { return sortInfo; } }
-        public ColumnViewOptionsBehavior OptionsBehavior { get; } = new ColumnViewOptionsBehavior();
+        ColumnViewOptionsBehavior optionsBehavior;
+        public ColumnViewOptionsBehavior OptionsBehavior { get { return optionsBehavior ?? (optionsBehavior = CreateOptionsBehavior()); } }
+        internal virtual ColumnViewOptionsBehavior CreateOptionsBehavior() { return new ColumnViewOptionsBehavior(); }
         public ColumnViewOptionsLayout OptionsLayout { get; } = new ColumnViewOptionsLayout();
         public ColumnViewOptionsFilter OptionsFilter { get; } = new ColumnViewOptionsFilter();
         public ViewFilter ActiveFilter { get { return activeFilter; } }
@@ -732,6 +756,21 @@ namespace DevExpress.XtraGrid.Views.Base
             PopulateColumns(false);
             RaiseDataSourceChanged();
             RefreshSurface();
+            ApplyServerSort();
+        }
+        /// <summary>
+        /// A list that sorts and loads itself (IListServer) is handed the view's sort, group count
+        /// and summaries (no sort: null) when the grid is first shown and when it is bound anew.
+        /// </summary>
+        internal void ApplyServerSort()
+        {
+            var server = controller.ListSource as IListServer;
+            if (server == null || GridControl == null || !GridControl.IsHandleCreated || GridControl.IsLoading) return;
+            ListSortDescriptionCollection sorts = null;
+            var list = sortInfo.Select(si => new { P = PropertyOf(si.Column.FieldName), si.SortOrder }).Where(x => x.P != null)
+                .Select(x => new ListSortDescription(x.P, x.SortOrder == ColumnSortOrder.Descending ? ListSortDirection.Descending : ListSortDirection.Ascending)).ToArray();
+            if (list.Length > 0) sorts = new ListSortDescriptionCollection(list);
+            server.ApplySort(sorts, (this as GridView)?.GroupCount ?? 0, new List<ListSourceSummaryItem>(), new List<ListSourceSummaryItem>());
         }
         void OnCurrencyPosition(object sender, EventArgs e)
         {
@@ -739,7 +778,11 @@ namespace DevExpress.XtraGrid.Views.Base
             int h = controller.GetControllerRow(currency.Position);
             if (h >= 0 && h != focusedRowHandle) FocusedRowHandle = h;
         }
-        void OnListChanged() { if (!syncing) RefreshSurface(); }
+        void OnListChanged()
+        {
+            if (columns.Count == 0 && OptionsBehavior.AutoPopulateColumns) PopulateColumns(false);
+            if (!syncing) RefreshSurface();
+        }
         internal PropertyDescriptor PropertyOf(string fieldName)
         {
             if (string.IsNullOrEmpty(fieldName)) return null;
@@ -919,8 +962,11 @@ namespace DevExpress.XtraGrid.Views.Base
         {
             get { return new GridColumnReadOnlyCollection(columns.Where(c => c.Visible).OrderBy(c => c.VisibleIndex).ToList()); }
         }
+        internal virtual bool MultiSelectRows { get { return true; } }
         public int[] GetSelectedRows()
         {
+            // Without multiple selection the focused row is the selected one.
+            if (!MultiSelectRows) return focusedRowHandle >= 0 ? new[] { focusedRowHandle } : new int[0];
             var s = Surface;
             if (s != null)
             {
@@ -1002,7 +1048,9 @@ namespace DevExpress.XtraGrid.Views.Base
         {
             var col = Surface.Columns[e.ColumnIndex].Tag as GridColumn;
             if (!OptionsBehavior.Editable || OptionsBehavior.ReadOnly || col == null || !col.OptionsColumn.AllowEdit || col.OptionsColumn.ReadOnly) { e.Cancel = true; return; }
-            ShownEditor?.Invoke(this, EventArgs.Empty);
+            // Cells are edited in the DataGridView's own text box, not in a BaseEdit: with no
+            // ActiveEditor to hand over, ShownEditor is not raised.
+            if (ActiveEditor != null) ShownEditor?.Invoke(this, EventArgs.Empty);
         }
         void OnCellEndEdit(object sender, DataGridViewCellEventArgs e) { HiddenEditor?.Invoke(this, EventArgs.Empty); }
 
@@ -1075,7 +1123,7 @@ namespace DevExpress.XtraGrid.Views.Base
         internal virtual bool AllowSortOf(GridColumn c) { return true; }
 
         // ------------------------------------------------------------ the surface
-        internal bool surfaceBuilt;
+        internal bool surfaceBuilt; bool building;
         public override void LayoutChanged()
         {
             if (loadingColumns) return;
@@ -1086,7 +1134,7 @@ namespace DevExpress.XtraGrid.Views.Base
         internal virtual void BuildSurfaceColumns()
         {
             var s = Surface; if (s == null) return;
-            syncing = true;
+            bool was = syncing; syncing = building = true;
             try
             {
                 s.Columns.Clear();
@@ -1110,7 +1158,7 @@ namespace DevExpress.XtraGrid.Views.Base
                 }
                 ApplyOptions();
             }
-            finally { syncing = false; }
+            finally { syncing = was; building = false; }
             surfaceBuilt = true;
             RefreshSurface();
         }
@@ -1228,7 +1276,8 @@ namespace DevExpress.XtraGrid.Views.Base
         }
         void OnSurfaceColumnWidthChanged(object sender, DataGridViewColumnEventArgs e)
         {
-            if (syncing) return;
+            // Widths that the surface sets while columns are built are not the user's; nor are those of a surface that shows another view.
+            if (syncing || building || sender != Surface) return;
             if (e.Column.Tag is GridColumn c) { c.Width = e.Column.Width; ColumnWidthChanged?.Invoke(this, new ColumnEventArgs(c)); }
         }
         void OnCellMouseDown(object sender, DataGridViewCellMouseEventArgs e)

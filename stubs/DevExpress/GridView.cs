@@ -169,11 +169,12 @@ namespace DevExpress.XtraGrid.Views.Grid
         protected override string ViewName { get { return "GridView"; } }
         public GridOptionsView OptionsView { get { return optionsView; } }
         public GridOptionsSelection OptionsSelection { get; } = new GridOptionsSelection();
+        internal override bool MultiSelectRows { get { return OptionsSelection.MultiSelect; } }
         public GridOptionsNavigation OptionsNavigation { get; } = new GridOptionsNavigation();
         public GridOptionsCustomization OptionsCustomization { get; } = new GridOptionsCustomization();
         public GridOptionsMenu OptionsMenu { get; } = new GridOptionsMenu();
-        public new GridOptionsBehavior OptionsBehavior { get { return behavior ?? (behavior = new GridOptionsBehavior()); } }
-        GridOptionsBehavior behavior;
+        public new GridOptionsBehavior OptionsBehavior { get { return (GridOptionsBehavior)base.OptionsBehavior; } }
+        internal override ColumnViewOptionsBehavior CreateOptionsBehavior() { return new GridOptionsBehavior(); }
         public int GroupCount
         {
             get { return Columns.Count(c => c.GroupIndex >= 0); }

@@ -661,7 +661,20 @@ namespace DevExpress.XtraPivotGrid
         public PivotGridOptionsBehavior OptionsBehavior { get; } = new PivotGridOptionsBehavior();
         public PivotGridOptionsSelection OptionsSelection { get; } = new PivotGridOptionsSelection();
         public DevExpress.LookAndFeel.UserLookAndFeel LookAndFeel { get; } = new DevExpress.LookAndFeel.UserLookAndFeel();
-        public object DataSource { get { return dataSource; } set { dataSource = value; Rebuild(); } }
+        public object DataSource
+        {
+            get { return dataSource; }
+            set
+            {
+                var old = (dataSource as IListSource)?.GetList() as IBindingList ?? dataSource as IBindingList;
+                if (old != null) old.ListChanged -= OnListChanged;
+                dataSource = value;
+                var list = (value as IListSource)?.GetList() as IBindingList ?? value as IBindingList;
+                if (list != null) list.ListChanged += OnListChanged;
+                Rebuild();
+            }
+        }
+        void OnListChanged(object sender, ListChangedEventArgs e) { Rebuild(); }
         public string DataMember { get; set; }
         public void BeginUpdate() { update++; }
         public void EndUpdate() { if (--update <= 0) { update = 0; Rebuild(); } }

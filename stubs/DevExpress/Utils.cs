@@ -140,7 +140,7 @@ namespace DevExpress.Utils
         /// <summary>Names the image at index; images not loaded from the stream stand as blank ones.</summary>
         public void SetKeyName(int index, string name)
         {
-            while (owner.List.Images.Count <= index) owner.List.Images.Add(new Bitmap(owner.ImageSize.Width, owner.ImageSize.Height));
+            while (owner.List.Images.Count <= index) { owner.List.Images.Add(new Bitmap(owner.ImageSize.Width, owner.ImageSize.Height)); owner.Blank.Add(owner.List.Images.Count - 1); }
             owner.List.Images.SetKeyName(index, name);
         }
         public void Clear() { owner.List.Images.Clear(); }
@@ -163,6 +163,8 @@ namespace DevExpress.Utils
         public ImageCollection() { images = new ImageCollectionImages(this); }
         public ImageCollection(IContainer container) : this() { container?.Add(this); }
         internal ImageList List { get { return list; } }
+        /// <summary>Indexes of the blank images that stand for ones not loaded from the stream.</summary>
+        internal readonly HashSet<int> Blank = new HashSet<int>();
         public ImageList ImageList { get { return list; } }
         public ImageCollectionImages Images { get { return images; } }
         public Size ImageSize { get { return list.ImageSize; } set { if (!value.IsEmpty) list.ImageSize = value; } }
@@ -180,7 +182,7 @@ namespace DevExpress.Utils
         public static Image GetImage(object images, int index)
         {
             if (index < 0 || images == null) return null;
-            if (images is ImageCollection ic) return index < ic.Images.Count ? ic.Images[index] : null;
+            if (images is ImageCollection ic) return index < ic.Images.Count && !ic.Blank.Contains(index) ? ic.Images[index] : null;
             if (images is ImageList il) return index < il.Images.Count ? il.Images[index] : null;
             return null;
         }

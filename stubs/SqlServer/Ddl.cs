@@ -15,7 +15,7 @@ namespace SqlServerStandIn
             if (what == "UNIQUE") what = "INDEX";
             if (verb == "DROP" && (what == "PROCEDURE" || what == "PROC"))
             {
-                lock (Cat.Lock) foreach (var n in src.Skip(i + 1).Where(x => x.IsName && x.U != "IF" && x.U != "EXISTS" && !x.S.Equals("dbo", StringComparison.OrdinalIgnoreCase))) Cat.Procs.Remove(n.S);
+                lock (Cat.Lock) foreach (var n in src.Skip(i + 1).Where(x => x.IsName && x.U != "IF" && x.U != "EXISTS" && !x.S.Equals("dbo", StringComparison.OrdinalIgnoreCase))) { Cat.Procs.Remove(n.S); CatalogProc(n.S, null); }
                 return;
             }
             switch (what)
@@ -110,6 +110,7 @@ namespace SqlServerStandIn
             def = new List<Tok>(item); string col = item[0].S, pending = null;
             var type = ColType.FromDecl(item.Count > 1 ? item[1].S : null);
             bool identity = false, pk = false;
+            if (item.Count > 1 && item[1].S.IndexOf("date", StringComparison.OrdinalIgnoreCase) >= 0) lock (Cat.Lock) Cat.DateColumns.Add(col);
             for (int j = 1; j < def.Count; j++)
             {
                 string u = def[j].U;
@@ -194,7 +195,8 @@ namespace SqlServerStandIn
                 int s = j;
                 while (j < t.Count && !t[j].Is(",") && !t[j].Is("=") && !t[j].Is(")") && t[j].U != "OUTPUT" && t[j].U != "OUT" && t[j].U != "READONLY" && t[j].U != "AS" && t[j].U != "WITH")
                     j = t[j].Is("(") ? TSql.Close(t, j) + 1 : j + 1;
-                pp.Type = ColType.FromDecl(TSql.Join(t.GetRange(s, j - s)));
+                pp.Decl = TSql.Join(t.GetRange(s, j - s));
+                pp.Type = ColType.FromDecl(pp.Decl);
                 if (t[j].Is("=")) { s = ++j; while (!t[j].Is(",") && !t[j].Is(")") && t[j].U != "OUTPUT" && t[j].U != "OUT" && t[j].U != "AS") j++; pp.Default = t.GetRange(s, j - s); }
                 while (t[j].U == "OUTPUT" || t[j].U == "OUT" || t[j].U == "READONLY") { pp.Output |= t[j].U != "READONLY"; j++; }
                 if (t[j].Is(",")) j++;
@@ -205,6 +207,61 @@ namespace SqlServerStandIn
             if (t[j].U != "AS") throw new SqlError(102, "Incorrect syntax near '" + t[j].S + "'.");
             p.Body = TSql.Parse(t.GetRange(j + 1, t.Count - j - 1));
             lock (Cat.Lock) Cat.Procs[p.Name] = p;
+            CatalogProc(p.Name, p);
+        }
+
+        // The catalog views that SQL Server keeps in sys: tables, views and their columns read from SQLite's own
+        // schema (a column without a declared type is sql_variant), types as a table, and procedures and their
+        // parameters as tables kept by CREATE / DROP PROCEDURE.
+        public void CreateCatalog()
+        {
+            const string user = " AND name NOT LIKE 'sys.%' AND name NOT LIKE 'sqlite%'";
+            const string baseType = "lower(trim(CASE WHEN p.type = '' THEN 'sql_variant' WHEN instr(p.type, '(') > 0 THEN substr(p.type, 1, instr(p.type, '(') - 1) ELSE p.type END))";
+            const string len = "CAST(substr(p.type, instr(p.type, '(') + 1) AS INTEGER)";
+            Sql("CREATE TABLE \"sys.types\" (name TEXT COLLATE NOCASE, system_type_id INTEGER, user_type_id INTEGER, max_length INTEGER)");
+            Sql("INSERT INTO \"sys.types\" VALUES ('bigint',127,127,8),('binary',173,173,8000),('bit',104,104,1),('char',175,175,8000),('date',40,40,3)," +
+                "('datetime',61,61,8),('datetime2',42,42,8),('decimal',106,106,17),('float',62,62,8),('image',34,34,16),('int',56,56,4),('money',60,60,8)," +
+                "('nchar',239,239,8000),('ntext',99,99,16),('numeric',108,108,17),('nvarchar',231,231,8000),('real',59,59,4),('smalldatetime',58,58,4)," +
+                "('smallint',52,52,2),('sql_variant',98,98,8016),('sysname',231,256,256),('text',35,35,16),('time',41,41,5),('tinyint',48,48,1),('uniqueidentifier',36,36,16)," +
+                "('varbinary',165,165,8000),('varchar',167,167,8000),('xml',241,241,-1)");
+            Sql("CREATE VIEW \"sys.tables\" AS SELECT rowid AS object_id, name FROM sqlite_master WHERE type = 'table'" + user);
+            Sql("CREATE VIEW \"sys.views\" AS SELECT rowid AS object_id, name FROM sqlite_master WHERE type = 'view'" + user);
+            Sql("CREATE VIEW \"sys.sql_modules\" AS SELECT rowid AS object_id, sql AS definition FROM sqlite_master WHERE type = 'view'" + user);
+            Sql("CREATE VIEW \"sys.columns\" AS SELECT m.rowid AS object_id, p.name AS name, p.cid + 1 AS column_id, t.system_type_id, t.user_type_id, " +
+                "CASE WHEN instr(p.type, '(') = 0 THEN t.max_length WHEN " + len + " < 0 THEN -1 WHEN t.name IN ('nchar', 'nvarchar') THEN 2 * " + len +
+                " WHEN t.name IN ('decimal', 'numeric') THEN t.max_length ELSE " + len + " END AS max_length, 1 - p.\"notnull\" AS is_nullable " +
+                "FROM sqlite_master m JOIN pragma_table_info(m.name) p LEFT JOIN \"sys.types\" t ON t.name = " + baseType + " AND t.user_type_id = t.system_type_id " +
+                "WHERE m.type IN ('table', 'view')" + user.Replace("name", "m.name"));
+            Sql("CREATE TABLE \"sys.procedures\" (object_id INTEGER PRIMARY KEY, name TEXT COLLATE NOCASE)");
+            Sql("CREATE TABLE \"sys.parameters\" (object_id INTEGER, name TEXT COLLATE NOCASE, parameter_id INTEGER, system_type_id INTEGER, user_type_id INTEGER, " +
+                "max_length INTEGER, is_output INTEGER, has_default_value INTEGER, default_value TEXT)");
+        }
+
+        // Keeps sys.procedures and sys.parameters in step with a created (p) or dropped (null) procedure. As on SQL
+        // Server, has_default_value and default_value say nothing about T-SQL defaults.
+        void CatalogProc(string name, Proc p)
+        {
+            using (var c = Db.CreateCommand())
+            {
+                c.CommandText = "DELETE FROM \"sys.parameters\" WHERE object_id IN (SELECT object_id FROM \"sys.procedures\" WHERE name = @n); DELETE FROM \"sys.procedures\" WHERE name = @n";
+                c.Parameters.AddWithValue("@n", name);
+                c.ExecuteNonQuery();
+                if (p == null) return;
+                c.CommandText = "INSERT INTO \"sys.procedures\" (name) VALUES (@n); SELECT last_insert_rowid()";
+                long id = Convert.ToInt64(c.ExecuteScalar());
+                for (int k = 0; k < p.Params.Count; k++)
+                {
+                    c.Parameters.Clear();
+                    c.CommandText = "INSERT INTO \"sys.parameters\" SELECT @id, @n, @k, system_type_id, user_type_id, CASE WHEN @len IS NULL THEN max_length WHEN @len < 0 THEN -1 " +
+                        "WHEN name IN ('nchar', 'nvarchar') THEN 2 * @len ELSE @len END, @out, 0, NULL FROM \"sys.types\" WHERE name = @t AND user_type_id = system_type_id";
+                    string decl = p.Params[k].Decl.Trim(); int open = decl.IndexOf('(');
+                    int len = 0; bool sized = open > 0 && int.TryParse(decl.Substring(open + 1).TrimEnd(')', ' ').Split(',')[0].Trim(), out len);
+                    c.Parameters.AddWithValue("@id", id); c.Parameters.AddWithValue("@n", p.Params[k].Name); c.Parameters.AddWithValue("@k", k + 1);
+                    c.Parameters.AddWithValue("@len", sized && !decl.StartsWith("decimal", StringComparison.OrdinalIgnoreCase) && !decl.StartsWith("numeric", StringComparison.OrdinalIgnoreCase) ? (object)len : DBNull.Value);
+                    c.Parameters.AddWithValue("@out", p.Params[k].Output ? 1 : 0); c.Parameters.AddWithValue("@t", (open > 0 ? decl.Substring(0, open) : decl).Trim());
+                    c.ExecuteNonQuery();
+                }
+            }
         }
     }
 }

@@ -36,6 +36,7 @@ namespace SqlServerStandIn
 
             var loader = new Session(null) { Login = "sa" };
             loader.OpenDb();
+            loader.CreateCatalog();
             loader.Sql("PRAGMA journal_mode=WAL");
             var files = args.Skip(2).SelectMany(a => Directory.Exists(a) ? Directory.GetFiles(a, "*.sql") : new[] { a })
                 .OrderBy(f => Path.GetFileName(f), StringComparer.Ordinal);
@@ -85,6 +86,7 @@ namespace SqlServerStandIn
         public static Dictionary<string, Proc> Procs = new Dictionary<string, Proc>(Ci);
         public static Dictionary<string, ViewRoute> Views = new Dictionary<string, ViewRoute>(Ci); // null value: a view that cannot be written
         public static List<Cons> Constraints = new List<Cons>();
+        public static HashSet<string> DateColumns = new HashSet<string>(Ci); // names of date/time columns, for 'yyyyMMdd' literals
 
         public static void DeleteFiles()
         {

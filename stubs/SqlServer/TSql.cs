@@ -1,5 +1,6 @@
 // Stands in for Microsoft SQL Server: a TDS endpoint that runs T-SQL on SQLite. This file: T-SQL tokens, statements and the rewrite to SQLite.
 using System;
+using System.Globalization;
 using System.Collections.Generic;
 using System.Linq;
 using System.Text;
@@ -196,18 +197,30 @@ namespace SqlServerStandIn
         // The one place where T-SQL becomes SQLite. ctx answers @@ values, variable types and view routing.
         public static string Rewrite(List<Tok> src, Session ctx) { return Join(RewriteToks(src, ctx)); }
 
+        static bool IsDateOperand(List<Tok> t, int i)
+        {
+            DateTime d;
+            if (t[i].S.Length != 8 || !DateTime.TryParseExact(t[i].S, "yyyyMMdd", CultureInfo.InvariantCulture, DateTimeStyles.None, out d)) return false;
+            int col = t[i - 1 < 0 ? 0 : i - 1].U == "AND" && i >= 4 && t[i - 3].U == "BETWEEN" ? i - 4 : i - 2;
+            if (col < 0 || !(t[i - 1].U == "BETWEEN" || t[i - 1].U == "AND" || new[] { "=", "<", ">", "<=", ">=", "<>", "!=" }.Contains(t[i - 1].S))) return false;
+            lock (Cat.Lock) return t[col].IsName && Cat.DateColumns.Contains(t[col].S);
+        }
+
         public static List<Tok> RewriteToks(List<Tok> src, Session ctx)
         {
             var t = new List<Tok>(src);
             for (int i = 0; i < t.Count; i++)
             {
                 var k = t[i]; string u = k.U;
+                // SQL Server reads 'yyyyMMdd' compared with a date column as a date; dates are stored as ISO text here.
+                if (k.K == K.Str && IsDateOperand(t, i)) { t[i] = new Tok(K.Str, k.S.Substring(0, 4) + "-" + k.S.Substring(4, 2) + "-" + k.S.Substring(6, 2)); continue; }
                 // schema and database prefixes: db.dbo.x, db..x, dbo.x
                 if (k.IsName && i + 2 < t.Count && t[i + 1].Is(".") && (i == 0 || !t[i - 1].Is(".")))
                 {
                     if (t[i + 2].Is(".")) { t.RemoveRange(i, 3); i--; continue; }
                     if (i + 4 < t.Count && t[i + 2].IsName && t[i + 3].Is(".") && t[i + 4].IsName) { t.RemoveRange(i, 4); i--; continue; }
                     if (k.S.Equals("dbo", StringComparison.OrdinalIgnoreCase)) { t.RemoveRange(i, 2); i--; continue; }
+                    if (k.S.Equals("sys", StringComparison.OrdinalIgnoreCase) && t[i + 2].IsName) { t[i] = new Tok(K.Ident, "sys." + t[i + 2].S.ToLowerInvariant()); t.RemoveRange(i + 1, 2); continue; }
                 }
                 if (k.K == K.Var && k.S.StartsWith("@@")) { t[i] = ctx.SystemVar(k.S.ToUpperInvariant()); continue; }
                 if (u == null) continue;

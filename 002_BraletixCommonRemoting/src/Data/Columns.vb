@@ -1,3 +1,6 @@
+Imports System.Xml
+Imports System.Xml.Linq
+Imports System.Xml.Schema
 Imports System.Xml.Serialization
 Imports Braletix.Common.Data.Utils
 
@@ -46,10 +49,11 @@ Namespace Global.Braletix.Common.Data.Columns
 
     ''' <summary>
     ''' The columns to read; empty means all. PrimKey is read as well unless ExcludePrimKey.
-    ''' Not a list type, so that XmlSerializer keeps ExcludePrimKey beside the items.
+    ''' Its XML holds the items and ExcludePrimKey.
     ''' </summary>
     <Serializable()>
     Public Class afSelectColumnCollection
+        Implements IEnumerable(Of afSelectColumn), IXmlSerializable
 
         Public Property Items As New List(Of afSelectColumn)
         Public Property ExcludePrimKey As Boolean
@@ -106,9 +110,39 @@ Namespace Global.Braletix.Common.Data.Columns
             Return Item(pName) IsNot Nothing
         End Function
 
-        Public Function GetEnumerator() As List(Of afSelectColumn).Enumerator
+        Public Function GetEnumerator() As IEnumerator(Of afSelectColumn) Implements IEnumerable(Of afSelectColumn).GetEnumerator
             Return Items.GetEnumerator()
         End Function
+
+        Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
+            Return Items.GetEnumerator()
+        End Function
+
+        Private Shared ReadOnly gItemSerializer As New XmlSerializer(GetType(afSelectColumn))
+
+        Private Function GetSchema() As XmlSchema Implements IXmlSerializable.GetSchema
+            Return Nothing
+        End Function
+
+        Private Sub ReadXml(ByVal pReader As XmlReader) Implements IXmlSerializable.ReadXml
+            Dim lElement = CType(XNode.ReadFrom(pReader), XElement)
+            ExcludePrimKey = CBool(If(lElement.Element("ExcludePrimKey"), New XElement("ExcludePrimKey", False)))
+            Items.Clear()
+            If lElement.Element("Items") IsNot Nothing Then
+                For Each lItem In lElement.Element("Items").Elements()
+                    Items.Add(CType(gItemSerializer.Deserialize(lItem.CreateReader()), afSelectColumn))
+                Next
+            End If
+        End Sub
+
+        Private Sub WriteXml(ByVal pWriter As XmlWriter) Implements IXmlSerializable.WriteXml
+            pWriter.WriteStartElement("Items")
+            For Each lItem In Items
+                gItemSerializer.Serialize(pWriter, lItem)
+            Next
+            pWriter.WriteEndElement()
+            pWriter.WriteElementString("ExcludePrimKey", XmlConvert.ToString(ExcludePrimKey))
+        End Sub
 
         Public Overrides Function ToString() As String
             Return String.Join(",", Items.Select(Function(c) c.Name))

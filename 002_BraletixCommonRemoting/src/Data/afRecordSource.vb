@@ -18,7 +18,7 @@ Namespace Global.Braletix.Common.Data
         Public Property OrderByColumns As New afOrderByColumnCollection
         Public Property GroupByColumns As New List(Of afGroupByColumn)
         Public Property WhereClause As String
-        ''' <summary>-1 reads every row; 0 takes the session's limit in afAccessLayer.GetData.</summary>
+        ''' <summary>-1 (the default) reads every row; 0 takes the session's limit in afAccessLayer.GetData.</summary>
         Public Property MaxRecords As Integer = -1
         Public Property DistinctRows As Boolean
         Public Property IgnoreDesignTimeMaxRecords As Boolean

@@ -477,6 +477,9 @@ Namespace Data
 
                         CurrencyManager.ResumeBinding()
                         ResumeBinding()
+                        ' Mono's ResumeBinding does not push the reloaded current row into bound
+                        ' editors as .NET's does; a reset of the bindings does.
+                        ResetBindings(False)
                     End If
                 End If
 

@@ -425,7 +425,7 @@ Public Class afDataForm
 
     Private Sub TextEdit_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
         ' An empty string is stored as DBNull, so a cleared text field saves null instead of "".
-        If Not IsDBNull(DirectCast(sender, BaseEdit).EditValue) AndAlso String.IsNullOrEmpty(DirectCast(sender, BaseEdit).EditValue) Then
+        If Not IsDBNull(DirectCast(sender, BaseEdit).EditValue) AndAlso String.IsNullOrEmpty(Convert.ToString(DirectCast(sender, BaseEdit).EditValue)) Then
             DirectCast(sender, BaseEdit).EditValue = DBNull.Value
         End If
     End Sub

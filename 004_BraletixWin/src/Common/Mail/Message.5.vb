@@ -513,6 +513,14 @@ Namespace Common.Mail
 
 #End Region
 
+#Region "Send"
+
+        Private Sub cSend_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles cSend.ItemClick
+            Call SendMessage()
+        End Sub
+
+#End Region
+
 #Region "Save as Draft"
 
         Private Sub cSaveAsDraft_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles cSaveAsDraft.ItemClick

@@ -574,7 +574,7 @@ Namespace Controls.afGantt
             lLeft = 0.0
           End If
           lEndPath = True
-          lBarWidth = GetWidth(gStartDate, gEndDate, lEndDate, lcount, lLeft, lLeft, gMinorBarWidth)
+          lBarWidth = GetWidth(gStartDate, gEndDate, lEndDate, lcount, 0.0F, lLeft, gMinorBarWidth)
 
           Dim lBrick As New VisualBrick(pPanel.BorderStyle, 1, Color.Transparent, pSeries.SeriesColor)
           lBrick.Rect = New RectangleF(lLeft, lTop, lBarWidth, lBarHeight)
@@ -769,7 +769,7 @@ Namespace Controls.afGantt
             lLeft = 0.0
           End If
           lEndPath = True
-          lBarWidth = GetWidth(gStartDate, gEndDate, lEndDate, lcount, lLeft, lLeft, gMinorBarWidth)
+          lBarWidth = GetWidth(gStartDate, gEndDate, lEndDate, lcount, 0.0F, lLeft, gMinorBarWidth)
           If pSeries.SeriesType = afGanttSeriesType.ProgressBar Then
             lBarWidth = lBarWidth * lBarProgress
 

@@ -303,7 +303,7 @@ Namespace Controls.Utils.afBandedGrid
                                 lvFilterstring += " " + sender.Criteria.OperatorType.ToString() + " "
                             End If
                             Dim lvColumn As DataColumn = CType(Me.DataSource, afDataObject).DataSource.Columns(lvfieldOperand.PropertyName)
-                            If lvColumn IsNot Nothing And lvColumn.DataType.ToString() = "System.DateTime" Then
+                            If lvColumn IsNot Nothing AndAlso lvColumn.DataType.ToString() = "System.DateTime" Then
                                 lvFilterstring += GetBinaryFunctionFilter(lvfieldOperand.PropertyName, lvFunctionOperand.OperatorType, lvOperatorType)
                             End If
                             lvOpKeep += 1
@@ -318,15 +318,15 @@ Namespace Controls.Utils.afBandedGrid
                                 lvFilterstring += " " + sender.Criteria.OperatorType.ToString() + " "
                             End If
                             Dim lvColumn As DataColumn = CType(Me.DataSource, afDataObject).DataSource.Columns(lvfieldOperand.PropertyName)
-                            If lvColumn IsNot Nothing And lvColumn.DataType.ToString() = "System.DateTime" Then
+                            If lvColumn IsNot Nothing AndAlso lvColumn.DataType.ToString() = "System.DateTime" Then
                                 If lvOperatorType = DevExpress.Data.Filtering.BinaryOperatorType.Like Then
                                     lvFilterstring += "(" + lvfieldOperand.PropertyName + " >= '" + (Date.Parse(CType(lvValueOperand.Value.ToString().Replace("%", ""), String))).ToString("yyyyMMdd") + "' AND " + lvfieldOperand.PropertyName + " < '" + (Date.Parse(CType(lvValueOperand.Value.ToString().Replace("%", ""), String))).AddDays(1).ToString("yyyyMMdd") + "')"
                                 Else
                                     lvFilterstring += lvfieldOperand.PropertyName + GetOperator(lvOperatorType) & "'" + (Date.Parse(CType(lvValueOperand.Value.ToString().Replace("%", ""), String))).ToString("yyyyMMdd") + "'"
                                 End If
-                            ElseIf lvColumn IsNot Nothing And lvColumn.DataType.ToString() = "System.Boolean" Then
+                            ElseIf lvColumn IsNot Nothing AndAlso lvColumn.DataType.ToString() = "System.Boolean" Then
                                 lvFilterstring &= lvfieldOperand.PropertyName + GetOperator(lvOperatorType) & "'" & Convert.ToString(lvValueOperand.Value).Replace("'", "''") & "'"
-                            ElseIf lvColumn IsNot Nothing And lvColumn.DataType.ToString() = "System.Double" Then
+                            ElseIf lvColumn IsNot Nothing AndAlso lvColumn.DataType.ToString() = "System.Double" Then
                                 If lvOperatorType = DevExpress.Data.Filtering.BinaryOperatorType.Like Then
                                     lvFilterstring += (lvfieldOperand.PropertyName + GetOperator(DevExpress.Data.Filtering.BinaryOperatorType.Equal) & Double.Parse(CType(lvValueOperand.Value.ToString().Replace("%", ""), String))).Replace(",", ".")
 
@@ -335,7 +335,7 @@ Namespace Controls.Utils.afBandedGrid
 
                                 End If
 
-                            ElseIf lvColumn IsNot Nothing And lvColumn.DataType.ToString() = "System.Decimal" Then
+                            ElseIf lvColumn IsNot Nothing AndAlso lvColumn.DataType.ToString() = "System.Decimal" Then
                                 If lvOperatorType = DevExpress.Data.Filtering.BinaryOperatorType.Like Then
                                     lvFilterstring += (lvfieldOperand.PropertyName + GetOperator(DevExpress.Data.Filtering.BinaryOperatorType.Equal) & Decimal.Parse(CType(lvValueOperand.Value.ToString().Replace("%", ""), String))).Replace(",", ".")
 
@@ -343,7 +343,7 @@ Namespace Controls.Utils.afBandedGrid
                                     lvFilterstring += (lvfieldOperand.PropertyName + GetOperator(lvOperatorType) & Decimal.Parse(CType(lvValueOperand.Value.ToString().Replace("%", ""), String))).Replace(",", ".")
 
                                 End If
-                            ElseIf lvColumn IsNot Nothing And lvColumn.DataType.ToString() = "System.Int32" Then
+                            ElseIf lvColumn IsNot Nothing AndAlso lvColumn.DataType.ToString() = "System.Int32" Then
                                 If lvOperatorType = DevExpress.Data.Filtering.BinaryOperatorType.Like Then
                                     lvFilterstring &= lvfieldOperand.PropertyName + GetOperator(DevExpress.Data.Filtering.BinaryOperatorType.Equal) & Integer.Parse(CType(lvValueOperand.Value.ToString().Replace("%", ""), String))
 
@@ -352,7 +352,7 @@ Namespace Controls.Utils.afBandedGrid
 
                                 End If
 
-                            ElseIf lvColumn IsNot Nothing And lvColumn.DataType.ToString() = "System.String" Then
+                            ElseIf lvColumn IsNot Nothing AndAlso lvColumn.DataType.ToString() = "System.String" Then
                                 If lvOperatorType = DevExpress.Data.Filtering.BinaryOperatorType.Like Or lvOperatorType = DevExpress.Data.Filtering.BinaryOperatorType.Like Then
                                     lvFilterstring &= New DevExpress.Data.Filtering.BinaryOperator(lvfieldOperand.PropertyName, "%" + CType(lvValueOperand.Value.ToString().Replace(" %", "%").Replace("[%]", "%").Trim(), String), DevExpress.Data.Filtering.BinaryOperatorType.Like).ToString()
                                 Else
@@ -371,7 +371,7 @@ Namespace Controls.Utils.afBandedGrid
                             lvFilterstring += " " + sender.Criteria.OperatorType.ToString() + " "
                         End If
                         Dim lvColumnFilter As DataColumn = CType(Me.DataSource, afDataObject).DataSource.Columns(lvFunction.Operands(0).ToString.Replace("[", "").Replace("]", ""))
-                        If lvColumnFilter IsNot Nothing And lvColumnFilter.DataType.ToString() = "System.DateTime" Then
+                        If lvColumnFilter IsNot Nothing AndAlso lvColumnFilter.DataType.ToString() = "System.DateTime" Then
                             lvFilterstring += "(" + GetDateFilter(lvFunction.OperatorType, lvFunction.Operands(0).ToString()) + ")"
                         End If
                         lvOpKeep += 1
@@ -400,7 +400,7 @@ Namespace Controls.Utils.afBandedGrid
                                         End If
 
                                         Dim lvColumn As DataColumn = CType(Me.DataSource, afDataObject).DataSource.Columns(lvfieldOperand.PropertyName)
-                                        If lvColumn IsNot Nothing And lvColumn.DataType.ToString() = "System.DateTime" Then
+                                        If lvColumn IsNot Nothing AndAlso lvColumn.DataType.ToString() = "System.DateTime" Then
                                             lvDateFilter += GetBinaryFunctionFilter(lvfieldOperand.PropertyName, lvFunctionOperand.OperatorType, lvOperatorType)
                                         End If
                                         lvGroupDate = lvGroupDate + 1
@@ -415,7 +415,7 @@ Namespace Controls.Utils.afBandedGrid
                                         End If
 
                                         Dim lvColumn As DataColumn = CType(Me.DataSource, afDataObject).DataSource.Columns(lvfieldOperand.PropertyName)
-                                        If lvColumn IsNot Nothing And lvColumn.DataType.ToString() = "System.DateTime" Then
+                                        If lvColumn IsNot Nothing AndAlso lvColumn.DataType.ToString() = "System.DateTime" Then
                                             If lvOperatorType = DevExpress.Data.Filtering.BinaryOperatorType.Like Then
                                                 lvDateFilter += "(" + lvfieldOperand.PropertyName + " >= '" + (Date.Parse(CType(lvValueOperand.Value.ToString().Replace("%", ""), String))).ToString("yyyyMMdd") + "' AND " + lvfieldOperand.PropertyName + " < '" + (Date.Parse(CType(lvValueOperand.Value.ToString().Replace("%", ""), String))).AddDays(1).ToString("yyyyMMdd") + "')"
                                             Else
@@ -437,7 +437,7 @@ Namespace Controls.Utils.afBandedGrid
                                     End If
 
                                     Dim lvColumnFilter As DataColumn = CType(Me.DataSource, afDataObject).DataSource.Columns(lvFunctionDatefilter.Operands(0).ToString.Replace("[", "").Replace("]", ""))
-                                    If lvColumnFilter IsNot Nothing And lvColumnFilter.DataType.ToString() = "System.DateTime" Then
+                                    If lvColumnFilter IsNot Nothing AndAlso lvColumnFilter.DataType.ToString() = "System.DateTime" Then
                                         lvDateFilter += "(" + GetDateFilter(lvFunctionDatefilter.OperatorType, lvFunctionDatefilter.Operands(0).ToString()) + ")"
                                     End If
                                     lvGroupDate = lvGroupDate + 1
@@ -466,7 +466,7 @@ Namespace Controls.Utils.afBandedGrid
                         Exit Sub
                     End If
                     Dim lvColumn As DataColumn = CType(Me.DataSource, afDataObject).DataSource.Columns(lvfieldOperand.PropertyName)
-                    If lvColumn IsNot Nothing And lvColumn.DataType.ToString() = "System.DateTime" Then
+                    If lvColumn IsNot Nothing AndAlso lvColumn.DataType.ToString() = "System.DateTime" Then
                         lvFilterstring = GetBinaryFunctionFilter(lvfieldOperand.PropertyName, lvFunctionOperand.OperatorType, lvOperatorType)
                     End If
                 Else
@@ -480,11 +480,11 @@ Namespace Controls.Utils.afBandedGrid
                     End If
 
                     Dim lvColumn As DataColumn = CType(Me.DataSource, afDataObject).DataSource.Columns(lvfieldOperand.PropertyName)
-                    If lvColumn IsNot Nothing And lvColumn.DataType.ToString() = "System.DateTime" Then
+                    If lvColumn IsNot Nothing AndAlso lvColumn.DataType.ToString() = "System.DateTime" Then
                         lvFilterstring = lvfieldOperand.PropertyName + " = '" + (Date.Parse(CType(lvValueOperand.Value.ToString().Replace("%", ""), String))).ToString("yyyyMMdd") + "'"
-                    ElseIf lvColumn IsNot Nothing And lvColumn.DataType.ToString() = "System.Boolean" Then
+                    ElseIf lvColumn IsNot Nothing AndAlso lvColumn.DataType.ToString() = "System.Boolean" Then
                         lvFilterstring &= lvfieldOperand.PropertyName + GetOperator(lvOperatorType) & "'" & Convert.ToString(lvValueOperand.Value).Replace("'", "''") & "'"
-                    ElseIf lvColumn IsNot Nothing And lvColumn.DataType.ToString() = "System.Decimal" Then
+                    ElseIf lvColumn IsNot Nothing AndAlso lvColumn.DataType.ToString() = "System.Decimal" Then
                         If lvOperatorType = DevExpress.Data.Filtering.BinaryOperatorType.Like Then
                             lvFilterstring += (lvfieldOperand.PropertyName + GetOperator(DevExpress.Data.Filtering.BinaryOperatorType.Equal) & Decimal.Parse(CType(lvValueOperand.Value.ToString().Replace("%", ""), String), Globalization.NumberStyles.Any)).Replace(",", ".")
 
@@ -492,7 +492,7 @@ Namespace Controls.Utils.afBandedGrid
                             lvFilterstring += (lvfieldOperand.PropertyName + GetOperator(lvOperatorType) & Decimal.Parse(CType(lvValueOperand.Value.ToString().Replace("%", ""), String), Globalization.NumberStyles.Any)).Replace(",", ".")
 
                         End If
-                    ElseIf lvColumn IsNot Nothing And lvColumn.DataType.ToString() = "System.Double" Then
+                    ElseIf lvColumn IsNot Nothing AndAlso lvColumn.DataType.ToString() = "System.Double" Then
                         If lvOperatorType = DevExpress.Data.Filtering.BinaryOperatorType.Like Then
                             lvFilterstring += (lvfieldOperand.PropertyName + GetOperator(DevExpress.Data.Filtering.BinaryOperatorType.Equal) & Double.Parse(CType(lvValueOperand.Value.ToString().Replace("%", ""), String))).Replace(",", ".")
 
@@ -500,7 +500,7 @@ Namespace Controls.Utils.afBandedGrid
                             lvFilterstring += (lvfieldOperand.PropertyName + GetOperator(lvOperatorType) & Double.Parse(CType(lvValueOperand.Value.ToString().Replace("%", ""), String))).Replace(",", ".")
 
                         End If
-                    ElseIf lvColumn IsNot Nothing And lvColumn.DataType.ToString() = "System.Int32" Then
+                    ElseIf lvColumn IsNot Nothing AndAlso lvColumn.DataType.ToString() = "System.Int32" Then
                         If lvOperatorType = DevExpress.Data.Filtering.BinaryOperatorType.Like Then
                             lvFilterstring += lvfieldOperand.PropertyName + GetOperator(DevExpress.Data.Filtering.BinaryOperatorType.Equal) & Integer.Parse(CType(lvValueOperand.Value.ToString().Replace("%", ""), String))
 
@@ -509,7 +509,7 @@ Namespace Controls.Utils.afBandedGrid
 
                         End If
 
-                    ElseIf lvColumn IsNot Nothing And lvColumn.DataType.ToString() = "System.String" Then
+                    ElseIf lvColumn IsNot Nothing AndAlso lvColumn.DataType.ToString() = "System.String" Then
                         If lvOperatorType = DevExpress.Data.Filtering.BinaryOperatorType.Like Or lvOperatorType = DevExpress.Data.Filtering.BinaryOperatorType.Like Then
                             lvFilterstring += New DevExpress.Data.Filtering.BinaryOperator(lvfieldOperand.PropertyName, "%" + CType(lvValueOperand.Value.ToString().Replace(" %", "%").Replace("[%]", "%").Trim(), String) + "%", DevExpress.Data.Filtering.BinaryOperatorType.Like).ToString()
                         Else
@@ -523,7 +523,7 @@ Namespace Controls.Utils.afBandedGrid
             ElseIf TypeOf sender.Criteria Is DevExpress.Data.Filtering.FunctionOperator Then
                 Dim lvFunction As DevExpress.Data.Filtering.FunctionOperator = sender.Criteria
                 Dim lvColumn As DataColumn = CType(Me.DataSource, afDataObject).DataSource.Columns(lvFunction.Operands(0).ToString.Replace("[", "").Replace("]", ""))
-                If lvColumn IsNot Nothing And lvColumn.DataType.ToString() = "System.DateTime" Then
+                If lvColumn IsNot Nothing AndAlso lvColumn.DataType.ToString() = "System.DateTime" Then
                     lvFilterstring &= "(" + GetDateFilter(lvFunction.OperatorType, lvFunction.Operands(0).ToString()) + ")"
                 End If
             Else

@@ -360,7 +360,7 @@ Namespace Controls.Utils.afGrid
                             Dim filterColumn As DataColumn = CType(Me.DataSource, Data.afDataObject).DataSource.Columns(leftOperand.PropertyName)
                             ' Only DateTime columns turn a function on the right side into a
                             ' filter. For any other column type this operand adds no text.
-                            If Not filterColumn Is Nothing And filterColumn.DataType.ToString() = "System.DateTime" Then
+                            If Not filterColumn Is Nothing AndAlso filterColumn.DataType.ToString() = "System.DateTime" Then
                                 filterString &= GetBinaryFunctionFilter(leftOperand.PropertyName, rightFunction.OperatorType, operatorType)
                             End If
                             counter += 1
@@ -373,7 +373,7 @@ Namespace Controls.Utils.afGrid
                                 filterString &= " " & sender.Criteria.OperatorType.ToString() & " "
                             End If
                             Dim filterColumn As DataColumn = CType(Me.DataSource, Data.afDataObject).DataSource.Columns(leftOperand.PropertyName)
-                            If Not filterColumn Is Nothing And filterColumn.DataType.ToString() = "System.DateTime" Then
+                            If Not filterColumn Is Nothing AndAlso filterColumn.DataType.ToString() = "System.DateTime" Then
                                 If operatorType = BinaryOperatorType.Like Then
                                     ' A DateTime Like becomes a one-day half-open range: ">= D"
                                     ' and "< D+1". Both bounds are yyyyMMdd strings with the
@@ -385,9 +385,9 @@ Namespace Controls.Utils.afGrid
                                     ' dropped.
                                     filterString = filterString & leftOperand.PropertyName & GetOperator(operatorType) & "'" & DateTime.Parse(rightValue.Value.ToString().Replace("%", "")).ToString("yyyyMMdd") & "'"
                                 End If
-                            ElseIf Not filterColumn Is Nothing And filterColumn.DataType.ToString() = "System.Boolean" Then
+                            ElseIf Not filterColumn Is Nothing AndAlso filterColumn.DataType.ToString() = "System.Boolean" Then
                                 filterString &= leftOperand.PropertyName & GetOperator(operatorType) & "'" & Convert.ToString(rightValue.Value).Replace("'", "''") & "'"
-                            ElseIf Not filterColumn Is Nothing And filterColumn.DataType.ToString() = "System.Double" Then
+                            ElseIf Not filterColumn Is Nothing AndAlso filterColumn.DataType.ToString() = "System.Double" Then
                                 If operatorType = BinaryOperatorType.Like Then
                                     ' A numeric Like turns into equality, because GetOperator has
                                     ' no Like. Replace(",", ".") changes a decimal comma from the
@@ -397,13 +397,13 @@ Namespace Controls.Utils.afGrid
                                 Else
                                     filterString &= (leftOperand.PropertyName & GetOperator(operatorType) & Double.Parse(rightValue.Value.ToString().Replace("%", ""))).Replace(",", ".")
                                 End If
-                            ElseIf Not filterColumn Is Nothing And filterColumn.DataType.ToString() = "System.Decimal" Then
+                            ElseIf Not filterColumn Is Nothing AndAlso filterColumn.DataType.ToString() = "System.Decimal" Then
                                 If operatorType = BinaryOperatorType.Like Then
                                     filterString &= (leftOperand.PropertyName & GetOperator(BinaryOperatorType.Equal) & Decimal.Parse(rightValue.Value.ToString().Replace("%", ""))).Replace(",", ".")
                                 Else
                                     filterString &= (leftOperand.PropertyName & GetOperator(operatorType) & Decimal.Parse(rightValue.Value.ToString().Replace("%", ""))).Replace(",", ".")
                                 End If
-                            ElseIf Not filterColumn Is Nothing And filterColumn.DataType.ToString() = "System.Int32" Then
+                            ElseIf Not filterColumn Is Nothing AndAlso filterColumn.DataType.ToString() = "System.Int32" Then
                                 If operatorType = BinaryOperatorType.Like Then
                                     ' Int32 values have no decimal separator, so no comma
                                     ' replacement is needed here.
@@ -411,7 +411,7 @@ Namespace Controls.Utils.afGrid
                                 Else
                                     filterString = filterString & leftOperand.PropertyName & GetOperator(operatorType) & Integer.Parse(rightValue.Value.ToString().Replace("%", ""))
                                 End If
-                            ElseIf Not filterColumn Is Nothing And filterColumn.DataType.ToString() = "System.String" Then
+                            ElseIf Not filterColumn Is Nothing AndAlso filterColumn.DataType.ToString() = "System.String" Then
                                 If operatorType = BinaryOperatorType.Like Or operatorType = BinaryOperatorType.Like Then
                                     ' The value is re-wrapped in percent signs and written in
                                     ' criteria syntax. For example, "ab%" gives "[Name] Like
@@ -440,7 +440,7 @@ Namespace Controls.Utils.afGrid
                             ' stripped only to look up the DataColumn, and GetDateFilter receives
                             ' the bracketed text.
                             Dim filterColumn As DataColumn = CType(Me.DataSource, Data.afDataObject).DataSource.Columns(functionOp.Operands(0).ToString().Replace("[", "").Replace("]", ""))
-                            If Not filterColumn Is Nothing And filterColumn.DataType.ToString() = "System.DateTime" Then
+                            If Not filterColumn Is Nothing AndAlso filterColumn.DataType.ToString() = "System.DateTime" Then
                                 filterString = filterString & "(" & GetDateFilter(functionOp.OperatorType, functionOp.Operands(0).ToString()) & ")"
                             End If
                             counter += 1
@@ -469,7 +469,7 @@ Namespace Controls.Utils.afGrid
                                                 innerFilter &= " " & sender.Criteria.Operands(index).OperatorType.ToString() & " "
                                             End If
                                             Dim filterColumn As DataColumn = CType(Me.DataSource, Data.afDataObject).DataSource.Columns(leftOperand.PropertyName)
-                                            If Not filterColumn Is Nothing And filterColumn.DataType.ToString() = "System.DateTime" Then
+                                            If Not filterColumn Is Nothing AndAlso filterColumn.DataType.ToString() = "System.DateTime" Then
                                                 innerFilter &= GetBinaryFunctionFilter(leftOperand.PropertyName, rightFunction.OperatorType, operatorType)
                                             End If
                                             innerCounter += 1
@@ -482,7 +482,7 @@ Namespace Controls.Utils.afGrid
                                                 innerFilter &= " " & sender.Criteria.Operands(index).OperatorType.ToString() & " "
                                             End If
                                             Dim filterColumn As DataColumn = CType(Me.DataSource, Data.afDataObject).DataSource.Columns(leftOperand.PropertyName)
-                                            If Not filterColumn Is Nothing And filterColumn.DataType.ToString() = "System.DateTime" Then
+                                            If Not filterColumn Is Nothing AndAlso filterColumn.DataType.ToString() = "System.DateTime" Then
                                                 If operatorType = BinaryOperatorType.Like Then
                                                     ' Unlike the top level, a DateTime Like inside a
                                                     ' nested group becomes an equality on the day
@@ -506,7 +506,7 @@ Namespace Controls.Utils.afGrid
                                                 innerFilter &= " " & sender.Criteria.Operands(index).OperatorType.ToString() & " "
                                             End If
                                             Dim filterColumn As DataColumn = CType(Me.DataSource, Data.afDataObject).DataSource.Columns(functionOp.Operands(0).ToString().Replace("[", "").Replace("]", ""))
-                                            If Not filterColumn Is Nothing And filterColumn.DataType.ToString() = "System.DateTime" Then
+                                            If Not filterColumn Is Nothing AndAlso filterColumn.DataType.ToString() = "System.DateTime" Then
                                                 innerFilter = innerFilter & "(" & GetDateFilter(functionOp.OperatorType, functionOp.Operands(0).ToString()) & ")"
                                             End If
                                             innerCounter += 1
@@ -536,7 +536,7 @@ Namespace Controls.Utils.afGrid
                         Exit Sub
                     End If
                     Dim filterColumn As DataColumn = CType(Me.DataSource, Data.afDataObject).DataSource.Columns(leftOperand.PropertyName)
-                    If Not filterColumn Is Nothing And filterColumn.DataType.ToString() = "System.DateTime" Then
+                    If Not filterColumn Is Nothing AndAlso filterColumn.DataType.ToString() = "System.DateTime" Then
                         filterString = GetBinaryFunctionFilter(leftOperand.PropertyName, rightFunction.OperatorType, operatorType)
                     End If
                 Else
@@ -548,33 +548,33 @@ Namespace Controls.Utils.afGrid
                         Exit Sub
                     End If
                     Dim filterColumn As DataColumn = CType(Me.DataSource, Data.afDataObject).DataSource.Columns(leftOperand.PropertyName)
-                    If Not filterColumn Is Nothing And filterColumn.DataType.ToString() = "System.DateTime" Then
+                    If Not filterColumn Is Nothing AndAlso filterColumn.DataType.ToString() = "System.DateTime" Then
                         If operatorType = BinaryOperatorType.Like Then
                             filterString = "(" & leftOperand.PropertyName & " >= '" & DateTime.Parse(rightValue.Value.ToString().Replace("%", "")).ToString("yyyyMMdd") & "' AND " & leftOperand.PropertyName & " < '" & DateTime.Parse(rightValue.Value.ToString().Replace("%", "")).AddDays(1).ToString("yyyyMMdd") & "')"
                         Else
                             filterString = leftOperand.PropertyName & GetOperator(operatorType) & "'" & DateTime.Parse(rightValue.Value.ToString().Replace("%", "")).ToString("yyyyMMdd") & "'"
                         End If
-                    ElseIf Not filterColumn Is Nothing And filterColumn.DataType.ToString() = "System.Boolean" Then
+                    ElseIf Not filterColumn Is Nothing AndAlso filterColumn.DataType.ToString() = "System.Boolean" Then
                         filterString &= leftOperand.PropertyName & GetOperator(operatorType) & "'" & Convert.ToString(rightValue.Value).Replace("'", "''") & "'"
-                    ElseIf Not filterColumn Is Nothing And filterColumn.DataType.ToString() = "System.Decimal" Then
+                    ElseIf Not filterColumn Is Nothing AndAlso filterColumn.DataType.ToString() = "System.Decimal" Then
                         If operatorType = BinaryOperatorType.Like Then
                             filterString &= (leftOperand.PropertyName & GetOperator(BinaryOperatorType.Equal) & Decimal.Parse(rightValue.Value.ToString().Replace("%", ""), System.Globalization.NumberStyles.Any)).Replace(",", ".")
                         Else
                             filterString &= (leftOperand.PropertyName & GetOperator(operatorType) & Decimal.Parse(rightValue.Value.ToString().Replace("%", ""), System.Globalization.NumberStyles.Any)).Replace(",", ".")
                         End If
-                    ElseIf Not filterColumn Is Nothing And filterColumn.DataType.ToString() = "System.Double" Then
+                    ElseIf Not filterColumn Is Nothing AndAlso filterColumn.DataType.ToString() = "System.Double" Then
                         If operatorType = BinaryOperatorType.Like Then
                             filterString &= New BinaryOperator(leftOperand.PropertyName, Double.Parse(rightValue.Value.ToString().Replace("%", "")), BinaryOperatorType.Equal).ToString().Replace(",", ".")
                         Else
                             filterString &= (leftOperand.PropertyName & GetOperator(operatorType) & Double.Parse(rightValue.Value.ToString().Replace("%", ""))).Replace(",", ".")
                         End If
-                    ElseIf Not filterColumn Is Nothing And filterColumn.DataType.ToString() = "System.Int32" Then
+                    ElseIf Not filterColumn Is Nothing AndAlso filterColumn.DataType.ToString() = "System.Int32" Then
                         If operatorType = BinaryOperatorType.Like Then
                             filterString &= New BinaryOperator(leftOperand.PropertyName, Integer.Parse(rightValue.Value.ToString().Replace("%", "")), BinaryOperatorType.Equal).ToString()
                         Else
                             filterString = filterString & leftOperand.PropertyName & GetOperator(operatorType) & Integer.Parse(rightValue.Value.ToString().Replace("%", ""))
                         End If
-                    ElseIf Not filterColumn Is Nothing And filterColumn.DataType.ToString() = "System.String" Then
+                    ElseIf Not filterColumn Is Nothing AndAlso filterColumn.DataType.ToString() = "System.String" Then
                         If operatorType = BinaryOperatorType.Like Or operatorType = BinaryOperatorType.Like Then
                             ' Here only a leading percent is added. "ab%" gives "%ab%", but "ab"
                             ' gives "%ab".
@@ -589,7 +589,7 @@ Namespace Controls.Utils.afGrid
             ElseIf TypeOf sender.Criteria Is FunctionOperator Then
                 Dim functionOp As FunctionOperator = sender.Criteria
                 Dim filterColumn As DataColumn = CType(Me.DataSource, Data.afDataObject).DataSource.Columns(functionOp.Operands(0).ToString().Replace("[", "").Replace("]", ""))
-                If Not filterColumn Is Nothing And filterColumn.DataType.ToString() = "System.DateTime" Then
+                If Not filterColumn Is Nothing AndAlso filterColumn.DataType.ToString() = "System.DateTime" Then
                     filterString = filterString & "(" & GetDateFilter(functionOp.OperatorType, functionOp.Operands(0).ToString()) & ")"
                 End If
             Else

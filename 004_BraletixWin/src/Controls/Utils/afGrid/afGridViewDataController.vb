@@ -181,7 +181,7 @@ Namespace Controls.Utils.afGrid
                             ' The column is found by the criteria property name. Function
                             ' conditions are translated only for DateTime columns.
                             Dim rField As DataColumn = CType(pDataSource.DataSource.Columns(rOperandProperty.PropertyName), DataColumn)
-                            If Not rField Is Nothing And rField.DataType.ToString = "System.DateTime" Then
+                            If Not rField Is Nothing AndAlso rField.DataType.ToString = "System.DateTime" Then
                                 rQuery &= GetBinaryFunctionFilter(rOperandProperty.PropertyName, rFunctionOperator.OperatorType, rBinaryOperatorType)
                             End If
                             rMulti += 1
@@ -195,7 +195,7 @@ Namespace Controls.Utils.afGrid
                                 rQuery &= " " & rGroupOperator.OperatorType.ToString & " "
                             End If
                             Dim rField As DataColumn = CType(pDataSource.DataSource.Columns(rOperandProperty.PropertyName), DataColumn)
-                            If Not rField Is Nothing And rField.DataType.ToString = "System.DateTime" Then
+                            If Not rField Is Nothing AndAlso rField.DataType.ToString = "System.DateTime" Then
                                 If rBinaryOperatorType = BinaryOperatorType.Like Then
                                     ' A Like on a date becomes a half-open one-day range. The
                                     ' parsed day is included and the next day is excluded, both
@@ -207,11 +207,11 @@ Namespace Controls.Utils.afGrid
                                     ' yyyyMMdd text.
                                     rQuery &= rOperandProperty.PropertyName & GetOperator(CType(rBinaryOperatorType, BinaryOperatorType)) & "'" & System.DateTime.Parse(rOperandValue.Value.ToString.Replace("%", "")).ToString("yyyyMMdd") & "'"
                                 End If
-                            ElseIf Not rField Is Nothing And rField.DataType.ToString = "System.Boolean" Then
+                            ElseIf Not rField Is Nothing AndAlso rField.DataType.ToString = "System.Boolean" Then
                                 ' Boolean values are compared as quoted text, with single quotes
                                 ' doubled. True gives "Col='True'".
                                 rQuery &= rOperandProperty.PropertyName + GetOperator(CType(rBinaryOperatorType, BinaryOperatorType)) & "'" & Convert.ToString(rOperandValue.Value).Replace("'", "''") & "'"
-                            ElseIf Not rField Is Nothing And rField.DataType.ToString = "System.Double" Then
+                            ElseIf Not rField Is Nothing AndAlso rField.DataType.ToString = "System.Double" Then
                                 If rBinaryOperatorType = BinaryOperatorType.Like Then
                                     ' A Like on a number becomes an equality. The number is
                                     ' written in the current culture and then every comma in the
@@ -221,13 +221,13 @@ Namespace Controls.Utils.afGrid
                                 Else
                                     rQuery &= (rOperandProperty.PropertyName & GetOperator(CType(rBinaryOperatorType, BinaryOperatorType)) & Double.Parse(rOperandValue.Value.ToString.Replace("%", ""))).Replace(",", ".")
                                 End If
-                            ElseIf Not rField Is Nothing And rField.DataType.ToString = "System.Decimal" Then
+                            ElseIf Not rField Is Nothing AndAlso rField.DataType.ToString = "System.Decimal" Then
                                 If rBinaryOperatorType = BinaryOperatorType.Like Then
                                     rQuery &= (rOperandProperty.PropertyName & GetOperator(BinaryOperatorType.Equal) & Decimal.Parse(rOperandValue.Value.ToString.Replace("%", ""))).Replace(",", ".")
                                 Else
                                     rQuery &= (rOperandProperty.PropertyName & GetOperator(CType(rBinaryOperatorType, BinaryOperatorType)) & Decimal.Parse(rOperandValue.Value.ToString.Replace("%", ""))).Replace(",", ".")
                                 End If
-                            ElseIf Not rField Is Nothing And rField.DataType.ToString = "System.Int32" Then
+                            ElseIf Not rField Is Nothing AndAlso rField.DataType.ToString = "System.Int32" Then
                                 If rBinaryOperatorType = BinaryOperatorType.Like Then
                                     ' Integers need no separator handling, so no comma replacement
                                     ' is applied here.
@@ -235,7 +235,7 @@ Namespace Controls.Utils.afGrid
                                 Else
                                     rQuery &= rOperandProperty.PropertyName & GetOperator(CType(rBinaryOperatorType, BinaryOperatorType)) & Integer.Parse(rOperandValue.Value.ToString.Replace("%", ""))
                                 End If
-                            ElseIf Not rField Is Nothing And rField.DataType.ToString = "System.String" Then
+                            ElseIf Not rField Is Nothing AndAlso rField.DataType.ToString = "System.String" Then
                                 If rBinaryOperatorType = BinaryOperatorType.Like Or rBinaryOperatorType = BinaryOperatorType.Like Then
                                     ' Inside a group, a Like on a string gets a leading % only. "
                                     ' %" is collapsed and "[%]" becomes a plain %. The clause is
@@ -263,7 +263,7 @@ Namespace Controls.Utils.afGrid
                         ' removed, so "[Col]" is looked up as Col. GetDateFilter still receives
                         ' the bracketed text.
                         Dim rField As DataColumn = CType(pDataSource.DataSource.Columns(rFunctionOperator.Operands(0).ToString.Replace("[", "").Replace("]", "")), DataColumn)
-                        If Not rField Is Nothing And rField.DataType.ToString = "System.DateTime" Then
+                        If Not rField Is Nothing AndAlso rField.DataType.ToString = "System.DateTime" Then
                             rQuery &= "(" & GetDateFilter(rFunctionOperator.OperatorType, rFunctionOperator.Operands(0).ToString) & ")"
                         End If
                         rMulti += 1
@@ -296,7 +296,7 @@ Namespace Controls.Utils.afGrid
                                             rQueryTemp &= " " & CType(rGroupOperator.Operands(i), GroupOperator).OperatorType.ToString & " "
                                         End If
                                         Dim rField As DataColumn = CType(pDataSource.DataSource.Columns(rOperandProperty.PropertyName), DataColumn)
-                                        If Not rField Is Nothing And rField.DataType.ToString = "System.DateTime" Then
+                                        If Not rField Is Nothing AndAlso rField.DataType.ToString = "System.DateTime" Then
                                             rQueryTemp &= GetBinaryFunctionFilter(rOperandProperty.PropertyName, rFunctionOperator.OperatorType, rBinaryOperatorType)
                                         End If
                                         rMulti2 += 1
@@ -310,7 +310,7 @@ Namespace Controls.Utils.afGrid
                                             rQueryTemp &= " " & CType(rGroupOperator.Operands(i), GroupOperator).OperatorType.ToString & " "
                                         End If
                                         Dim rField As DataColumn = CType(pDataSource.DataSource.Columns(rOperandProperty.PropertyName), DataColumn)
-                                        If Not rField Is Nothing And rField.DataType.ToString = "System.DateTime" Then
+                                        If Not rField Is Nothing AndAlso rField.DataType.ToString = "System.DateTime" Then
                                             If rBinaryOperatorType = BinaryOperatorType.Like Then
                                                 rQueryTemp &= "(" & rOperandProperty.PropertyName & " >= '" & System.DateTime.Parse(rOperandValue.Value.ToString.Replace("%", "")).ToString("yyyyMMdd") & "' AND " & rOperandProperty.PropertyName & " < '" & System.DateTime.Parse(rOperandValue.Value.ToString.Replace("%", "")).AddDays(1).ToString("yyyyMMdd") & "')"
                                             Else
@@ -331,7 +331,7 @@ Namespace Controls.Utils.afGrid
                                             rQueryTemp &= " " & CType(rGroupOperator.Operands(i), GroupOperator).OperatorType.ToString & " "
                                         End If
                                         Dim rField As DataColumn = CType(pDataSource.DataSource.Columns(rFunctionOperator.Operands(0).ToString.Replace("[", "").Replace("]", "")), DataColumn)
-                                        If Not rField Is Nothing And rField.DataType.ToString = "System.DateTime" Then
+                                        If Not rField Is Nothing AndAlso rField.DataType.ToString = "System.DateTime" Then
                                             rQueryTemp &= "(" & GetDateFilter(rFunctionOperator.OperatorType, rFunctionOperator.Operands(0).ToString) & ")"
                                         End If
                                         rMulti2 += 1
@@ -361,7 +361,7 @@ Namespace Controls.Utils.afGrid
                         Return ""
                     End If
                     Dim rField As DataColumn = CType(pDataSource.DataSource.Columns(rOperandProperty.PropertyName), DataColumn)
-                    If Not rField Is Nothing And rField.DataType.ToString = "System.DateTime" Then
+                    If Not rField Is Nothing AndAlso rField.DataType.ToString = "System.DateTime" Then
                         rQuery = GetBinaryFunctionFilter(rOperandProperty.PropertyName, rFunctionOperator.OperatorType, rBinaryOperatorType)
                     End If
                 Else
@@ -373,13 +373,13 @@ Namespace Controls.Utils.afGrid
                         Return ""
                     End If
                     Dim rField As DataColumn = CType(pDataSource.DataSource.Columns(rOperandProperty.PropertyName), DataColumn)
-                    If Not rField Is Nothing And rField.DataType.ToString = "System.DateTime" Then
+                    If Not rField Is Nothing AndAlso rField.DataType.ToString = "System.DateTime" Then
                         ' A single date condition always uses "=" against the yyyyMMdd text,
                         ' whatever its operator.
                         rQuery = rOperandProperty.PropertyName & " = '" & System.DateTime.Parse(rOperandValue.Value.ToString.Replace("%", "")).ToString("yyyyMMdd") & "'"
-                    ElseIf Not rField Is Nothing And rField.DataType.ToString = "System.Boolean" Then
+                    ElseIf Not rField Is Nothing AndAlso rField.DataType.ToString = "System.Boolean" Then
                         rQuery &= rOperandProperty.PropertyName + GetOperator(CType(rBinaryOperatorType, BinaryOperatorType)) & "'" & Convert.ToString(rOperandValue.Value).Replace("'", "''") & "'"
-                    ElseIf Not rField Is Nothing And rField.DataType.ToString = "System.Decimal" Then
+                    ElseIf Not rField Is Nothing AndAlso rField.DataType.ToString = "System.Decimal" Then
                         If rBinaryOperatorType = BinaryOperatorType.Like Then
                             ' Here the Decimal parse uses NumberStyles.Any, so currency symbols
                             ' and group separators are accepted before the comma-to-dot step.
@@ -387,19 +387,19 @@ Namespace Controls.Utils.afGrid
                         Else
                             rQuery &= (rOperandProperty.PropertyName & GetOperator(CType(rBinaryOperatorType, BinaryOperatorType)) & Decimal.Parse(rOperandValue.Value.ToString.Replace("%", ""), System.Globalization.NumberStyles.Any)).Replace(",", ".")
                         End If
-                    ElseIf Not rField Is Nothing And rField.DataType.ToString = "System.Double" Then
+                    ElseIf Not rField Is Nothing AndAlso rField.DataType.ToString = "System.Double" Then
                         If rBinaryOperatorType = BinaryOperatorType.Like Then
                             rQuery &= (rOperandProperty.PropertyName & GetOperator(BinaryOperatorType.Equal) & Double.Parse(rOperandValue.Value.ToString.Replace("%", ""))).Replace(",", ".")
                         Else
                             rQuery &= (rOperandProperty.PropertyName & GetOperator(CType(rBinaryOperatorType, BinaryOperatorType)) & Double.Parse(rOperandValue.Value.ToString.Replace("%", ""))).Replace(",", ".")
                         End If
-                    ElseIf Not rField Is Nothing And rField.DataType.ToString = "System.Int32" Then
+                    ElseIf Not rField Is Nothing AndAlso rField.DataType.ToString = "System.Int32" Then
                         If rBinaryOperatorType = BinaryOperatorType.Like Then
                             rQuery &= rOperandProperty.PropertyName & GetOperator(BinaryOperatorType.Equal) & Integer.Parse(rOperandValue.Value.ToString.Replace("%", ""))
                         Else
                             rQuery &= rOperandProperty.PropertyName & GetOperator(CType(rBinaryOperatorType, BinaryOperatorType)) & Integer.Parse(rOperandValue.Value.ToString.Replace("%", ""))
                         End If
-                    ElseIf Not rField Is Nothing And rField.DataType.ToString = "System.String" Then
+                    ElseIf Not rField Is Nothing AndAlso rField.DataType.ToString = "System.String" Then
                         If rBinaryOperatorType = BinaryOperatorType.Like Or rBinaryOperatorType = BinaryOperatorType.Like Then
                             ' As a single condition, a Like on a string gets % on both sides.
                             rQuery &= New BinaryOperator(rOperandProperty.PropertyName, "%" & rOperandValue.Value.ToString.Replace(" %", "%").Replace("[%]", "%").Trim() & "%", BinaryOperatorType.Like).ToString()
@@ -417,7 +417,7 @@ Namespace Controls.Utils.afGrid
                 Dim rFunctionOperator As FunctionOperator = CType(pFilterCriteria, FunctionOperator)
                 Dim rffOp As FunctionOperator = rFunctionOperator
                 Dim rField As DataColumn = CType(pDataSource.DataSource.Columns(rffOp.Operands(0).ToString.Replace("[", "").Replace("]", "")), DataColumn)
-                If Not rField Is Nothing And rField.DataType.ToString = "System.DateTime" Then
+                If Not rField Is Nothing AndAlso rField.DataType.ToString = "System.DateTime" Then
                     rQuery &= "(" & GetDateFilter(rffOp.OperatorType, rffOp.Operands(0).ToString) & ")"
                 End If
             Else

@@ -203,7 +203,7 @@ Namespace Controls.Utils.afImageCollection
             For Each pSup As String In IO.Directory.GetDirectories(gIconsFolder)
                 ' Only the last path segment is kept, because LoadImages appends it to
                 ' gIconsFolder.
-                cFolderList.Items.Add(pSup.Split("\")(pSup.Split("\").Length - 1))
+                cFolderList.Items.Add(Path.GetFileName(pSup))
             Next
             gLoadingFolder = False
         End Sub
@@ -220,7 +220,7 @@ Namespace Controls.Utils.afImageCollection
                     ' control folder and the library folder.
                     gIconsFolder = String.Join(Path.DirectorySeparatorChar, pPath, UserSession.Service.Name, "Libraries/CR3 Icons/")
                 Else
-                    gIconsFolder = Path.Combine(pPath, "Libraries\CR3 Icons\")
+                    gIconsFolder = Path.Combine(pPath, "Libraries/CR3 Icons/")
                 End If
             End Using
         End Sub
