@@ -1356,7 +1356,13 @@ namespace DevExpress.XtraEditors
         public FilterControl()
         {
             Controls.Add(box);
-            box.TextChanged += (s, e) => { if (!syncing) FilterChanged?.Invoke(this, new Filtering.FilterChangedEventArgs(Filtering.FilterChangedAction.ValueChanged, null)); };
+            // Typing in a clause changes that clause's value; other typing rebuilds the filter.
+            box.TextChanged += (s, e) =>
+            {
+                if (syncing) return;
+                var node = CurrentClause();
+                FilterChanged?.Invoke(this, new Filtering.FilterChangedEventArgs(node == null ? Filtering.FilterChangedAction.RebuildWholeTree : Filtering.FilterChangedAction.ValueChanged, node));
+            };
             // Right-click offers the filter columns by caption; a pick inserts "[FieldName] = " at the caret.
             var m = box.ContextMenu = viewInfo.columnMenu = new ContextMenu();
             m.Popup += (s, e) =>
@@ -1364,6 +1370,16 @@ namespace DevExpress.XtraEditors
                 if (m.MenuItems.Count == 0)
                     foreach (var c in columns) { var col = c; m.MenuItems.Add(c.ColumnCaption ?? c.FieldName, (o, a) => box.SelectedText = "[" + col.FieldName + "] = "); }
             };
+        }
+        /// <summary>The clause of a filter column that the caret stands in: the last "[Field]" before it.</summary>
+        Filtering.ClauseNode CurrentClause()
+        {
+            string t = box.Text.Substring(0, Math.Min(box.SelectionStart, box.Text.Length));
+            int open = t.LastIndexOf('['), close = open < 0 ? -1 : t.IndexOf(']', open);
+            if (close < 0) return null;
+            string field = t.Substring(open + 1, close - open - 1);
+            foreach (var c in columns) if (c.FieldName == field) return new Filtering.ClauseNode { FirstOperand = new DevExpress.Data.Filtering.OperandProperty(field) };
+            return null;
         }
         public Filtering.FilterColumnCollection FilterColumns { get { return columns; } }
         public Filtering.FilterControlViewInfo FilterViewInfo { get { return viewInfo; } }
