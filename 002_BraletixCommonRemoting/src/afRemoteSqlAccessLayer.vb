@@ -220,7 +220,7 @@ Public Class afRemoteSqlAccessLayer
     ''' distinct or aggregated), TOP for a limit of 0 or more, the where clause, the user's
     ''' filter and the master-child keys, GROUP BY and ORDER BY.
     ''' </summary>
-    Friend Shared Function BuildSelect(ByVal pRecordSource As afRecordSource, ByVal pCommand As SqlCommand, ByVal pMaxRecords As Integer, Optional ByVal pExtraCondition As String = Nothing) As String
+    Private Shared Function BuildSelect(ByVal pRecordSource As afRecordSource, ByVal pCommand As SqlCommand, ByVal pMaxRecords As Integer, Optional ByVal pExtraCondition As String = Nothing) As String
         Dim lSql As New StringBuilder("SELECT ")
         If pRecordSource.DistinctRows Then lSql.Append("DISTINCT ")
         If pMaxRecords >= 0 Then lSql.Append("TOP (" & pMaxRecords & ") ")

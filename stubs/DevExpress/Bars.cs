@@ -58,7 +58,6 @@ namespace DevExpress.XtraBars
         public bool Enabled { get { return enabled; } set { enabled = value; Refresh(); } }
         public BarItemVisibility Visibility { get { return visibility; } set { visibility = value; Refresh(); } }
         public Image Glyph { get { return glyph; } set { glyph = value; Refresh(); } }
-        public Image LargeGlyph { get; set; }
         public int ImageIndex { get { return imageIndex; } set { imageIndex = value; Refresh(); } }
         public int LargeImageIndex { get; set; }
         public int Id { get; set; }
@@ -143,7 +142,6 @@ namespace DevExpress.XtraBars
         public bool AllowAllUp { get; set; }
         public int GroupIndex { get; set; }
         public object DropDownControl { get; set; }
-        public bool ActAsDropDown { get; set; }
         internal override void OnClick(BarItemLink link)
         {
             if (buttonStyle == BarButtonStyle.Check || buttonStyle == BarButtonStyle.CheckDropDown)
@@ -189,7 +187,6 @@ namespace DevExpress.XtraBars
         public BarStaticItemSize AutoSize { get; set; }
         public int Width { get; set; }
         public StringAlignment TextAlignment { get; set; }
-        public bool LeftIndent { get; set; }
         internal override ToolStripItem CreateView(BarItemLink link, bool inMenu)
         {
             var l = new ToolStripStatusLabel { Spring = AutoSize == BarStaticItemSize.Spring, TextAlign = ContentAlignment.MiddleLeft };
@@ -342,9 +339,6 @@ namespace DevExpress.XtraBars
         public bool AllowRename { get; set; }
         public bool AllowQuickCustomization { get; set; } = true;
         public bool DrawDragBorder { get; set; } = true;
-        public bool DrawSizeGrip { get; set; }
-        public bool DisableClose { get; set; }
-        public bool DisableCustomization { get; set; }
     }
 
     /// <summary>A toolbar, main menu or status bar; shown by a CustomBarControl (field barControl).</summary>
@@ -367,7 +361,6 @@ namespace DevExpress.XtraBars
         public int DockCol { get; set; }
         public int DockRow { get; set; }
         public Point FloatLocation { get; set; }
-        public Size FloatSize { get; set; }
         public OptionsBar OptionsBar { get { return optionsBar; } }
         public LinksInfo LinksPersistInfo { get { return linksPersistInfo; } }
         public BarItemLinkCollection ItemLinks { get { return itemLinks; } }
@@ -478,7 +471,6 @@ namespace DevExpress.XtraBars
         public bool AllowQuickCustomization { get; set; } = true;
         public bool AllowShowToolbarsPopup { get; set; } = true;
         public bool AllowMoveBarOnToolbar { get; set; } = true;
-        public bool ShowFullMenus { get; set; }
         public object Controller { get; set; }
         public Control Form
         {
@@ -560,7 +552,6 @@ namespace DevExpress.XtraBars
             return itemLinks.Add(item);
         }
         public void AddItems(BarItem[] items) { foreach (var i in items) AddItem(i); }
-        public void ClearLinks() { itemLinks.Clear(); }
         /// <summary>Shows the menu at the mouse (the caller passes where it was clicked).</summary>
         public void ShowPopup(Point point)
         {

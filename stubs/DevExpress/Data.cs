@@ -72,7 +72,6 @@ namespace DevExpress.Data
     }
 
     /// <summary>The view a data controller serves.</summary>
-    public interface IDataControllerData { }
 
     public abstract class BaseGridController : IDisposable
     {
@@ -229,7 +228,6 @@ namespace DevExpress.Data
             try { DoSortRows(); if (GroupCount > 0) DoGroupColumn(sortInfo, new GroupRowInfoCollection(), 0, visibleRows.Count, null); }
             finally { inSortPass = false; }
         }
-        internal void RunRefresh() { DoRefresh(true); }
 
         public virtual void Dispose() { DataSource = null; }
     }

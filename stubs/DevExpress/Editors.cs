@@ -71,11 +71,8 @@ namespace DevExpress.XtraEditors
             get { return autoSizeMode; }
             set { autoSizeMode = value; AutoSize = value == LabelAutoSizeMode.Default || value == LabelAutoSizeMode.Horizontal; }
         }
-        public bool LineVisible { get; set; }
-        public bool AllowHtmlString { get; set; }
         public BorderStyles BorderStyle { get; set; }
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
-        public HorzAlignment ImageAlignToText { get; set; }
         protected override void OnTextChanged(EventArgs e)
         {
             base.OnTextChanged(e);
@@ -164,7 +161,6 @@ namespace DevExpress.XtraEditors
         readonly AppearanceObject appearance = new AppearanceObject();
         public GroupControl() { appearance.Bind(this); }
         public AppearanceObject Appearance { get { return appearance; } }
-        public AppearanceObject AppearanceCaption { get; } = new AppearanceObject();
         public bool ShowCaption { get; set; } = true;
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
         public void BeginInit() { }
@@ -330,7 +326,6 @@ namespace DevExpress.XtraEditors
         }
         public object OldEditValue { get { return oldEditValue; } }
         public bool IsModified { get; set; }
-        public virtual bool IsEditorActive { get { return ContainsFocus; } }
 
         /// <summary>Shows EditValue in the hosted control.</summary>
         internal virtual void UpdateDisplay() { }
@@ -368,7 +363,6 @@ namespace DevExpress.XtraEditors
         public object MenuManager { get; set; }
         public BorderStyles BorderStyle { get; set; }
         public virtual void SelectAll() { }
-        public virtual bool DoValidate() { return true; }
         public void SendKey(object message, KeyEventArgs e) { }
         public virtual void Reset() { EditValue = null; }
 
@@ -461,7 +455,6 @@ namespace DevExpress.XtraEditors
         public void Undo() { Box.Undo(); }
         public void DeselectAll() { Box.DeselectAll(); }
         public bool CanUndo { get { return Box.CanUndo; } }
-        public int MaskBoxLength { get { return Box.TextLength; } }
     }
 
     public class MemoEdit : TextEdit
@@ -566,7 +559,6 @@ namespace DevExpress.XtraEditors
             Properties.RaisePopup(this, EventArgs.Empty);
         }
         public virtual void ClosePopup() { OnPopupClosed(PopupCloseMode.Normal); }
-        public void CancelPopup() { OnPopupClosed(PopupCloseMode.Cancel); }
         internal void OnPopupClosed(PopupCloseMode mode)
         {
             var cu = new CloseUpEventArgs(EditValue, true, mode);
@@ -815,7 +807,6 @@ namespace DevExpress.XtraEditors
             return pd == null ? null : pd.GetValue(row);
         }
         public object GetSelectedDataRow() { return Combo != null && Combo.SelectedIndex >= 0 ? rows[Combo.SelectedIndex] : null; }
-        public object GetColumnValue(string fieldName) { return FieldOf(GetSelectedDataRow(), fieldName); }
         internal override void UpdateDisplay()
         {
             var c = Combo; if (c == null) return;
@@ -853,7 +844,6 @@ namespace DevExpress.XtraEditors
         }
         public override void ShowPopup() { base.ShowPopup(); if (Combo != null) Combo.DroppedDown = true; }
         public override void ClosePopup() { if (Combo != null) Combo.DroppedDown = false; }
-        public int ItemIndex { get { return Combo != null ? Combo.SelectedIndex : -1; } set { EditValue = ValueOf(value); } }
     }
 
     public class LookUpEdit : LookUpEditBase
@@ -1090,7 +1080,6 @@ namespace DevExpress.XtraEditors
         internal override Control CreateInnerControl() { return new ProgressBar(); }
         public int Position { get { return EditValue == null ? 0 : Convert.ToInt32(EditValue); } set { EditValue = value; } }
         public void Increment(int value) { Position += value; }
-        public void PerformStep() { Position += Properties.Step; }
         internal override void OnPropertiesChanged()
         {
             base.OnPropertiesChanged();
@@ -1113,16 +1102,9 @@ namespace DevExpress.XtraEditors
         public int ItemCount { get { return base.Items.Count; } }
         public AppearanceObject Appearance { get { return appearance; } }
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
-        public bool HotTrackItems { get; set; }
         public new BorderStyles BorderStyle { get; set; }
         public object GetItem(int index) { return index >= 0 && index < base.Items.Count ? base.Items[index] : null; }
         public string GetItemText(int index) { return GetItemText(GetItem(index)); }
-        public object GetItemValue(int index)
-        {
-            var it = GetItem(index);
-            if (DataSource != null && !string.IsNullOrEmpty(ValueMember)) return LookUpEditBase.FieldOf(it, ValueMember);
-            return it;
-        }
         public void BeginInit() { }
         public void EndInit() { }
         // With SelectionMode None nothing is selected, and selecting (or clearing) is a no-op, not an error.
@@ -1385,8 +1367,6 @@ namespace DevExpress.XtraEditors
         public Filtering.FilterControlViewInfo FilterViewInfo { get { return viewInfo; } }
         public object SourceControl { get; set; }
         public BorderStyles BorderStyle { get; set; }
-        public bool ShowOperandTypeIcon { get; set; }
-        public bool ShowGroupCommandsIcon { get; set; }
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
         public string FilterString
         {
@@ -1457,7 +1437,6 @@ namespace DevExpress.XtraEditors.Controls
     public enum StyleIndeterminate { Unchecked, Checked, Grayed, Inactive }
     public enum EditValueChangedFiringMode { Default, Buffered }
     public enum PopupCloseMode { Normal, Cancel, Immediate, ButtonClick, CloseUpKey }
-    public enum CheckStyles { Standard, Radio }
 
     public class ChangingEventArgs : CancelEventArgs
     {

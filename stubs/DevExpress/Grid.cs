@@ -173,7 +173,6 @@ namespace DevExpress.XtraGrid
             }
         }
         public BaseView DefaultView { get { return mainView; } }
-        public BaseView FocusedView { get { return mainView; } set { } }
         public object DataSource
         {
             get { return dataSource; }
@@ -188,8 +187,6 @@ namespace DevExpress.XtraGrid
         public RepositoryItemCollection RepositoryItems { get; } = new RepositoryItemCollection();
         public object MenuManager { get; set; }
         public bool ServerMode { get; set; }
-        public bool UseEmbeddedNavigator { get; set; }
-        public bool ShowOnlyPredefinedDetails { get; set; }
         public DevExpress.LookAndFeel.UserLookAndFeel LookAndFeel { get; } = new DevExpress.LookAndFeel.UserLookAndFeel();
         public bool IsLoading { get { return initCount > 0; } }
         public void BeginInit() { initCount++; }
@@ -282,11 +279,9 @@ namespace DevExpress.XtraGrid.Columns
         public bool ReadOnly { get; set; }
         public bool AllowFocus { get; set; } = true;
         public bool FixedWidth { get; set; }
-        public bool AllowSize { get; set; } = true;
         public bool AllowMove { get; set; } = true;
         public DefaultBoolean AllowSort { get; set; } = DefaultBoolean.Default;
         public DefaultBoolean AllowGroup { get; set; } = DefaultBoolean.Default;
-        public bool ShowInCustomizationForm { get; set; } = true;
     }
     public class OptionsColumnFilter
     {
@@ -309,7 +304,6 @@ namespace DevExpress.XtraGrid.Columns
         public string FieldName { get { return fieldName; } set { fieldName = value; view?.LayoutChanged(); } }
         public string Caption { get { return caption; } set { caption = value; view?.LayoutChanged(); } }
         public string Name { get { return name ?? Site?.Name ?? ("col" + fieldName); } set { name = value; } }
-        public string CustomizationCaption { get; set; }
         public bool Visible
         {
             get { return visible; }
@@ -333,7 +327,6 @@ namespace DevExpress.XtraGrid.Columns
         }
         public int Width { get { return width; } set { width = value; view?.LayoutChanged(); } }
         public int MinWidth { get; set; } = 20;
-        public int MaxWidth { get; set; }
         public object Tag { get; set; }
         public bool ReadOnly { get { return OptionsColumn.ReadOnly; } }
         public int ColumnHandle { get { return view == null ? -1 : view.ColumnHandleOf(this); } }
@@ -344,11 +337,9 @@ namespace DevExpress.XtraGrid.Columns
             get { var s = view?.SortInfo.FirstOrDefault(i => i.Column == this); return s == null ? ColumnSortOrder.None : s.SortOrder; }
             set { view?.SetColumnSort(this, value); }
         }
-        public int SortIndex { get { return view == null ? -1 : view.SortInfo.IndexOf(view.SortInfo.FirstOrDefault(i => i.Column == this)); } }
         public ColumnSortMode SortMode { get; set; }
         public int GroupIndex { get; set; } = -1;
         public DevExpress.Data.UnboundColumnType UnboundType { get; set; }
-        public string UnboundExpression { get; set; }
         public RepositoryItem ColumnEdit
         {
             get { return columnEdit; }
@@ -369,7 +360,6 @@ namespace DevExpress.XtraGrid.Columns
         public AppearanceObject AppearanceHeader { get; } = new AppearanceObject();
         public FormatInfo DisplayFormat { get; } = new FormatInfo();
         public string ToolTip { get; set; }
-        public string FilterInfoText { get; set; }
         public object FilterInfo { get; set; }
         public SummaryItemType SummaryType { get; set; }
         public string GetTextCaption() { return string.IsNullOrEmpty(caption) ? SplitName(fieldName) : caption; }
@@ -437,7 +427,6 @@ namespace DevExpress.XtraGrid.Columns
 namespace DevExpress.XtraGrid.Views.Base
 {
     public enum ShowFilterPanelMode { Default, ShowAlways, Never }
-    public enum ColumnViewState { Normal, Editing }
 
     public class BaseViewPainter
     {
@@ -524,17 +513,11 @@ namespace DevExpress.XtraGrid.Views.Base
         public bool KeepFocusedRowOnUpdate { get; set; } = true;
         public DefaultBoolean AllowAddRows { get; set; } = DefaultBoolean.Default;
         public DefaultBoolean AllowDeleteRows { get; set; } = DefaultBoolean.Default;
-        public bool AutoSelectAllInEditor { get; set; } = true;
-        public bool FocusLeaveOnTab { get; set; }
-        public bool ImmediateUpdateRowPosition { get; set; } = true;
-        public bool CopyToClipboardWithColumnHeaders { get; set; } = true;
     }
     public class ColumnViewOptionsLayout
     {
         public bool StoreDataSettings { get; set; } = true;
-        public bool StoreAppearance { get; set; }
         public bool StoreAllOptions { get; set; }
-        public bool StoreVisualOptions { get; set; } = true;
         public ColumnViewOptionsLayoutColumns Columns { get; } = new ColumnViewOptionsLayoutColumns();
     }
     public class ColumnViewOptionsLayoutColumns { public bool StoreAllOptions { get; set; } public bool AddNewColumns { get; set; } = true; public bool RemoveOldColumns { get; set; } = true; }
@@ -566,7 +549,6 @@ namespace DevExpress.XtraGrid.Views.Base
 
         public BaseView() { }
         protected virtual string ViewName { get { return "BaseView"; } }
-        public string BaseInfoName { get { return ViewName; } }
         public string Name { get; set; }
         public object Tag { get; set; }
         public GridControl GridControl { get { return gridControl; } set { if (value != null) value.Views.AddRange(new[] { this }); SetGridControl(value); } }
@@ -604,7 +586,6 @@ namespace DevExpress.XtraGrid.Views.Base
         internal void RaiseKeyPress(KeyPressEventArgs e) { KeyPress?.Invoke(this, e); }
         internal void RaiseMouseDown(MouseEventArgs e) { MouseDown?.Invoke(this, e); }
         internal void RaiseMouseUp(MouseEventArgs e) { MouseUp?.Invoke(this, e); }
-        internal void RaiseMouseMove(MouseEventArgs e) { MouseMove?.Invoke(this, e); }
         internal void RaiseClick() { Click?.Invoke(this, EventArgs.Empty); }
         internal void RaiseDoubleClick() { DoubleClick?.Invoke(this, EventArgs.Empty); }
         internal void RaiseLayout() { Layout?.Invoke(this, EventArgs.Empty); }
@@ -623,7 +604,6 @@ namespace DevExpress.XtraGrid.Views.Base
         public virtual void CloseEditor() { }
         public virtual void SetRowCellValue(int rowHandle, GridColumn column, object value) { }
         public void Invalidate() { gridControl?.Surface.Invalidate(); }
-        public bool IsFocusedView { get { return gridControl != null && gridControl.ContainsFocus; } }
     }
 
     /// <summary>A view with columns over the rows of the grid's data source.</summary>
@@ -683,7 +663,6 @@ namespace DevExpress.XtraGrid.Views.Base
         public ColumnViewOptionsLayout OptionsLayout { get; } = new ColumnViewOptionsLayout();
         public ColumnViewOptionsFilter OptionsFilter { get; } = new ColumnViewOptionsFilter();
         public ViewFilter ActiveFilter { get { return activeFilter; } }
-        public bool ActiveFilterEnabled { get; set; } = true;
         internal GridSurface Surface { get { return GridControl == null || GridControl.MainView != this ? null : GridControl.Surface; } }
 
         internal override void SetGridControl(GridControl grid)
@@ -812,20 +791,16 @@ namespace DevExpress.XtraGrid.Views.Base
             LayoutChanged();
         }
         public void RefreshData() { controller.Refresh(); RefreshSurface(); }
-        public void RefreshRow(int rowHandle) { Surface?.InvalidateRow(Math.Max(0, rowHandle)); }
         public void BeginDataUpdate() { controller.BeginUpdate(); }
         public void EndDataUpdate() { controller.EndUpdate(); RefreshSurface(); }
         public void BeginUpdate() { }
         public void EndUpdate() { RefreshSurface(); }
-        public void BeginSort() { }
         public void EndSort() { }
 
         public int RowCount { get { return controller.VisibleCount; } }
         public override int DataRowCount { get { return controller.VisibleCount; } }
         public int SelectedRowsCount { get { return GetSelectedRows().Length; } }
         public bool IsValidRowHandle(int rowHandle) { return rowHandle >= 0 && rowHandle < RowCount || rowHandle == GridControl.NewItemRowHandle; }
-        public bool IsDataRow(int rowHandle) { return rowHandle >= 0 && rowHandle < RowCount; }
-        public bool IsNewItemRow(int rowHandle) { return rowHandle == GridControl.NewItemRowHandle; }
         public int GetDataSourceRowIndex(int rowHandle)
         {
             if (rowHandle == GridControl.NewItemRowHandle && currency != null) return currency.Position;
@@ -839,7 +814,6 @@ namespace DevExpress.XtraGrid.Views.Base
         }
         public DataRow GetDataRow(int rowHandle) { return (GetRow(rowHandle) as DataRowView)?.Row; }
         public object GetFocusedRow() { return GetRow(focusedRowHandle); }
-        public DataRow GetFocusedDataRow() { return GetDataRow(focusedRowHandle); }
         public object GetRowCellValue(int rowHandle, GridColumn column) { return column == null ? null : GetRowCellValue(rowHandle, column.FieldName); }
         public object GetRowCellValue(int rowHandle, string fieldName)
         {
@@ -856,8 +830,6 @@ namespace DevExpress.XtraGrid.Views.Base
         public string GetRowCellDisplayText(int rowHandle, string fieldName) { return GetRowCellDisplayText(rowHandle, columns.ColumnByFieldName(fieldName)); }
         public object GetFocusedRowCellValue(GridColumn column) { return GetRowCellValue(focusedRowHandle, column); }
         public object GetFocusedRowCellValue(string fieldName) { return GetRowCellValue(focusedRowHandle, fieldName); }
-        public string GetFocusedDisplayText() { return GetRowCellDisplayText(focusedRowHandle, focusedColumn); }
-        public object GetFocusedValue() { return GetRowCellValue(focusedRowHandle, focusedColumn); }
         public override void SetRowCellValue(int rowHandle, GridColumn column, object value) { if (column != null) SetRowCellValue(rowHandle, column.FieldName, value); }
         public void SetRowCellValue(int rowHandle, string fieldName, object value)
         {
@@ -990,14 +962,6 @@ namespace DevExpress.XtraGrid.Views.Base
             if (s != null && rowHandle >= 0 && rowHandle < s.RowCount) foreach (DataGridViewCell c in s.Rows[rowHandle].Cells) c.Selected = true;
             SelectionChanged?.Invoke(this, new SelectionChangedEventArgs(CollectionChangeAction.Add, rowHandle));
         }
-        public void UnselectRow(int rowHandle)
-        {
-            selectedRows.Remove(rowHandle);
-            var s = Surface;
-            if (s != null && rowHandle >= 0 && rowHandle < s.RowCount) foreach (DataGridViewCell c in s.Rows[rowHandle].Cells) c.Selected = false;
-            SelectionChanged?.Invoke(this, new SelectionChangedEventArgs(CollectionChangeAction.Remove, rowHandle));
-        }
-        public void SelectRange(int startRowHandle, int endRowHandle) { for (int i = Math.Min(startRowHandle, endRowHandle); i <= Math.Max(startRowHandle, endRowHandle); i++) SelectRow(i); }
         public void SelectCell(int rowHandle, GridColumn column)
         {
             var s = Surface;
@@ -1014,15 +978,12 @@ namespace DevExpress.XtraGrid.Views.Base
             Surface?.ClearSelection();
             SelectionChanged?.Invoke(this, new SelectionChangedEventArgs());
         }
-        public bool IsRowSelected(int rowHandle) { return GetSelectedRows().Contains(rowHandle); }
         public void MakeRowVisible(int rowHandle) { MakeRowVisible(rowHandle, false); }
         public void MakeRowVisible(int rowHandle, bool invalidate)
         {
             var s = Surface;
             if (s != null && rowHandle >= 0 && rowHandle < s.RowCount) try { s.FirstDisplayedScrollingRowIndex = rowHandle; } catch (Exception) { }
         }
-        public void MoveFirst() { if (RowCount > 0) FocusedRowHandle = 0; }
-        public void MoveLast() { if (RowCount > 0) FocusedRowHandle = RowCount - 1; }
         public void MoveNext() { if (focusedRowHandle + 1 < RowCount) FocusedRowHandle = focusedRowHandle + 1; }
         public void MovePrev() { if (focusedRowHandle > 0) FocusedRowHandle = focusedRowHandle - 1; }
 
@@ -1037,10 +998,7 @@ namespace DevExpress.XtraGrid.Views.Base
         {
             get { var s = Surface; return s != null && s.IsCurrentCellInEditMode ? DevExpress.XtraGrid.Views.Grid.GridState.Editing : DevExpress.XtraGrid.Views.Grid.GridState.Normal; }
         }
-        public bool IsEditing { get { return State == DevExpress.XtraGrid.Views.Grid.GridState.Editing; } }
         public virtual void ShowEditor() { var s = Surface; if (s != null && s.CurrentCell != null && !s.CurrentCell.ReadOnly) s.BeginEdit(true); }
-        public void ShowEditorByKey(KeyEventArgs e) { ShowEditor(); }
-        public virtual void HideEditor() { Surface?.CancelEdit(); Surface?.EndEdit(); }
         public override void CloseEditor() { Surface?.EndEdit(); }
         public virtual bool PostEditor() { var s = Surface; if (s != null && s.IsCurrentCellDirty) s.CommitEdit(DataGridViewDataErrorContexts.Commit); return true; }
         public bool ValidateEditor() { return true; }
@@ -1107,7 +1065,6 @@ namespace DevExpress.XtraGrid.Views.Base
             finally { sorting = false; }
         }
         protected virtual void OnAfterSorting() { }
-        internal void RaiseGrouping(bool start) { (start ? StartGrouping : EndGrouping)?.Invoke(this, EventArgs.Empty); }
         void OnHeaderClick(object sender, DataGridViewCellMouseEventArgs e)
         {
             if (e.Button != MouseButtons.Left) return;
@@ -1364,8 +1321,6 @@ namespace DevExpress.XtraGrid.Views.Base
             if (path.StartsWith("HKEY_CURRENT_USER\\", StringComparison.OrdinalIgnoreCase)) path = path.Substring(18);
             return path.TrimStart('\\');
         }
-        public void SaveLayoutToXml(string path) { using (var f = File.Create(path)) SaveLayoutToStream(f); }
-        public void RestoreLayoutFromXml(string path) { using (var f = File.OpenRead(path)) RestoreLayoutFromStream(f); }
 
         internal List<string[]> ExportRows(out string[] header)
         {
@@ -1390,7 +1345,6 @@ namespace DevExpress.XtraGrid.Views.Base
             File.WriteAllText(path, "MIME-Version: 1.0\r\nContent-Type: text/html; charset=\"utf-8\"\r\n\r\n" + HtmlTable(), Encoding.UTF8);
         }
         public void ExportToXls(string path) { File.WriteAllText(path, HtmlTable(), Encoding.UTF8); }
-        public void ExportToXlsx(string path) { ExportToXls(path); }
         public void ExportToPdf(string path)
         {
             string[] h; var rows = ExportRows(out h);

@@ -42,11 +42,7 @@ namespace DevExpress.XtraGrid.Views.Grid
         public ShowFilterPanelMode ShowFilterPanelMode { get; set; }
         public bool ColumnAutoWidth { get; set; } = true;
         public bool EnableAppearanceEvenRow { get; set; }
-        public bool EnableAppearanceOddRow { get; set; }
         public bool ShowFooter { get; set; }
-        public bool RowAutoHeight { get; set; }
-        public bool ShowDetailButtons { get; set; } = true;
-        public bool ShowBands { get; set; } = true;
     }
     public class GridOptionsSelection
     {
@@ -54,15 +50,12 @@ namespace DevExpress.XtraGrid.Views.Grid
         public GridMultiSelectMode MultiSelectMode { get; set; }
         public bool EnableAppearanceFocusedCell { get; set; } = true;
         public bool EnableAppearanceFocusedRow { get; set; } = true;
-        public bool EnableAppearanceHideSelection { get; set; } = true;
         public bool InvertSelection { get; set; }
     }
     public class GridOptionsNavigation
     {
         public bool EnterMoveNextColumn { get; set; }
         public bool AutoFocusNewRow { get; set; }
-        public bool AutoMoveRowFocus { get; set; } = true;
-        public bool UseTabKey { get; set; } = true;
     }
     public class GridOptionsCustomization
     {
@@ -70,9 +63,7 @@ namespace DevExpress.XtraGrid.Views.Grid
         public bool AllowSort { get; set; } = true;
         public bool AllowFilter { get; set; } = true;
         public bool AllowColumnMoving { get; set; } = true;
-        public bool AllowColumnResizing { get; set; } = true;
         public bool AllowQuickHideColumns { get; set; } = true;
-        public bool AllowRowSizing { get; set; }
     }
     public class GridOptionsMenu
     {
@@ -82,8 +73,6 @@ namespace DevExpress.XtraGrid.Views.Grid
     }
     public class GridOptionsBehavior : ColumnViewOptionsBehavior
     {
-        public bool AllowFixedGroups { get; set; }
-        public bool AutoExpandAllGroups { get; set; }
     }
 
     public class GridMenuEventArgs : EventArgs
@@ -96,7 +85,6 @@ namespace DevExpress.XtraGrid.Views.Grid
         public bool Allow { get; set; }
     }
     public delegate void GridMenuEventHandler(object sender, GridMenuEventArgs e);
-    public delegate void PopupMenuShowingEventHandler(object sender, GridMenuEventArgs e);
 
     public class GridMenuItemClickEventArgs : EventArgs
     {
@@ -184,13 +172,8 @@ namespace DevExpress.XtraGrid.Views.Grid
         public DrawFocusRectStyle FocusRectStyle { get; set; }
         public Rectangle CustomizationFormBounds { get; set; }
         public int RowHeight { get; set; } = -1;
-        public int IndicatorWidth { get; set; } = -1;
-        public string GroupPanelText { get; set; }
-        public string NewItemRowText { get; set; }
         public AppearanceObject AppearanceFocusedRow { get; } = new AppearanceObject();
         public void ExpandAllGroups() { }
-        public void CollapseAllGroups() { }
-        public void BestFitColumns() { Surface?.AutoResizeColumns(DataGridViewAutoSizeColumnsMode.DisplayedCells); }
 
         internal override void ApplyOptions()
         {
@@ -329,16 +312,7 @@ namespace DevExpress.XtraGrid.Views.Grid
                 if (f.ShowDialog(GridControl) == DialogResult.OK) ActiveFilterString = fc.FilterString;
             }
         }
-        public void ShowCustomization() { }
-        public void HideCustomization() { }
 
-        /// <summary>Gives each cell's editor a chance to change (CustomRowCellEdit).</summary>
-        internal RepositoryItem CellEditOf(int rowHandle, GridColumn column)
-        {
-            var e = new CustomRowCellEditEventArgs(rowHandle, column, column.ColumnEdit, GetRowCellValue(rowHandle, column));
-            CustomRowCellEdit?.Invoke(this, e);
-            return e.RepositoryItem;
-        }
 
         // ------------------------------------------------------------ hit info and menus
         public GridHitInfo CalcHitInfo(Point pt)
@@ -413,7 +387,6 @@ namespace DevExpress.XtraGrid.Views.Grid.ViewInfo
         public bool InColumnPanel { get { return HitTest == GridHitTest.Column || HitTest == GridHitTest.ColumnPanel || HitTest == GridHitTest.ColumnEdge || HitTest == GridHitTest.ColumnButton || HitTest == GridHitTest.ColumnFilterButton; } }
         public bool InGroupPanel { get { return HitTest == GridHitTest.GroupPanel || HitTest == GridHitTest.GroupPanelColumn; } }
         public bool InRow { get { return RowHandle != GridControl.InvalidRowHandle; } }
-        public bool InRowCell { get { return HitTest == GridHitTest.RowCell; } }
         public bool IsValid { get { return HitTest != GridHitTest.None; } }
     }
 
@@ -458,11 +431,8 @@ namespace DevExpress.XtraGrid.Views.BandedGrid
     public class BandedGridColumn : GridColumn
     {
         public BandedGridColumn() { }
-        public GridBand OwnerBand { get; set; }
         public int RowIndex { get; set; }
-        public int ColVIndex { get; set; }
         public int ColIndex { get { return VisibleIndex; } }
-        public bool AutoFillDown { get; set; }
     }
 
     public class BandedGridColumnCollection : GridColumnCollection

@@ -39,7 +39,6 @@ namespace DevExpress.XtraTab
             set { pageVisible = value; TabControl?.SetPageVisible(this, value); }
         }
         bool pageVisible = true;
-        public bool PageEnabled { get { return Enabled; } set { Enabled = value; } }
         public Image Image { get; set; }
         public string Tooltip { get { return ToolTipText; } set { ToolTipText = value; } }
     }
@@ -77,7 +76,6 @@ namespace DevExpress.XtraTab
         public AppearanceObject Appearance { get { return appearance; } }
         public DevExpress.LookAndFeel.UserLookAndFeel LookAndFeel { get; } = new DevExpress.LookAndFeel.UserLookAndFeel();
         public DevExpress.XtraEditors.Controls.BorderStyles BorderStyle { get; set; }
-        public DefaultBoolean ShowTabHeader { get; set; }
         public object Images { get; set; }
         public XtraTabPage SelectedTabPage
         {
@@ -175,7 +173,6 @@ namespace DevExpress.XtraTreeList.Nodes
         public int Level { get { return ParentNode == null ? 0 : ParentNode.Level + 1; } }
         public int Id { get; internal set; }
         public object Tag { get; set; }
-        public bool HasChildren { get { return nodes.Count > 0; } set { } }
         public bool Expanded { get { return view.IsExpanded; } set { if (value) view.Expand(); else view.Collapse(); } }
         public bool Selected { get { return view.IsSelected; } }
         public bool Checked { get { return view.Checked; } set { view.Checked = value; } }
@@ -204,8 +201,6 @@ namespace DevExpress.XtraTreeList.Nodes
         internal TreeListNodes(DevExpress.XtraTreeList.TreeList owner, TreeListNode parent) { this.owner = owner; this.parent = parent; }
         public int Count { get { return list.Count; } }
         public TreeListNode this[int index] { get { return list[index]; } }
-        public TreeListNode FirstNode { get { return list.FirstOrDefault(); } }
-        public TreeListNode LastNode { get { return list.LastOrDefault(); } }
         public TreeListNode ParentNode { get { return parent; } }
         internal void AddNode(TreeListNode n)
         {
@@ -249,7 +244,6 @@ namespace DevExpress.XtraTreeList
         public bool ShowHorzLines { get; set; } = true;
         public bool ShowVertLines { get; set; } = true;
         public bool ShowIndicator { get; set; } = true;
-        public bool ShowRoot { get; set; } = true;
         public bool ShowButtons { get; set; } = true;
     }
 
@@ -291,8 +285,6 @@ namespace DevExpress.XtraTreeList
         public TreeListOptionsView OptionsView { get; } = new TreeListOptionsView();
         public DevExpress.LookAndFeel.UserLookAndFeel LookAndFeel { get; } = new DevExpress.LookAndFeel.UserLookAndFeel();
         public object DataSource { get; set; }
-        public string KeyFieldName { get; set; }
-        public string ParentFieldName { get; set; }
         public TreeListNode FocusedNode
         {
             get { return focused; }
@@ -324,8 +316,6 @@ namespace DevExpress.XtraTreeList
             (node.ParentNode == null ? nodes : node.ParentNode.Nodes).RemoveNode(node);
         }
         public void ClearNodes() { nodes.list.Clear(); View.Nodes.Clear(); }
-        public void BeginUnboundLoad() { View.BeginUpdate(); }
-        public void EndUnboundLoad() { View.EndUpdate(); }
         public void BeginUpdate() { View.BeginUpdate(); }
         public void EndUpdate() { View.EndUpdate(); }
         public void ExpandAll() { View.ExpandAll(); }
@@ -441,7 +431,6 @@ namespace DevExpress.XtraNavBar
         public bool Visible { get; set; } = true;
         public Image SmallImage { get; set; }
         public Image LargeImage { get; set; }
-        public int SmallImageIndex { get; set; } = -1;
         public int LargeImageIndex { get; set; } = -1;
         public string Hint { get; set; }
         public AppearanceObject Appearance { get; } = new AppearanceObject();
@@ -545,7 +534,6 @@ namespace DevExpress.XtraNavBar
         }
         public void BeginInit() { init++; }
         public void EndInit() { if (--init <= 0) { init = 0; Rebuild(); } }
-        public void RefreshLinks() { Rebuild(); }
     }
 }
 
@@ -569,7 +557,6 @@ namespace DevExpress.XtraPivotGrid
         public int Width { get; set; } = 100;
         public bool Visible { get; set; } = true;
         public PivotSummaryType SummaryType { get; set; } = PivotSummaryType.Sum;
-        public FormatInfo CellFormat { get; } = new FormatInfo();
         public string ToStringCaption() { return string.IsNullOrEmpty(Caption) ? FieldName : Caption; }
         public override string ToString() { return ToStringCaption(); }
     }

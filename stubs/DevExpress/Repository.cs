@@ -35,9 +35,7 @@ namespace DevExpress.XtraEditors.Repository
         public string NullText { get { return nullText; } set { nullText = value; OnPropertiesChanged(); } }
         public DefaultBoolean AllowNullInput { get; set; } = DefaultBoolean.Default;
         public AppearanceObject Appearance { get { return appearance; } }
-        public AppearanceObject AppearanceDisabled { get; } = new AppearanceObject();
         public AppearanceObject AppearanceFocused { get; } = new AppearanceObject();
-        public AppearanceObject AppearanceReadOnly { get; } = new AppearanceObject();
         public FormatInfo DisplayFormat { get { return displayFormat; } }
         public FormatInfo EditFormat { get { return editFormat; } }
         public EditValueChangedFiringMode EditValueChangedFiringMode { get; set; }
@@ -106,7 +104,6 @@ namespace DevExpress.XtraEditors.Repository
     {
         public string EditMask { get; set; }
         public Mask.MaskType MaskType { get; set; }
-        public bool UseMaskAsDisplayFormat { get; set; }
     }
 
     public class RepositoryItemTextEdit : RepositoryItem
@@ -118,7 +115,6 @@ namespace DevExpress.XtraEditors.Repository
         public int MaxLength { get { return maxLength; } set { maxLength = value; OnPropertiesChanged(); } }
         public CharacterCasing CharacterCasing { get { return casing; } set { casing = value; OnPropertiesChanged(); } }
         public string NullValuePrompt { get; set; }
-        public bool NullValuePromptShowForEmptyValue { get; set; }
         public MaskProperties Mask { get; } = new MaskProperties();
         public bool ValidateOnEnterKey { get; set; }
     }
@@ -130,7 +126,6 @@ namespace DevExpress.XtraEditors.Repository
         public bool WordWrap { get { return wordWrap; } set { wordWrap = value; OnPropertiesChanged(); } }
         public int LinesCount { get; set; }
         public ScrollBars ScrollBars { get; set; }
-        public bool AcceptsTab { get; set; }
     }
 
     public class RepositoryItemButtonEdit : RepositoryItemTextEdit
@@ -141,7 +136,6 @@ namespace DevExpress.XtraEditors.Repository
         public override string EditorTypeName { get { return "ButtonEdit"; } }
         public EditorButtonCollection Buttons { get { return buttons; } }
         public TextEditStyles TextEditStyle { get { return textEditStyle; } set { textEditStyle = value; OnPropertiesChanged(); } }
-        public BorderStyles ButtonsStyle { get; set; }
         public event ButtonPressedEventHandler ButtonClick;
         public event ButtonPressedEventHandler ButtonPressed;
         internal void RaiseButtonClick(object sender, ButtonPressedEventArgs e) { ButtonPressed?.Invoke(sender, e); ButtonClick?.Invoke(sender, e); }
@@ -152,7 +146,6 @@ namespace DevExpress.XtraEditors.Repository
         public override string EditorTypeName { get { return "HyperLinkEdit"; } }
         public bool SingleClick { get; set; }
         public string Caption { get; set; }
-        public Color LinkColor { get; set; }
         public event OpenLinkEventHandler OpenLink;
         internal void RaiseOpenLink(object sender, OpenLinkEventArgs e) { OpenLink?.Invoke(sender, e); }
     }
@@ -162,9 +155,6 @@ namespace DevExpress.XtraEditors.Repository
         public RepositoryItemPopupBase() { }
         public override string EditorTypeName { get { return "PopupBaseEdit"; } }
         public Size PopupFormMinSize { get; set; }
-        public Size PopupFormSize { get; set; }
-        public bool PopupSizeable { get; set; }
-        public bool ShowPopupCloseButton { get; set; }
         public event EventHandler Popup;
         public event CloseUpEventHandler CloseUp;
         public event ClosedEventHandler Closed;
@@ -180,7 +170,6 @@ namespace DevExpress.XtraEditors.Repository
         public RepositoryItemPopupContainerEdit() { Buttons.Add(new EditorButton(ButtonPredefines.Combo)); }
         public override string EditorTypeName { get { return "PopupContainerEdit"; } }
         public PopupContainerControl PopupControl { get; set; }
-        public bool CloseOnOuterMouseClick { get; set; } = true;
     }
 
     public class RepositoryItemComboBox : RepositoryItemPopupBase
@@ -192,7 +181,6 @@ namespace DevExpress.XtraEditors.Repository
         public ComboBoxItemCollection Items { get { return items; } }
         public int DropDownRows { get; set; } = 7;
         public bool Sorted { get; set; }
-        public bool CycleOnDblClick { get; set; }
         public bool ImmediatePopup { get; set; }
         public bool AutoComplete { get; set; } = true;
         public event EventHandler SelectedIndexChanged;
@@ -229,7 +217,6 @@ namespace DevExpress.XtraEditors.Repository
     public class RepositoryItemColorEdit : RepositoryItemPopupBase
     {
         public override string EditorTypeName { get { return "ColorEdit"; } }
-        public bool StoreColorAsInteger { get; set; }
         public override string GetDisplayText(object editValue)
         {
             return editValue is Color c ? c.Name : base.GetDisplayText(editValue);
@@ -292,12 +279,6 @@ namespace DevExpress.XtraEditors.Repository
                 }
             return base.GetDisplayText(editValue);
         }
-        public object GetDataSourceRowByKeyValue(object keyValue)
-        {
-            var list = DevExpress.Data.BaseGridController.ResolveList(dataSource, null);
-            if (list != null) foreach (var r in list) if (Equals(LookUpEditBase.FieldOf(r, valueMember), keyValue)) return r;
-            return null;
-        }
     }
 
     public class RepositoryItemLookUpEdit : RepositoryItemLookUpEditBase
@@ -307,9 +288,7 @@ namespace DevExpress.XtraEditors.Repository
         public LookUpColumnInfoCollection Columns { get; } = new LookUpColumnInfoCollection();
         public bool ShowHeader { get; set; } = true;
         public bool ShowFooter { get; set; }
-        public bool ShowLines { get; set; }
         public DevExpress.XtraEditors.Controls.BestFitMode BestFitMode { get; set; }
-        public int AutoSearchColumnIndex { get; set; }
         public SearchMode SearchMode { get; set; }
     }
 
@@ -331,18 +310,10 @@ namespace DevExpress.XtraEditors.Repository
         public object ValueUnchecked { get; set; } = false;
         public object ValueGrayed { get; set; }
         public StyleIndeterminate NullStyle { get; set; } = StyleIndeterminate.Grayed;
-        public CheckStyles CheckStyle { get; set; }
         public HorzAlignment GlyphAlignment { get; set; }
         public event EventHandler CheckedChanged;
         public event QueryCheckStateByValueEventHandler QueryCheckStateByValue;
         internal void RaiseCheckedChanged(object sender, EventArgs e) { CheckedChanged?.Invoke(sender, e); }
-        internal CheckState QueryState(object sender, object value)
-        {
-            var e = new QueryCheckStateByValueEventArgs(value);
-            QueryCheckStateByValue?.Invoke(sender, e);
-            if (e.Handled) return e.CheckState;
-            return Equals(value, ValueChecked) || (value is bool b && b) ? CheckState.Checked : value == null || value == DBNull.Value ? CheckState.Indeterminate : CheckState.Unchecked;
-        }
     }
 
     public class RepositoryItemCheckedComboBoxEdit : RepositoryItemPopupContainerEdit
@@ -393,8 +364,6 @@ namespace DevExpress.XtraEditors.Repository
         public int Maximum { get { return maximum; } set { maximum = value; OnPropertiesChanged(); } }
         public int Minimum { get { return minimum; } set { minimum = value; OnPropertiesChanged(); } }
         public int Step { get; set; } = 10;
-        public bool ShowTitle { get; set; }
-        public bool PercentView { get; set; }
     }
 
     public class RepositoryItemMarqueeProgressBar : RepositoryItemProgressBar { }

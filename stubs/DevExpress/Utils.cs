@@ -20,13 +20,12 @@ namespace DevExpress.Utils
     public class AppearanceOptions
     {
         internal Action Changed;
-        bool useFont, useForeColor, useBackColor, useTextOptions, useImage, useBorderColor;
+        bool useFont, useForeColor, useBackColor, useTextOptions, useImage;
         public bool UseFont { get { return useFont; } set { useFont = value; Changed?.Invoke(); } }
         public bool UseForeColor { get { return useForeColor; } set { useForeColor = value; Changed?.Invoke(); } }
         public bool UseBackColor { get { return useBackColor; } set { useBackColor = value; Changed?.Invoke(); } }
         public bool UseTextOptions { get { return useTextOptions; } set { useTextOptions = value; Changed?.Invoke(); } }
         public bool UseImage { get { return useImage; } set { useImage = value; } }
-        public bool UseBorderColor { get { return useBorderColor; } set { useBorderColor = value; } }
     }
 
     public class TextOptions
@@ -42,7 +41,7 @@ namespace DevExpress.Utils
     /// <summary>Colours, font and text layout that a control or grid element is drawn with.</summary>
     public class AppearanceObject
     {
-        Font font; Color foreColor = Color.Empty, backColor = Color.Empty, backColor2 = Color.Empty, borderColor = Color.Empty;
+        Font font; Color foreColor = Color.Empty, backColor = Color.Empty, borderColor = Color.Empty;
         readonly AppearanceOptions options = new AppearanceOptions();
         readonly TextOptions textOptions = new TextOptions();
         public event EventHandler Changed;
@@ -51,7 +50,6 @@ namespace DevExpress.Utils
         public Font Font { get { return font; } set { font = value; options.UseFont = value != null; } }
         public Color ForeColor { get { return foreColor; } set { foreColor = value; options.UseForeColor = !value.IsEmpty; } }
         public Color BackColor { get { return backColor; } set { backColor = value; options.UseBackColor = !value.IsEmpty; } }
-        public Color BackColor2 { get { return backColor2; } set { backColor2 = value; OnChanged(); } }
         public Color BorderColor { get { return borderColor; } set { borderColor = value; OnChanged(); } }
         public Image Image { get; set; }
         public System.Drawing.Drawing2D.LinearGradientMode GradientMode { get; set; }
@@ -265,9 +263,5 @@ namespace DevExpress.LookAndFeel
     {
         public static UserLookAndFeel Default { get; } = new UserLookAndFeel();
         public LookAndFeelStyle Style { get; set; }
-        public bool UseDefaultLookAndFeel { get; set; } = true;
-        public bool UseWindowsXPTheme { get; set; }
-        public string SkinName { get; set; }
-        public void SetSkinStyle(string name) { SkinName = name; }
     }
 }
