@@ -239,7 +239,7 @@ Public Class DataAccessTests
         File.WriteAllText(Path.Combine(lSite, "web.config"), File.ReadAllText(Path.Combine(lOwnSite, "web.config")).Replace(
             "key=""InternalRemotingHost"" value=""""", "key=""InternalRemotingHost"" value=""" & TestSession.RemotingHost & """"))
         Dim lPort = TestDatabase.FreePort()
-        TestDatabase.StartServer("RemotingHost.exe", String.Format("""{0}"" {1} {2} --parent {3}", lSite, TestDatabase.Server, lPort, Diagnostics.Process.GetCurrentProcess().Id))
+        TestDatabase.StartServer("serve-web", String.Format("""{0}"" {1} {2} --parent {3}", lSite, TestDatabase.Server, lPort, Diagnostics.Process.GetCurrentProcess().Id))
 
         Dim lHost = UserSession.Service.RemotingHost
         afAccessLayer.Initialized = False

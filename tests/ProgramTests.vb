@@ -47,12 +47,14 @@ Public Class ProgramTests
             Return CStr(lForm.Invoke(Function() Control(lForm, pControl).Text))
         End Function
 
-        ''' <summary>Fills the manual service and the credentials, then clicks Log on.</summary>
-        Public Sub LogOn(ByVal pServer As String, ByVal pDatabase As String, ByVal pMainProject As String, ByVal pUser As String, ByVal pPassword As String)
+        ''' <summary>Fills the manual service and the credentials, then clicks Log on; a remoting host checks "use remoting".</summary>
+        Public Sub LogOn(ByVal pServer As String, ByVal pDatabase As String, ByVal pMainProject As String, ByVal pUser As String, ByVal pPassword As String, Optional ByVal pRemotingHost As String = Nothing)
             Dim lForm = FindForm("LogOn")
             lForm.BeginInvoke(Sub()
                                   CType(Control(lForm, "cServices"), ComboBox).SelectedIndex = 0
                                   Control(lForm, "cServer").Text = pServer
+                                  If pRemotingHost IsNot Nothing Then Control(lForm, "cRemotingHost").Text = pRemotingHost
+                                  CType(Control(lForm, "cUseRemoting"), CheckBox).Checked = pRemotingHost IsNot Nothing
                                   Control(lForm, "cDatabase").Text = pDatabase
                                   Control(lForm, "cMainProject").Text = pMainProject
                                   CType(Control(lForm, "cAuthentication"), ComboBox).SelectedIndex = 0
@@ -77,6 +79,13 @@ Public Class ProgramTests
                 End If
             Next
             Return Nothing
+        End Function
+
+        ''' <summary>The rows the persons form shows, and how the program reaches the database.</summary>
+        Public Function PersonsShown() As String
+            Dim lForm = FindForm("PersonsForm")
+            Dim lPersons = CType(lForm.GetType().GetProperty("dsPersons", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(lForm, Nothing), BindingSource)
+            Return lPersons.Count & " " & Braletix.Common.Data.afAccessLayer.AccessMethod.ToString()
         End Function
 
         Public Function UserName() As String
@@ -220,6 +229,16 @@ Public Class ProgramTests
         Assert.True(Until(Function() lProgram.Text("LogOn", "cUsername") = TestDatabase.Login, 10), "the user name was not kept")
         lProgram.LogOn(Server, "Braletix", "Example", TestDatabase.Login, TestDatabase.Password)
         WaitFor(lProgram, "PersonsForm")
+        Quit(lProgram)
+    End Sub
+
+    <Fact>
+    Public Sub WithUseRemotingTheModulesFormShowsItsRowsThroughTheWebApplication()
+        Dim lProgram = StartProgram()
+        lProgram.LogOn(Server, "Braletix", "Example", TestDatabase.Login, TestDatabase.Password, TestSession.RemotingHost)
+        WaitFor(lProgram, "PersonsForm")
+        Dim lExpected = Scalar("SELECT COUNT(*) FROM stbv_Example_Persons") & " SqlRemoting"
+        Assert.True(Until(Function() lProgram.PersonsShown() = lExpected), lProgram.PersonsShown())
         Quit(lProgram)
     End Sub
 

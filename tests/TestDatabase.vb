@@ -52,12 +52,17 @@ Public Module TestDatabase
         Return lPort
     End Function
 
-    ''' <summary>Starts a server program copied next to the tests under mono, waits for its "listening" line and ends it with the tests.</summary>
+    ''' <summary>
+    ''' Starts a server, a program copied next to the tests (under mono) or a script of the
+    ''' repository, and waits for its "listening" line; it ends with the tests.
+    ''' </summary>
     Public Sub StartServer(ByVal pExe As String, ByVal pArguments As String)
-        Dim lExe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, pExe)
-        Dim lInfo As New ProcessStartInfo("mono", """" & lExe & """ " & pArguments) With {
-            .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
-        lInfo.EnvironmentVariables("MONO_IOMAP") = "all"
+        Dim lScript = Path.Combine(RepositoryRoot, pExe)
+        Dim lInfo = If(File.Exists(lScript), New ProcessStartInfo(lScript, pArguments),
+                       New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, pExe) & """ " & pArguments))
+        lInfo.UseShellExecute = False
+        lInfo.RedirectStandardOutput = True
+        lInfo.RedirectStandardError = True
         Dim lReady As New ManualResetEventSlim()
         Dim lErrors As New Text.StringBuilder()
         Dim lProcess As New Process With {.StartInfo = lInfo}
@@ -72,12 +77,16 @@ Public Module TestDatabase
         lProcess.Start()
         lProcess.BeginOutputReadLine()
         lProcess.BeginErrorReadLine()
-        AddHandler AppDomain.CurrentDomain.ProcessExit, Sub(s, e)
-                                                            Try
-                                                                If Not lProcess.HasExited Then lProcess.Kill()
-                                                            Catch
-                                                            End Try
-                                                        End Sub
+        ' A script ends its servers itself once the tests' process is gone (--parent): killing it
+        ' would leave them running.
+        If Not File.Exists(lScript) Then
+            AddHandler AppDomain.CurrentDomain.ProcessExit, Sub(s, e)
+                                                                Try
+                                                                    If Not lProcess.HasExited Then lProcess.Kill()
+                                                                Catch
+                                                                End Try
+                                                            End Sub
+        End If
         If Not lReady.Wait(TimeSpan.FromSeconds(60)) OrElse lProcess.HasExited Then
             Throw New InvalidOperationException(pExe & " did not start: " & lErrors.ToString())
         End If

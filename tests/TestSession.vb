@@ -6,13 +6,14 @@ Imports Braletix.Common.Data
 ''' <summary>
 ''' Logs on as the log-on screen does: the service and user go into UserSession, then the access
 ''' layer is initialised over UserSession's connection string. The web application of 003 is
-''' served by the remoting host stand-in for the calls that go over remoting (files always do).
+''' served by ./serve-web (ASP.NET under Debian's FastCGI host of xsp) for the calls that go over
+''' remoting (files always do).
 ''' </summary>
 Public Module TestSession
     Private ReadOnly mRemotingHost As New Lazy(Of String)(
         Function()
             Dim lPort = TestDatabase.FreePort()
-            TestDatabase.StartServer("RemotingHost.exe", String.Format("""{0}"" {1} {2} --parent {3}", Path.Combine(TestDatabase.RepositoryRoot, "003_BraletixCommonRemotingLoader", "src"), TestDatabase.Server, lPort, Process.GetCurrentProcess().Id))
+            TestDatabase.StartServer("serve-web", String.Format("""{0}"" {1} {2} --parent {3}", Path.Combine(TestDatabase.RepositoryRoot, "003_BraletixCommonRemotingLoader", "src"), TestDatabase.Server, lPort, Process.GetCurrentProcess().Id))
             Return String.Format("http://{0}:{1}/", TestDatabase.Server, lPort)
         End Function)
 

@@ -82,9 +82,9 @@ Public Class afFileRemotingLoader
         End If
         'Launch the new AppDomain
         Dim libPath As AppDomainSetup = New AppDomainSetup()
-        libPath.ApplicationBase = AppDomain.CurrentDomain.BaseDirectory & "\bin\"
+        libPath.ApplicationBase = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "bin") & IO.Path.DirectorySeparatorChar
         gAppDomain = AppDomain.CreateDomain("RemotingFileLoader", Nothing, libPath)
-        Dim assemblypath As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory & "\bin\", "Braletix.Common.Remoting2.dll")
+        Dim assemblypath As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "bin", "Braletix.Common.Remoting2.dll")
         If File.Exists(assemblypath) Then
             ' The assembly is loaded here only to read its full name, which identifies it for
             ' loading and instance creation in the new domain.

@@ -88,9 +88,9 @@ Public Class afRemotingLoader
         Dim libPath As AppDomainSetup = New AppDomainSetup()
         ' The new domain probes for its assemblies in the bin folder under this domain's base
         ' directory.
-        libPath.ApplicationBase = AppDomain.CurrentDomain.BaseDirectory & "\bin\"
+        libPath.ApplicationBase = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "bin") & IO.Path.DirectorySeparatorChar
         gAppDomain = AppDomain.CreateDomain("RemotingLoader", Nothing, libPath)
-        Dim assemblypath As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory & "\bin\", "Braletix.Common.Remoting2.dll")
+        Dim assemblypath As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "bin", "Braletix.Common.Remoting2.dll")
         If File.Exists(assemblypath) Then
             Dim memberAsm As Assembly = Assembly.LoadFrom(assemblypath)
             ' The full name read from the file on disk is the identity used both to load the

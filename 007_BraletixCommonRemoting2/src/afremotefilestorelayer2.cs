@@ -40,6 +40,7 @@ namespace Braletix.Common.Remoting2
                 {
                     var lbServer = new BinaryServerFormatterSinkProvider();
                     var objBinaryClientFormatterSink = new BinaryClientFormatterSinkProvider();
+                    objBinaryClientFormatterSink.Next = new afResponseClosingSinkProvider();
 
                     var objBinaryChannel = new HttpChannel(Dino, objBinaryClientFormatterSink, lbServer);
                     // register the channel with the channel services

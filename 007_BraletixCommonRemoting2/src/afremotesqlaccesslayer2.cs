@@ -52,6 +52,7 @@ namespace Braletix.Common.Remoting2
                 {
                     var lbServer = new System.Runtime.Remoting.Channels.BinaryServerFormatterSinkProvider();
                     var lbClient = new System.Runtime.Remoting.Channels.BinaryClientFormatterSinkProvider();
+                    lbClient.Next = new afResponseClosingSinkProvider();
 
                     var hc = new System.Runtime.Remoting.Channels.Http.HttpChannel(Dino, lbClient, lbServer);
 

@@ -56,6 +56,7 @@ Namespace Data
 			If System.Runtime.Remoting.Channels.ChannelServices.GetChannel("VelrevanRemoteFileAssemblyLoaderChannel") Is Nothing Then
 				Dim serverProvider As New System.Runtime.Remoting.Channels.BinaryServerFormatterSinkProvider()
 				Dim clientProvider As New System.Runtime.Remoting.Channels.BinaryClientFormatterSinkProvider()
+				clientProvider.Next = New Global.Braletix.Common.Remoting.afResponseClosingSinkProvider()
 
 				Dim channel As New System.Runtime.Remoting.Channels.Http.HttpChannel(channelProperties, clientProvider, serverProvider)
 				' Not secured: Mono's HTTP channel cannot be (setting IsSecured throws).

@@ -96,6 +96,7 @@ Public Class afSqlAccessLayer
             Dim ServerFormatter As BinaryServerFormatterSinkProvider = New Channels.BinaryServerFormatterSinkProvider()
             ServerFormatter.TypeFilterLevel = TypeFilterLevel.Low
             Dim ClientFormatter As BinaryClientFormatterSinkProvider = New Channels.BinaryClientFormatterSinkProvider()
+            ClientFormatter.Next = New Global.Braletix.Common.Remoting.afResponseClosingSinkProvider()
 
             Dim CustomHttpChannel As HttpChannel = New HttpChannel(Properties, ClientFormatter, ServerFormatter)
 
