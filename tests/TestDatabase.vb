@@ -58,7 +58,8 @@ Public Module TestDatabase
     ''' </summary>
     Public Sub StartServer(ByVal pExe As String, ByVal pArguments As String)
         Dim lScript = Path.Combine(RepositoryRoot, pExe)
-        Dim lInfo = If(File.Exists(lScript), New ProcessStartInfo(lScript, pArguments),
+        Dim lIsScript = File.Exists(lScript)
+        Dim lInfo = If(lIsScript, New ProcessStartInfo(lScript, pArguments),
                        New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, pExe) & """ " & pArguments))
         lInfo.UseShellExecute = False
         lInfo.RedirectStandardOutput = True
@@ -79,7 +80,7 @@ Public Module TestDatabase
         lProcess.BeginErrorReadLine()
         ' A script ends its servers itself once the tests' process is gone (--parent): killing it
         ' would leave them running.
-        If Not File.Exists(lScript) Then
+        If Not lIsScript Then
             AddHandler AppDomain.CurrentDomain.ProcessExit, Sub(s, e)
                                                                 Try
                                                                     If Not lProcess.HasExited Then lProcess.Kill()

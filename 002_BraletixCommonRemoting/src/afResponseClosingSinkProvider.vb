@@ -40,8 +40,9 @@ Public Class afResponseClosingSinkProvider
             mNext.AsyncProcessRequest(sinkStack, msg, headers, stream)
         End Sub
 
+        ''' <summary>Never called: AsyncProcessRequest does not push this sink on the stack.</summary>
         Public Sub AsyncProcessResponse(ByVal sinkStack As IClientResponseChannelSinkStack, ByVal state As Object, ByVal headers As ITransportHeaders, ByVal stream As Stream) Implements IClientChannelSink.AsyncProcessResponse
-            sinkStack.AsyncProcessResponse(headers, stream)
+            Throw New NotSupportedException()
         End Sub
 
         Public Function GetRequestStream(ByVal msg As IMessage, ByVal headers As ITransportHeaders) As Stream Implements IClientChannelSink.GetRequestStream
