@@ -220,6 +220,9 @@ Public Class DataAccessTests
             Assert.Equal(afAccessLayer.eAccessMethod.SqlRemoting, afAccessLayer.AccessMethod)
             Assert.Equal("Vera", UserSession.User.FirstName)
             Assert.Equal(3, afAccessLayer.GetData(New afRecordSource("stbv_Example_Departments")).Rows.Count)
+            ' The SQL error number crosses the boundary, so the same messages come back.
+            Dim lDuplicate = Assert.ThrowsAny(Of Exception)(Function() afAccessLayer.AddData("stbv_Example_Persons", Fields("FirstName", "Twin", "Email", "ada.lind@example.com"), Nothing, "stbl_Example_Persons"))
+            Assert.Contains("The record already exists.", lDuplicate.Message)
         Finally
             afAccessLayer.Initialized = False
             TestSession.LogOn()

@@ -604,7 +604,8 @@ Public Class afSqlAccessLayer
                     SQLExceptionString.Append(Environment.NewLine)
                 End If
 
-                Select Case CType(ex, SqlException).Number
+                ' Over remoting Errors arrive empty: the server keeps the number in Data (afSqlErrorNumberSinkProvider).
+                Select Case If(ex1.Errors.Count > 0, ex1.Number, CInt(ex1.Data("SqlErrorNumber")))
                     Case 515
                         SQLExceptionString.Append(String.Format(Localization.VelrevanLocalizer.Active.GetLocalizedString(Localization.VelrevanString.afVelrevanException_ColumnNULLValueException), ex.Message.Split("'"c)(1)))
                         SQLExceptionString.AppendLine(Environment.NewLine)
