@@ -35,15 +35,15 @@ Public Class DataAccessTests
     Public Sub GetDataReadsWhatTheRecordSourceAsks()
         Dim lRecordSource As New afRecordSource("stbv_Example_Persons")
         lRecordSource.SelectColumns.Add("FirstName")
-        lRecordSource.SelectColumns.Add("Salary")
+        lRecordSource.SelectColumns.Add("Salary", "Pay")
         lRecordSource.WhereClause = "IsActive = 1"
         lRecordSource.FilterString = "[Salary] > 40000"
         lRecordSource.OrderByColumns.Add("FirstName", eDescAsc.Desc)
         lRecordSource.MaxRecords = 5
         Dim lTable = afAccessLayer.GetData(lRecordSource)
         Assert.Equal({"Bo", "Ada"}, lTable.Rows.Cast(Of DataRow).Select(Function(r) r("FirstName").ToString()))
-        Assert.Equal({"FirstName", "Salary", "PrimKey"}, lTable.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName))
-        Assert.Equal(GetType(Decimal), lTable.Columns("Salary").DataType)
+        Assert.Equal({"FirstName", "Pay", "PrimKey"}, lTable.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName))
+        Assert.Equal(GetType(Decimal), lTable.Columns("Pay").DataType)
 
         lRecordSource.MaxRecords = 1
         Assert.Equal(1, afAccessLayer.GetData(lRecordSource).Rows.Count)

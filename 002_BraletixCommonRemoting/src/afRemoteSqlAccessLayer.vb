@@ -216,7 +216,7 @@ Public Class afRemoteSqlAccessLayer
     End Function
 
     ''' <summary>
-    ''' The SELECT of a record source: its columns (all when none; PrimKey too unless excluded,
+    ''' The SELECT of a record source: its columns under their aliases (all when none; PrimKey too unless excluded,
     ''' distinct or aggregated), TOP for a limit of 0 or more, the where clause, the user's
     ''' filter and the master-child keys, GROUP BY and ORDER BY.
     ''' </summary>
@@ -232,10 +232,11 @@ Public Class afRemoteSqlAccessLayer
         Else
             Dim lList As New List(Of String)
             For Each lColumn As afSelectColumn In lColumns
+                Dim lAs = " AS " & QuoteName(If(String.IsNullOrEmpty(lColumn.FieldAlias), lColumn.Name, lColumn.FieldAlias))
                 If lColumn.Aggregate > 0 Then
-                    lList.Add(CType(lColumn.Aggregate, Aggregates).ToString() & "(" & QuoteName(lColumn.Name) & ") AS " & QuoteName(lColumn.Name))
+                    lList.Add(CType(lColumn.Aggregate, Aggregates).ToString() & "(" & QuoteName(lColumn.Name) & ")" & lAs)
                 Else
-                    lList.Add(QuoteName(lColumn.Name))
+                    lList.Add(QuoteName(lColumn.Name) & If(String.IsNullOrEmpty(lColumn.FieldAlias), "", lAs))
                 End If
             Next
             If Not lColumns.ExcludePrimKey AndAlso Not pRecordSource.DistinctRows AndAlso Not lAggregated AndAlso Not lColumns.Contains("PrimKey") Then lList.Add("[PrimKey]")

@@ -20,7 +20,7 @@ Namespace Global.Braletix.Common.Data.Columns
     Public Class afSelectColumn
         Inherits afColumn
 
-        ''' <summary>The caption shown for the column; the SQL uses Name.</summary>
+        ''' <summary>The name the column is read under (Name AS FieldAlias).</summary>
         Public Property FieldAlias As String
         Public Property DataType As DbType = DbType.String
         ''' <summary>-1 is max.</summary>
