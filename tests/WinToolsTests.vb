@@ -114,6 +114,24 @@ Public Class WinToolsTests
         CType(lBuilder.Controls.Find("cSaveAs", True)(0), Button).PerformClick()
         Assert.Equal("[Last name] = 'Berg'", lFilter().Rows.Cast(Of DataRow).Single()("FilterCriteria"))
 
+        ' A name that exists is refused with the localized text, and the name is asked again.
+        Dim lRefused As String = Nothing, lAskedAgain = False
+        WhenShown("SaveFilterDlg", Sub(d)
+                                       d.Controls.OfType(Of TextEdit).First().Text = lName
+                                       CType(d.AcceptButton, Button).PerformClick()
+                                       WhenShown("MessageBoxForm", Sub(f)
+                                                                       lRefused = CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
+                                                                       f.DialogResult = DialogResult.OK
+                                                                       WhenShown("SaveFilterDlg", Sub(d2)
+                                                                                                      lAskedAgain = True
+                                                                                                      d2.Close()
+                                                                                                  End Sub)
+                                                                   End Sub)
+                                   End Sub)
+        CType(lBuilder.Controls.Find("cSaveAs", True)(0), Button).PerformClick()
+        Assert.Equal(String.Format(Localization.VelrevanLocalizer.Active.GetLocalizedString(Localization.VelrevanString.afFilterBuilder_SaveDialogAlreadyExistsText), lName), lRefused)
+        Assert.True(lAskedAgain)
+
         Dim lList = CType(lBuilder.Controls.Find("cSavedFilters", True)(0), ListBoxControl)
         Assert.Equal(lName, lList.Text)
         WhenShown("RenameBox", Sub(d)

@@ -378,10 +378,11 @@ Public Class afFilterBuilder
             SetSelectedFilter(vNewName)
 
         Catch vEXc As Exception
-            ' The procedure reports a duplicate name through the exception message, so the exact
-            ' text "FilterAlreadyExists" is matched. The dialog then reopens with the rejected
-            ' name filled in, and this repeats until the rename succeeds or is cancelled.
-            If vEXc.Message = "FilterAlreadyExists" Then
+            ' The procedure reports a duplicate name through the exception message, which starts
+            ' with "FilterAlreadyExists" (Mono repeats a single error's text on a second line). The
+            ' dialog then reopens with the rejected name filled in, and this repeats until the
+            ' rename succeeds or is cancelled.
+            If vEXc.Message.StartsWith("FilterAlreadyExists") Then
                 MsgBox(String.Format(VelrevanLocalizer.Active.GetLocalizedString( VelrevanString.afFilterBuilder_FilterRenameFailed), vName), _
                           MsgBoxStyle.Exclamation, VelrevanLocalizer.Active.GetLocalizedString( VelrevanString.afFilterBuilder_FilterRenameFailed))
                 vSelectedItem = vNewName
@@ -478,12 +479,12 @@ Public Class afFilterBuilder
             SetSelectedFilter(vSelectedItem)
         Catch vEXc As Exception
             ' On a duplicate name the save dialog is shown again, just as rename does.
-            If vEXc.Message = "FilterAlreadyExists" Then
+            If vEXc.Message.StartsWith("FilterAlreadyExists") Then
                 MsgBox(String.Format(VelrevanLocalizer.Active.GetLocalizedString( VelrevanString.afFilterBuilder_SaveDialogAlreadyExistsText), vSelectedItem), _
                           MsgBoxStyle.Exclamation, VelrevanLocalizer.Active.GetLocalizedString( VelrevanString.afFilterBuilder_FilterRenameFailed))
                 vNewName = vSelectedItem
                 GoTo SaveFilterAs
-            ElseIf vEXc.Message = "Object reference not set to an instance of an object." Then
+            ElseIf TypeOf vEXc Is NullReferenceException Then
                 MsgBox(VelrevanLocalizer.Active.GetLocalizedString( VelrevanString.afFilterBuilder_BlankFilterCriteria), _
                                      MsgBoxStyle.Exclamation, VelrevanLocalizer.Active.GetLocalizedString( VelrevanString.afFilterBuilder_SaveDialogTitle) & " " & VelrevanLocalizer.Active.GetLocalizedString( VelrevanString.af_Failed))
             Else
