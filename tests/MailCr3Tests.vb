@@ -155,6 +155,30 @@ Public Class MailCr3Tests
     End Sub
 
     <Fact>
+    Public Sub ChangeDomainSearchFindsADomainByItsName()
+        Using lDialog As New ChangeDomain()
+            lDialog.Show()
+            Application.DoEvents()
+            ' "office" is only in the Domain Name column (Name AS DomainName) of "Sales".
+            Dim lSearch = Member(Of DevExpress.XtraEditors.TextEdit)(lDialog, "cSearch")
+            lSearch.EditValue = "office"
+            GetType(Control).GetMethod("OnKeyUp", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(lSearch, {New KeyEventArgs(Keys.E)})
+            Assert.Equal(1, Member(Of DevExpress.XtraGrid.Views.Grid.GridView)(lDialog, "cDomainsGridView").RowCount)
+            Assert.Equal("Sales", lDialog.SelectedDomain)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LoadedAssembliesListsTheFilesAndSkipsDynamicAssemblies()
+        Emit.AssemblyBuilder.DefineDynamicAssembly(New AssemblyName("Dynamic.Only"), Emit.AssemblyBuilderAccess.Run)
+        Using lForm As New LoadedAssemblies()
+            lForm.Show()
+            Dim lRows = CType(Member(Of DevExpress.XtraGrid.GridControl)(lForm, "cAssemblyGrid").DataSource, DataTable).Rows.Cast(Of DataRow)
+            Assert.Contains(lRows, Function(r) r("Type").Equals("Framework List") AndAlso r("Assembly").ToString().StartsWith("Braletix.Win,"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub HandleExceptionWritesTheErrorToTheActivityLog()
         Dim lText = "mail test failure " & Guid.NewGuid().ToString()
         CR3.HandleException(New InvalidOperationException(lText), True, False)

@@ -16,9 +16,9 @@ Partial Public Class LoadedAssemblies
         dt.Columns.Add("Assembly", GetType(String))
 
         For Each asm As System.Reflection.Assembly In AppDomain.CurrentDomain.GetAssemblies
-            ' Dynamic (in-memory) assemblies report this module name and have no file on disk, so
-            ' they are skipped.
-            If asm.ManifestModule.Name.Equals("<Unknown>") Then Continue For
+            ' Dynamic assemblies (and, on .NET, those loaded from bytes, whose module name is
+            ' "<Unknown>") have no file on disk, so they are skipped.
+            If asm.IsDynamic OrElse asm.ManifestModule.Name.Equals("<Unknown>") Then Continue For
 
             Dim _asmX As String = New Uri(asm.CodeBase).LocalPath
             Dim _FileVersionInfo As System.Diagnostics.FileVersionInfo = System.Diagnostics.FileVersionInfo.GetVersionInfo(_asmX)

@@ -593,9 +593,10 @@ namespace DevExpress.XtraGrid.Views.Base
         internal void RaiseLostFocus() { LostFocus?.Invoke(this, EventArgs.Empty); }
         internal void RaiseDataSourceChanged() { DataSourceChanged?.Invoke(this, EventArgs.Empty); }
         public virtual void LayoutChanged() { }
+        /// <summary>The list the view shows: a DataTable's DataView, a BindingSource itself.</summary>
         public object DataSource
         {
-            get { return gridControl?.DataSource; }
+            get { return (this as ColumnView)?.DataController.ListSource ?? gridControl?.DataSource; }
             set { if (gridControl != null) gridControl.DataSource = value; }
         }
         public virtual BaseEdit ActiveEditor { get { return null; } }
