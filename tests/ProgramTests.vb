@@ -81,6 +81,33 @@ Public Class ProgramTests
             Return Nothing
         End Function
 
+        ''' <summary>Picks a domain in the main window's Change domain dialog, keeping the forms open and reloading them.</summary>
+        Public Sub ChangeDomain(ByVal pDomain As String)
+            Dim lMain = FindForm("MainForm")
+            lMain.BeginInvoke(Sub() CType(lMain, Braletix.Win.Forms.afForm).MainBar.ItemLinks.First(Function(l) l.Caption = "Change domain").Item.PerformClick())
+            Dim lDialog As Form = Nothing
+            Do While lDialog Is Nothing
+                Thread.Sleep(200)
+                lDialog = FindForm("ChangeDomain")
+            Loop
+            lDialog.Invoke(Sub()
+                               Dim lView = CType(lDialog.GetType().GetProperty("cDomainsGridView", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(lDialog, Nothing), DevExpress.XtraGrid.Views.Grid.GridView)
+                               lView.FocusedRowHandle = Enumerable.Range(0, lView.DataRowCount).First(Function(r) pDomain.Equals(lView.GetRowCellValue(r, "Domain")))
+                               CType(Control(lDialog, "cCloseFormsBehaviour"), DevExpress.XtraEditors.RadioGroup).SelectedIndex = 1
+                               CType(Control(lDialog, "OK_Button"), Button).PerformClick()
+                           End Sub)
+        End Sub
+
+        ''' <summary>The persons form's record counter.</summary>
+        Public Function NavigatorText() As String
+            Dim lForm = FindForm("PersonsForm")
+            Return CStr(lForm.Invoke(Function() Texts(CType(lForm, Braletix.Win.Forms.afDataForm).DataNavigator).FirstOrDefault(Function(t) t.StartsWith("Record"))))
+        End Function
+
+        Private Shared Function Texts(ByVal pControl As Control) As IEnumerable(Of String)
+            Return {pControl.Text}.Concat(pControl.Controls.Cast(Of Control).SelectMany(AddressOf Texts))
+        End Function
+
         ''' <summary>The rows the persons form shows, and how the program reaches the database.</summary>
         Public Function PersonsShown() As String
             Dim lForm = FindForm("PersonsForm")
@@ -203,13 +230,18 @@ Public Class ProgramTests
         End Get
     End Property
 
-    <Fact>
-    Public Sub LogOnOpensTheMainProjectFromTheDatabaseAndTheCacheServesTheNextStart()
+    ''' <summary>Puts the built example module into the database and empties the program's cache of it; returns the cache.</summary>
+    Private Shared Function PublishExample() As String
         Dim lCache = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "Fabrikam", "CR3", "<Manual settings>")
         If Directory.Exists(lCache) Then Directory.Delete(lCache, True)
         Dim lModule = File.ReadAllBytes(Path.Combine(TestDatabase.RepositoryRoot, "examples", "Braletix.Example", "bin", "Debug", "Braletix.Example.dll"))
         Sql("UPDATE stbl_WinClient_Assemblies SET AssemblyData = @p0 WHERE AssemblyName = @p1", lModule, gExample)
+        Return lCache
+    End Function
 
+    <Fact>
+    Public Sub LogOnOpensTheMainProjectFromTheDatabaseAndTheCacheServesTheNextStart()
+        Dim lCache = PublishExample()
         Dim lOpened = CInt(Scalar(OpenedSql))
         Dim lProgram = StartProgram()
         lProgram.LogOn(Server, "Braletix", "Example", TestDatabase.Login, TestDatabase.Password)
@@ -240,6 +272,23 @@ Public Class ProgramTests
         Dim lExpected = Scalar("SELECT COUNT(*) FROM stbv_Example_Persons") & " SqlRemoting"
         Assert.True(Until(Function() lProgram.PersonsShown() = lExpected), lProgram.PersonsShown())
         Quit(lProgram)
+    End Sub
+
+    <Fact>
+    Public Sub ChangeDomainReloadsThePersonsAndTheNavigatorCountsThem()
+        PublishExample()
+        Dim lProgram = StartProgram()
+        lProgram.LogOn(Server, "Braletix", "Example", TestDatabase.Login, TestDatabase.Password)
+        WaitFor(lProgram, "PersonsForm")
+        Sql("INSERT INTO stbl_Example_Persons (FirstName) VALUES (N'Domain')")
+        Try
+            lProgram.ChangeDomain("Sales")
+            Dim lTotal = "(Total: " & CStr(Scalar("SELECT COUNT(*) FROM stbv_Example_Persons")) & ")"
+            Assert.True(Until(Function() lProgram.NavigatorText().EndsWith(lTotal), 20), lProgram.NavigatorText())
+        Finally
+            Sql("DELETE FROM stbl_Example_Persons WHERE FirstName = N'Domain'")
+            Quit(lProgram)
+        End Try
     End Sub
 
     <Fact>

@@ -13,13 +13,19 @@ Public Class MainForm
     Private ReadOnly gMdiManager As New DevExpress.XtraTabbedMdi.XtraTabbedMdiManager()
 
     Public Sub New()
-        Text = "Braletix example"
+        ' CR3.ChangeDomain puts the new domain between the title's last parentheses.
+        Text = "Braletix example (" & Braletix.Common.UserSession.User.CurrentDomain & ")"
         IsMdiContainer = True
         ClientSize = New Size(1000, 700)
         gMdiManager.MdiParent = Me
         CR3.MainInstance = Me
         CR3.MainMDIManager = gMdiManager
         CR3.MainBarManager = BarManager
+        ' CR3's status bar: the progress at link 0, the text at link 1.
+        Dim lStatusBar As New Bar(BarManager, "StatusBar") With {.DockStyle = BarDockStyle.Bottom}
+        BarManager.StatusBar = lStatusBar
+        lStatusBar.AddItem(New BarEditItem(BarManager, New DevExpress.XtraEditors.Repository.RepositoryItemMarqueeProgressBar()) With {.Width = 150})
+        lStatusBar.AddItem(New BarStaticItem() With {.AutoSize = BarStaticItemSize.Spring})
         CR3.SetLocalization()
 
         AddItem(MainBar, "Persons", Sub() CR3.OpenForm(CR3ProjectName, "PersonsForm", AssemblyLoader.OpenMode.MDI))
@@ -34,7 +40,11 @@ Public Class MainForm
             Dim lReportID = lReport("ReportID").ToString()
             AddItem(lReports, lReport("Title").ToString(), Sub() CR3.OpenReportLauncher(lReportID, Nothing))
         Next
-        AddItem(MainBar, "Change domain", Sub() Call New ChangeDomain().ShowDialog(Me))
+        ' The dialog sets the user's domain; CR3 then closes or reloads the open forms as chosen.
+        AddItem(MainBar, "Change domain", Sub()
+                                              Dim lDialog As New ChangeDomain()
+                                              If lDialog.ShowDialog(Me) = DialogResult.OK Then CR3.ChangeDomain(lDialog.CloseFormsBehaviour, Nothing)
+                                          End Sub)
         AddItem(MainBar, "Change password", Sub() Call New ChangePassword().ShowDialog(Me))
         AddItem(MainBar, "Loaded assemblies", Sub() Call New LoadedAssemblies().Show())
     End Sub

@@ -257,8 +257,9 @@ namespace DevExpress.XtraBars
         }
         internal override void UpdateView(ToolStripItem v)
         {
+            var link = v.Tag as BarItemLink;
             v.Enabled = Enabled;
-            v.Visible = IsVisible;
+            v.Visible = IsVisible && (link == null || link.Visible);
             v.ToolTipText = Hint;
         }
     }
@@ -396,6 +397,7 @@ namespace DevExpress.XtraBars
             strip.Items.Clear();
             BarManager.FillItems(strip.Items, itemLinks, strip is MenuStrip);
             strip.ResumeLayout();
+            barControl.Height = strip.PreferredSize.Height;
         }
         protected override void Dispose(bool disposing) { if (disposing && barControl != null) barControl.Dispose(); base.Dispose(disposing); }
     }

@@ -1077,6 +1077,7 @@ namespace DevExpress.XtraEditors
         internal override RepositoryItem CreateDefaultRepositoryItem() { return new RepositoryItemProgressBar(); }
         public new RepositoryItemProgressBar Properties { get { return (RepositoryItemProgressBar)base.Properties; } }
         internal ProgressBar Bar { get { return (ProgressBar)Inner; } }
+        Timer marquee;
         internal override Control CreateInnerControl() { return new ProgressBar(); }
         public int Position { get { return EditValue == null ? 0 : Convert.ToInt32(EditValue); } set { EditValue = value; } }
         public void Increment(int value) { Position += value; }
@@ -1084,6 +1085,13 @@ namespace DevExpress.XtraEditors
         {
             base.OnPropertiesChanged();
             Bar.Minimum = Properties.Minimum; Bar.Maximum = Math.Max(Properties.Minimum, Properties.Maximum);
+            // Mono draws no marquee style: a marquee bar steps its blocks on a timer instead.
+            if (Properties is RepositoryItemMarqueeProgressBar && marquee == null)
+            {
+                marquee = new Timer { Interval = 100, Enabled = true };
+                marquee.Tick += (s, e) => Bar.Value = (Bar.Value + 5) % (Bar.Maximum + 1);
+                Disposed += (s, e) => marquee.Dispose();
+            }
             UpdateDisplay();
         }
         internal override void UpdateDisplay() { Bar.Value = Math.Max(Bar.Minimum, Math.Min(Bar.Maximum, Position)); }
@@ -1235,7 +1243,8 @@ namespace DevExpress.XtraEditors
         public NavigatorButtons Buttons { get { return buttons; } }
         public NavigatorCustomButtons CustomButtons { get { return buttons.CustomButtons; } }
         public NavigatorButtonsTextLocation TextLocation { get; set; } = NavigatorButtonsTextLocation.Center;
-        public string TextStringFormat { get; set; }
+        string textStringFormat;
+        public string TextStringFormat { get { return textStringFormat; } set { textStringFormat = value; if (text != null) UpdateText(); } }
         public bool ShowToolTips { get; set; }
         public string ToolTip { get; set; }
         public string ToolTipTitle { get; set; }

@@ -83,10 +83,13 @@ namespace DevExpress.XtraEditors.Repository
         /// <summary>Joins this item to the control or grid column that uses it.</summary>
         public virtual void Connect(object connector) { }
         public virtual void Assign(RepositoryItem item) { }
+        /// <summary>The editor that EditorTypeName names: a registered one, else the suite's own.</summary>
         public virtual BaseEdit CreateEditor()
         {
             var info = DevExpress.XtraEditors.Registrator.EditorRegistrationInfo.Default.Editors[EditorTypeName];
-            return info != null ? info.CreateEditor() : new TextEdit();
+            if (info != null) return info.CreateEditor();
+            var type = typeof(BaseEdit).Assembly.GetType("DevExpress.XtraEditors." + EditorTypeName);
+            return type != null && typeof(BaseEdit).IsAssignableFrom(type) ? (BaseEdit)Activator.CreateInstance(type) : new TextEdit();
         }
         public virtual string GetDisplayText(object editValue)
         {
