@@ -120,7 +120,7 @@ Public Class MailCr3Tests
                 lWindow.Show()
                 Application.DoEvents()
                 Member(Of BarButtonItem)(lWindow, "cButton_Save").PerformClick()
-                Assert.Equal({Drafts, "Minutes"}, Rows("stbv_Mail_Messages", "PrimKey = '" & lMail.MessageRef.ToString() & "'", "FolderRef", "Subject").Rows(0).ItemArray.Select(Function(v) v.ToString()))
+                Assert.Equal({Drafts, "Minutes", "3"}, Rows("stbv_Mail_Messages", "PrimKey = '" & lMail.MessageRef.ToString() & "'", "FolderRef", "Subject", "Priority").Rows(0).ItemArray.Select(Function(v) v.ToString()))
                 Member(Of BarButtonItem)(lWindow, "cButton_Send").PerformClick()
                 Assert.False(lWindow.Visible)
             End Using

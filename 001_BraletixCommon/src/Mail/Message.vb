@@ -15,11 +15,11 @@ Namespace Mail
     End Enum
 
     Public Enum Priority
-        Highest
-        High
-        Normal
-        Low
-        Lowest
+        Highest = 1
+        High = 2
+        Normal = 3
+        Low = 4
+        Lowest = 5
     End Enum
 
     ''' <summary>The folders a message can be saved to.</summary>
