@@ -135,6 +135,18 @@ Public Class MailCr3Tests
     End Sub
 
     <Fact>
+    Public Sub StoredMessageOpensWithItsOwnPriority()
+        Dim lMail As New Braletix.Common.Mail.Message With {.Subject = "Urgent", .Priority = Braletix.Common.Mail.Priority.High}
+        lMail.ToRecipients.Add(New Mail.MailAddress("bo.berg@example.com", "Bo Berg"))
+        Assert.Equal("OK", lMail.Save(Braletix.Common.Mail.MessageFolderName.Draft))
+        Using lMessage As New Message(lMail.MessageRef.ToString(), MailMessageModes.Reply)
+            lMessage.Show()
+            Application.DoEvents()
+            Assert.Equal(Member(Of BarButtonItem)(lMessage, "cPriorityHight").Caption, Member(Of BarSubItem)(lMessage, "cPriority").Caption)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ChangeDomainSwitchesTheUserAndClosesTheDomainsWebPages()
         Using lShell As New Form With {.IsMdiContainer = True}
             CR3.MainInstance = lShell

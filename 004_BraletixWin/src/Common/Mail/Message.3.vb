@@ -285,8 +285,8 @@ Namespace Common.Mail
             Me.cPriorityHight.Caption = VelrevanLocalizer.Active.GetLocalizedString(VelrevanString.af_Mail_PriorityHigh)
             Me.cPriorityNormal.Caption = VelrevanLocalizer.Active.GetLocalizedString(VelrevanString.af_Mail_PriorityNormal)
             Me.cPriorityLow.Caption = VelrevanLocalizer.Active.GetLocalizedString(VelrevanString.af_Mail_PriorityLow)
-            ' Passes Nothing for both sender and event args, so that handler has to accept them.
-            cPriorityNormal_ItemClick(Nothing, Nothing)
+            ' Shows the message's own priority (Normal unless LoadData read another) in the new captions.
+            SetPriority()
         End Sub
 
         Private Sub Message_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
