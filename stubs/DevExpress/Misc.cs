@@ -86,7 +86,13 @@ namespace DevExpress.XtraTab
         internal void SetPageVisible(XtraTabPage page, bool visible)
         {
             if (visible && !base.TabPages.Contains(page)) RebuildPages();
-            else if (!visible) base.TabPages.Remove(page);
+            else if (!visible)
+            {
+                base.TabPages.Remove(page);
+                // Mono keeps a removed selected page's index but leaves the page that moves into it
+                // hidden; DevExpress shows that page and raises SelectedPageChanged.
+                if (SelectedTab != null && !SelectedTab.Visible && IsHandleCreated) { ((Control)SelectedTab).Visible = true; OnSelectedIndexChanged(EventArgs.Empty); }
+            }
         }
         internal void RebuildPages()
         {
