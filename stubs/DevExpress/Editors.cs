@@ -107,14 +107,28 @@ namespace DevExpress.XtraEditors
         protected override void Dispose(bool disposing) { if (disposing) tip.Dispose(); base.Dispose(disposing); }
     }
 
+    /// <summary>The arrow part on the right opens DropDownControl; the rest of the button raises Click.</summary>
     public class DropDownButton : SimpleButton
     {
+        const int ArrowWidth = 16;
+        bool onArrow;
         public object DropDownControl { get; set; }
+        Rectangle ArrowBounds { get { return new Rectangle(Width - ArrowWidth, 0, ArrowWidth, Height); } }
+        protected override void OnMouseDown(MouseEventArgs e) { onArrow = e.Button == MouseButtons.Left && ArrowBounds.Contains(e.Location); base.OnMouseDown(e); }
         protected override void OnClick(EventArgs e)
         {
-            base.OnClick(e);
+            if (!onArrow) { base.OnClick(e); return; }
+            onArrow = false;
             if (DropDownControl is DevExpress.XtraBars.PopupMenu pm) pm.ShowPopup(PointToScreen(new Point(0, Height)));
             else if (DropDownControl is ContextMenuStrip cms) cms.Show(this, new Point(0, Height));
+        }
+        protected override void OnPaint(PaintEventArgs e)
+        {
+            base.OnPaint(e);
+            var r = ArrowBounds;
+            e.Graphics.DrawLine(SystemPens.ControlDark, r.Left, r.Top + 3, r.Left, r.Bottom - 4);
+            int x = r.Left + r.Width / 2, y = r.Top + r.Height / 2 - 1;
+            e.Graphics.FillPolygon(SystemBrushes.ControlText, new[] { new Point(x - 4, y - 2), new Point(x + 4, y - 2), new Point(x, y + 2) });
         }
     }
 
