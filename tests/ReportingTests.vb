@@ -101,6 +101,36 @@ Public Class ReportingTests
     End Sub
 
     <Fact>
+    Public Sub LauncherComesBackAfterEachPreview()
+        ' The user previews twice with "return to this dialog" ticked, closing each preview, then closes the launcher.
+        Dim lShowings = 0, lWaiting = False, lLauncherForm As Form = Nothing
+        Using lTimer As New Windows.Forms.Timer With {.Interval = 50}
+            AddHandler lTimer.Tick, Sub()
+                                        Dim lPreview = Application.OpenForms.OfType(Of ReportPreview)().FirstOrDefault(Function(f) f.Visible)
+                                        Dim lLauncher = Application.OpenForms.OfType(Of ReportLauncher)().FirstOrDefault(Function(f) f.Visible)
+                                        If lPreview IsNot Nothing AndAlso Not lLauncherForm.Modal Then
+                                            lWaiting = False
+                                            lPreview.BeginInvoke(New MethodInvoker(AddressOf lPreview.Close))
+                                        ElseIf lLauncher IsNot Nothing AndAlso Not lWaiting Then
+                                            lLauncherForm = lLauncher
+                                            lShowings += 1
+                                            lWaiting = True
+                                            Dim lButton = AllControls(lLauncher).OfType(Of Button).First(Function(b) b.Name = If(lShowings < 3, "cPreview", "cClose"))
+                                            lLauncher.BeginInvoke(New MethodInvoker(AddressOf lButton.PerformClick))
+                                        End If
+                                    End Sub
+            lTimer.Start()
+            CR3.OpenReportLauncher("rpt_ExamplePersons", Nothing)
+            Dim lWait = Stopwatch.StartNew()
+            While (lShowings < 3 OrElse Application.OpenForms.OfType(Of ReportLauncher)().Any(Function(f) f.Visible)) AndAlso lWait.ElapsedMilliseconds < 20000
+                Application.DoEvents()
+                Thread.Sleep(20)
+            End While
+        End Using
+        Assert.Equal(3, lShowings)
+    End Sub
+
+    <Fact>
     Public Sub XtraReportLoadsFilteredLinkedDataExportsEachFormatAndLogsTheOpening()
         Dim lFilter = "[FirstName] <> 'Bo'"
         Dim lReport As New afReport("rpt_ExamplePersons", lFilter)

@@ -54,7 +54,7 @@ Namespace Common.ReportsAR
         Protected Overrides Sub OnFormClosed(ByVal e As FormClosedEventArgs)
             MyBase.OnFormClosed(e)
             If gReportLauncherForm IsNot Nothing AndAlso Not gReportLauncherForm.IsDisposed Then
-                If gNoReturn Then gReportLauncherForm.Close() Else gReportLauncherForm.Show()
+                If gNoReturn Then gReportLauncherForm.Close() Else gReportLauncherForm.ShowDialog()
             End If
         End Sub
     End Class
