@@ -120,7 +120,7 @@ Public Class MailCr3Tests
                 lWindow.Show()
                 Application.DoEvents()
                 Member(Of BarButtonItem)(lWindow, "cButton_Save").PerformClick()
-                Assert.Equal({Drafts, "Minutes"}, Rows("stbv_Mail_Messages", "PrimKey = '" & lMail.MessageRef.ToString() & "'", "FolderRef", "Subject").Rows(0).ItemArray.Select(Function(v) v.ToString()))
+                Assert.Equal({Drafts, "Minutes", "3"}, Rows("stbv_Mail_Messages", "PrimKey = '" & lMail.MessageRef.ToString() & "'", "FolderRef", "Subject", "Priority").Rows(0).ItemArray.Select(Function(v) v.ToString()))
                 Member(Of BarButtonItem)(lWindow, "cButton_Send").PerformClick()
                 Assert.False(lWindow.Visible)
             End Using
@@ -132,6 +132,18 @@ Public Class MailCr3Tests
             UserSession.Service.SMTPServerPort = lPort
             lListener.Stop()
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub StoredMessageOpensWithItsOwnPriority()
+        Dim lMail As New Braletix.Common.Mail.Message With {.Subject = "Urgent", .Priority = Braletix.Common.Mail.Priority.High}
+        lMail.ToRecipients.Add(New Mail.MailAddress("bo.berg@example.com", "Bo Berg"))
+        Assert.Equal("OK", lMail.Save(Braletix.Common.Mail.MessageFolderName.Draft))
+        Using lMessage As New Message(lMail.MessageRef.ToString(), MailMessageModes.Reply)
+            lMessage.Show()
+            Application.DoEvents()
+            Assert.Equal(Member(Of BarButtonItem)(lMessage, "cPriorityHight").Caption, Member(Of BarSubItem)(lMessage, "cPriority").Caption)
+        End Using
     End Sub
 
     <Fact>
