@@ -282,18 +282,20 @@ Namespace Controls
         End Sub
 
         ''' <summary>
+        ''' Notes where the mouse went down, for Delete's hit test, and whether it was on the row
+        ''' indicator (the row's header cell).
+        ''' </summary>
+        Private Sub afGrid_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+            Dim lView As GridView = TryCast(Me.MainView, GridView)
+            gClickLocation = e.Location
+            gIndicatorSelected = lView IsNot Nothing AndAlso lView.CalcHitInfo(e.Location).HitTest = GridHitTest.RowIndicator
+        End Sub
+
+        ''' <summary>
         ''' Handles keys while an in-place editor is open. Ctrl+/ or Ctrl+' fills the cell from the
         ''' row above, Ctrl+V and Ctrl+C go to the custom paste and copy, and Escape reverts the
         ''' editor.
         ''' </summary>
-        ''' <summary>
-        ''' Notes whether the mouse went down on the row indicator (the row's header cell).
-        ''' </summary>
-        Private Sub afGrid_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
-            Dim lView As GridView = TryCast(Me.MainView, GridView)
-            gIndicatorSelected = lView IsNot Nothing AndAlso lView.CalcHitInfo(e.Location).HitTest = GridHitTest.RowIndicator
-        End Sub
-
         Private Sub afGrid_EditorKeyDown(ByVal sender As Object, ByVal e As System.Windows.forms.KeyEventArgs) Handles Me.EditorKeyDown
             Dim view As GridView = TryCast(Me.Views(0), GridView)
 
