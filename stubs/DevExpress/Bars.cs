@@ -81,7 +81,8 @@ namespace DevExpress.XtraBars
         internal virtual void OnClick(BarItemLink link)
         {
             var e = new ItemClickEventArgs(this, link);
-            ItemClick?.Invoke(this, e);
+            // Like DevExpress, the item's own ItemClick gets its BarManager as sender.
+            ItemClick?.Invoke((object)Manager ?? this, e);
             Manager?.RaiseItemClick(e);
         }
         internal void RaiseDoubleClick(BarItemLink link) { ItemDoubleClick?.Invoke(this, new ItemClickEventArgs(this, link)); }

@@ -46,8 +46,10 @@ namespace DevExpress.XtraGrid.Views.Grid
     }
     public class GridOptionsSelection
     {
+        internal Action Changed;
+        GridMultiSelectMode multiSelectMode;
         public bool MultiSelect { get; set; }
-        public GridMultiSelectMode MultiSelectMode { get; set; }
+        public GridMultiSelectMode MultiSelectMode { get { return multiSelectMode; } set { multiSelectMode = value; Changed?.Invoke(); } }
         public bool EnableAppearanceFocusedCell { get; set; } = true;
         public bool EnableAppearanceFocusedRow { get; set; } = true;
         public bool InvertSelection { get; set; }
@@ -152,8 +154,8 @@ namespace DevExpress.XtraGrid.Views.Grid
         public event GridMenuItemClickEventHandler GridMenuItemClick;
         public event FilterPopupDateEventHandler ShowFilterPopupDate;
 
-        public GridView() { optionsView.Changed = () => ApplyOptions(); }
-        public GridView(GridControl ownerGrid) : base(ownerGrid) { optionsView.Changed = () => ApplyOptions(); }
+        public GridView() { optionsView.Changed = OptionsSelection.Changed = () => ApplyOptions(); }
+        public GridView(GridControl ownerGrid) : base(ownerGrid) { optionsView.Changed = OptionsSelection.Changed = () => ApplyOptions(); }
         protected override string ViewName { get { return "GridView"; } }
         public GridOptionsView OptionsView { get { return optionsView; } }
         public GridOptionsSelection OptionsSelection { get; } = new GridOptionsSelection();
