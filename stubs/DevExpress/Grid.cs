@@ -297,7 +297,7 @@ namespace DevExpress.XtraGrid.Columns
     [DesignTimeVisible(false), ToolboxItem(false)]
     public class GridColumn : Component
     {
-        string fieldName, caption, name; bool visible; int visibleIndex = -1, width = 75; RepositoryItem columnEdit;
+        string fieldName, caption, name; bool visible; int visibleIndex = -1, width = 75; RepositoryItem columnEdit; FixedStyle fixedStyle;
         internal ColumnView view;
         public GridColumn() { }
         public ColumnView View { get { return view; } }
@@ -331,7 +331,7 @@ namespace DevExpress.XtraGrid.Columns
         public bool ReadOnly { get { return OptionsColumn.ReadOnly; } }
         public int ColumnHandle { get { return view == null ? -1 : view.ColumnHandleOf(this); } }
         public int AbsoluteIndex { get { return view == null ? -1 : view.Columns.IndexOf(this); } }
-        public FixedStyle Fixed { get; set; }
+        public FixedStyle Fixed { get { return fixedStyle; } set { fixedStyle = value; view?.LayoutChanged(); } }
         public ColumnSortOrder SortOrder
         {
             get { var s = view?.SortInfo.FirstOrDefault(i => i.Column == this); return s == null ? ColumnSortOrder.None : s.SortOrder; }
@@ -1094,8 +1094,11 @@ namespace DevExpress.XtraGrid.Views.Base
             bool was = syncing; syncing = building = true;
             try
             {
+                // Mono's DataGridView fails to clear its columns while a cell is current.
+                s.CurrentCell = null;
                 s.Columns.Clear();
-                foreach (var c in VisibleColumns)
+                // Columns fixed left come first (frozen, at their own width), those fixed right last.
+                foreach (var c in VisibleColumns.OrderBy(x => x.Fixed == FixedStyle.Left ? 0 : x.Fixed == FixedStyle.Right ? 2 : 1))
                 {
                     DataGridViewColumn dc;
                     var type = c.ColumnType;
@@ -1106,7 +1109,7 @@ namespace DevExpress.XtraGrid.Views.Base
                     dc.HeaderText = c.GetTextCaption();
                     dc.Width = Math.Max(c.MinWidth, c.Width);
                     dc.ReadOnly = !c.OptionsColumn.AllowEdit || c.OptionsColumn.ReadOnly;
-                    dc.Frozen = c.Fixed == FixedStyle.Left;
+                    if (c.Fixed == FixedStyle.Left) { dc.AutoSizeMode = DataGridViewAutoSizeColumnMode.None; dc.Frozen = true; }
                     dc.SortMode = DataGridViewColumnSortMode.Programmatic;
                     dc.ToolTipText = c.ToolTip;
                     s.Columns.Add(dc);
