@@ -201,10 +201,14 @@ namespace DevExpress.XtraGrid
         public void EndUpdate() { RefreshDataSource(); }
         public void ShowPrintPreview() { (mainView as ColumnView)?.ShowPrintPreview(); }
         public void ExportToXls(string path) { (mainView as ColumnView)?.ExportToXls(path); }
+        /// <summary>
+        /// A list that loads itself is first asked for its rows once the form has been shown, after
+        /// the Load events of the form and its controls, as DevExpress's grid loads when first displayed.
+        /// </summary>
         protected override void OnHandleCreated(EventArgs e)
         {
             base.OnHandleCreated(e);
-            if (!loaded) { loaded = true; if (initCount == 0) ForceInitialize(); Load?.Invoke(this, EventArgs.Empty); (mainView as ColumnView)?.ApplyServerSort(); }
+            if (!loaded) { loaded = true; if (initCount == 0) ForceInitialize(); Load?.Invoke(this, EventArgs.Empty); BeginInvoke((Action)(() => (mainView as ColumnView)?.ApplyServerSort())); }
         }
         protected override void OnGotFocus(EventArgs e) { base.OnGotFocus(e); Surface.Focus(); }
         /// <summary>Bound before it had a binding context, the views take the source's position now.</summary>
@@ -1150,6 +1154,8 @@ namespace DevExpress.XtraGrid.Views.Base
             finally { syncing = was; }
             int nh = s.CurrentCell != null ? s.CurrentCell.RowIndex : (controller.VisibleCount > 0 ? 0 : GridControl.InvalidRowHandle);
             if (nh != focusedRowHandle) { syncing = true; try { FocusedRowHandle = nh; } finally { syncing = was; } }
+            // The first current cell also gives the view its focused column.
+            if (focusedColumn == null && s.CurrentCell != null) { syncing = true; try { FocusedColumn = s.Columns[s.CurrentCell.ColumnIndex].Tag as GridColumn; } finally { syncing = was; } }
             RowCountChanged?.Invoke(this, EventArgs.Empty);
         }
         void OnCellValueNeeded(object sender, DataGridViewCellValueEventArgs e)

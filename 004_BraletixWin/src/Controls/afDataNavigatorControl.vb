@@ -475,8 +475,8 @@ Public Class afDataNavigatorControl
         If Not Me.DataSource Is Nothing AndAlso Not Me.DataSource.RecordSource Is Nothing AndAlso DataSource.RecordSource.FilterString = "" And currentRecord.Rows.Count > 0 Then
 
 
-            DataSource.RecordSource.FilterString = currentRecord.Rows(0)("DefaultFilter").ToString
-            gFilterString = currentRecord.Rows(0)("DefaultFilter").ToString
+            DataSource.RecordSource.FilterString = GetNonLocalizedFilter(currentRecord.Rows(0)("DefaultFilter").ToString)
+            gFilterString = DataSource.RecordSource.FilterString
             cFilterSQL.Text = currentRecord.Rows(0)("DefaultFilter").ToString
 
         End If
