@@ -83,11 +83,11 @@ Namespace Controls.Utils.afGridLookupEdit
                 Try
                     ' Single quotes are doubled so a value such as O'Brien becomes 'O''Brien' and
                     ' stays one string literal in the Select filter.
-                    RowIndex = CType(CType(Me.DataSource, afDataObject).DataSource, DataTable).Select(Me.ValueMember & " = '" & CStr(CType(Me.OwnerEdit, GridLookUpEdit).EditValue).Replace("'", "''") & "'")
+                    RowIndex = CType(CType(Me.DataSource, afDataObject).DataSource, DataTable).Select(Me.ValueMember & " = '" & Convert.ToString(CType(Me.OwnerEdit, GridLookUpEdit).EditValue).Replace("'", "''") & "'")
                     ' Select matches without regard to case by default, so a typed "abc" can find
                     ' the stored "ABC". The value is replaced only when a row matched, the value
                     ' is not empty, and its exact casing differs.
-                    If RowIndex.Length > 0 AndAlso Not String.IsNullOrEmpty(CStr(CType(Me.OwnerEdit, GridLookUpEdit).EditValue)) AndAlso Not CStr(CType(Me.OwnerEdit, GridLookUpEdit).EditValue).Equals(CStr(RowIndex(0)(0)), StringComparison.InvariantCulture) Then
+                    If RowIndex.Length > 0 AndAlso Not String.IsNullOrEmpty(Convert.ToString(CType(Me.OwnerEdit, GridLookUpEdit).EditValue)) AndAlso Not Convert.ToString(CType(Me.OwnerEdit, GridLookUpEdit).EditValue).Equals(Convert.ToString(RowIndex(0)(0)), StringComparison.InvariantCulture) Then
                         CType(Me.OwnerEdit, GridLookUpEdit).EditValue = RowIndex(0)(Me.ValueMember)
                     End If
                 Catch ex As Exception
@@ -136,7 +136,7 @@ Namespace Controls.Utils.afGridLookupEdit
                         Dim RowIndex As DataRow() = CType(CType(Me.DataSource, afDataObject).DataSource, DataTable).Select(Me.ValueMember & " = '" & e.Column.View.GridControl.Views(0).DataSource.DataSource.Rows(e.RowHandle)(e.Column.FieldName).ToString().Replace("'", "''") & "'")
                         ' Same casing rule as for the edit value: the stored lookup value is
                         ' written back only when the cell text differs in case.
-                        If RowIndex.Length > 0 AndAlso Not String.IsNullOrEmpty(CStr(e.CellValue)) AndAlso Not CStr(e.CellValue).Equals(CStr(RowIndex(0)(Me.ValueMember)), StringComparison.InvariantCulture) Then
+                        If RowIndex.Length > 0 AndAlso Not String.IsNullOrEmpty(Convert.ToString(e.CellValue)) AndAlso Not Convert.ToString(e.CellValue).Equals(Convert.ToString(RowIndex(0)(Me.ValueMember)), StringComparison.InvariantCulture) Then
                             e.Column.View.GridControl.Views(0).SetRowCellValue(e.RowHandle, e.Column, RowIndex(0)(Me.ValueMember))
                         End If
                         MyBase.OnContainerLoaded()
