@@ -591,10 +591,14 @@ namespace DevExpress.XtraEditors
             if (qe.Cancel) return;
             if (dropDown == null)
             {
-                dropDown = new ToolStripDropDown { Padding = Padding.Empty, AutoClose = true };
-                dropDown.Closed += (s, e) =>
+                dropDown = new PopupDropDown { Padding = Padding.Empty, AutoClose = true };
+                // Closed, or hidden by its popup control (Mono raises no Closed then), the drop-down
+                // ends as DevExpress's popup does: CloseUp, and the focus back on the editor.
+                dropDown.VisibleChanged += (s, e) =>
                 {
+                    if (dropDown.Visible) return;
                     OnPopupClosed(PopupCloseMode.Normal);
+                    Focus();
                 };
             }
             dropDown.Items.Clear();
@@ -606,6 +610,20 @@ namespace DevExpress.XtraEditors
             dropDown.Show(this, new Point(0, Height));
         }
         public override void ClosePopup() { if (dropDown != null && dropDown.Visible) dropDown.Close(); else base.ClosePopup(); }
+    }
+
+    /// <summary>
+    /// The drop-down of a popup editor. Mono keeps the keyboard for a shown drop-down until it is
+    /// dismissed, which closing or hiding it (PopupControl.Parent.Hide()) does not do: hidden, it
+    /// lets the keyboard go as Escape does.
+    /// </summary>
+    internal class PopupDropDown : ToolStripDropDown
+    {
+        protected override void OnVisibleChanged(EventArgs e)
+        {
+            if (!Visible) ProcessDialogKey(Keys.Escape);
+            base.OnVisibleChanged(e);
+        }
     }
 
     public class PopupContainerControl : Panel
@@ -904,7 +922,7 @@ namespace DevExpress.XtraEditors
         void ShowGrid()
         {
             var g = Grid(); if (g == null) return;
-            if (drop == null) { drop = new ToolStripDropDown { Padding = Padding.Empty }; drop.Items.Add(new ToolStripControlHost(g) { Margin = Padding.Empty, AutoSize = false, Size = g.Size }); }
+            if (drop == null) { drop = new PopupDropDown { Padding = Padding.Empty }; drop.Items.Add(new ToolStripControlHost(g) { Margin = Padding.Empty, AutoSize = false, Size = g.Size }); }
             drop.Show(this, new Point(0, Height));
         }
     }
