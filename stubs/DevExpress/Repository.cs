@@ -296,7 +296,8 @@ namespace DevExpress.XtraEditors.Repository
     {
         public RepositoryItemGridLookUpEdit() { Buttons.Add(new EditorButton(ButtonPredefines.Combo)); }
         public override string EditorTypeName { get { return "GridLookUpEdit"; } }
-        public DevExpress.XtraGrid.Views.Grid.GridView View { get; set; }
+        /// <summary>The drop-down's grid view; like DevExpress's, a plain GridView until one is given.</summary>
+        public DevExpress.XtraGrid.Views.Grid.GridView View { get; set; } = new DevExpress.XtraGrid.Views.Grid.GridView();
         public RepositoryItemCollection RepositoryItems { get; } = new RepositoryItemCollection();
     }
 
