@@ -397,13 +397,16 @@ namespace DevExpress.XtraEditors
     /// <summary>An editor with a TextBox.</summary>
     public class TextEdit : BaseEdit
     {
+        bool typing;
         public TextEdit() { }
         public override string EditorTypeName { get { return "TextEdit"; } }
         internal override RepositoryItem CreateDefaultRepositoryItem() { return new RepositoryItemTextEdit(); }
         internal override Control CreateInnerControl()
         {
             var t = new TextBox { BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle };
-            t.TextChanged += (s, e) => { if (!syncing) { SetValueFromUser(ParseText(t.Text)); OnTextChanged(EventArgs.Empty); } };
+            // While the user types, the value follows the text but does not rewrite it (a date
+            // parsed from "11/4" would replace the year still to be typed); leaving shows it formatted.
+            t.TextChanged += (s, e) => { if (!syncing) { typing = true; try { SetValueFromUser(ParseText(t.Text)); } finally { typing = false; } OnTextChanged(EventArgs.Empty); } };
             t.Leave += (s, e) => { if (!syncing) UpdateDisplay(); };
             return t;
         }
@@ -420,7 +423,7 @@ namespace DevExpress.XtraEditors
         }
         internal override void UpdateDisplay()
         {
-            if (Box == null) return;
+            if (Box == null || typing) return;
             string text = Box.Focused ? Properties.GetEditText(EditValue) : Properties.GetDisplayText(EditValue);
             if (Box.Text == text) return;
             bool was = syncing; syncing = true;
