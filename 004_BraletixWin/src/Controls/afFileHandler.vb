@@ -1564,7 +1564,7 @@ Partial Public Class afFileHandler
                 ' that folder. A file checked in from elsewhere is left on disk.
                 If pPath.Contains(gCheckInPrimkey.ToString) Then
                     My.Computer.FileSystem.DeleteFile(pPath)
-                    My.Computer.FileSystem.DeleteDirectory(pPath.Remove(pPath.LastIndexOf("\")), FileIO.DeleteDirectoryOption.DeleteAllContents)
+                    My.Computer.FileSystem.DeleteDirectory(IO.Path.GetDirectoryName(pPath), FileIO.DeleteDirectoryOption.DeleteAllContents)
                 End If
                 ' Cleared so later uploads do not clear the check-out again.
                 gCheckInPrimkey = Nothing
@@ -1875,7 +1875,7 @@ Partial Public Class afFileHandler
         If Dir(pFilepath, FileAttribute.Normal).Length = 0 Then
             If Dir(pOldFilepath).Length > 0 Then
                 If DevExpress.XtraEditors.XtraMessageBox.Show("Checked out file was not found in default location, however such file was found in old stored location. Do you want to move it to default stored location and open it?", My.Resources.G_Warning, MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.Yes Then
-                    My.Computer.FileSystem.CreateDirectory(pFilepath.Remove(pFilepath.LastIndexOf("\")))
+                    My.Computer.FileSystem.CreateDirectory(IO.Path.GetDirectoryName(pFilepath))
                     IO.File.Move(pOldFilepath, pFilepath)
                 Else
                     DevExpress.XtraEditors.XtraMessageBox.Show("File was not found on local computer.", My.Resources.G_Error)
@@ -2034,7 +2034,7 @@ Partial Public Class afFileHandler
                 vKey = gWatchedThroughEventFiles(e.FullPath)
                 ' e.Name is relative to the watched folder and can include the PrimKey subfolder,
                 ' so only the file name is shown.
-                If DevExpress.XtraEditors.XtraMessageBox.Show(String.Format(My.Resources.FH_FileCheckIn, e.Name.Substring(e.Name.LastIndexOf("\") + 1)), My.Resources.G_Warning, MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.Yes Then
+                If DevExpress.XtraEditors.XtraMessageBox.Show(String.Format(My.Resources.FH_FileCheckIn, IO.Path.GetFileName(e.Name)), My.Resources.G_Warning, MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.Yes Then
                     CheckInAfterClose(e.FullPath, vKey)
                 End If
                 SyncLock gWatchedThroughEventFiles
@@ -2515,7 +2515,7 @@ Partial Public Class afFileHandler
                 Using fs As System.IO.FileStream = IO.File.Open(vFilename, IO.FileMode.Open, IO.FileAccess.Write, IO.FileShare.None)
                 End Using
                 My.Computer.FileSystem.DeleteFile(vFilename)
-                My.Computer.FileSystem.DeleteDirectory(vFilename.Remove(vFilename.LastIndexOf("\")), FileIO.DeleteDirectoryOption.DeleteAllContents)
+                My.Computer.FileSystem.DeleteDirectory(IO.Path.GetDirectoryName(vFilename), FileIO.DeleteDirectoryOption.DeleteAllContents)
 
             Catch ex As Exception
 

@@ -134,10 +134,9 @@ Namespace Common.Mail
 
             'Create a new hyper link for the added file and add it to the panel
             Dim uMyLabelControl As New MyLabelControl()
-            ' The label shows the part after the last backslash, so "C:\Temp\x\report.pdf" shows
-            ' "report.pdf". A name without a backslash is shown whole.
-            Dim FilePath() As String = pAttachment.FileName.Split("\"c)
-            uMyLabelControl.Text = FilePath(FilePath.Length - 1)
+            ' The label shows the file name without its folder, so ".../Temp/x/report.pdf" shows
+            ' "report.pdf". A name without a folder is shown whole.
+            uMyLabelControl.Text = IO.Path.GetFileName(pAttachment.FileName)
             uMyLabelControl.Height = 15
             uMyLabelControl.Attachment = pAttachment
             ' InsertFiles saves what is in Attachments, not what is on the panel.
