@@ -2597,7 +2597,7 @@ Partial Public Class afFileHandler
                     ' File.Copy does not overwrite, so an existing file with the new name is
                     ' deleted first.
                     If IO.File.Exists(vTempFilename) Then IO.File.Delete(vTempFilename)
-                    IO.File.Copy(IO.Path.Combine(vTempPath, vChckInFilename), vTempFilename)
+                    IO.File.Copy(IO.Path.Combine(IO.Path.Combine(vTempPath, gGridView.GetRowCellValue(vCheckInRows(0), "PrimKey").ToString), vChckInFilename), vTempFilename)
                     vFiles(0) = vTempFilename
                     ' Check In As New uploads the copy as a new record. Setting the original key
                     ' makes FileUploaded clear the check-out on the original record. The copy lies
