@@ -211,6 +211,29 @@ Public Class WinDataTests
     End Sub
 
     <Fact>
+    Public Sub GridMenuSwitchesTheSelectionModeAndDeletesTheRowsOfTheIndicator()
+        afAccessLayer.AddData("stbv_Example_Persons", New List(Of KeyValuePair(Of String, Object)) From {New KeyValuePair(Of String, Object)("FirstName", "Gone"), New KeyValuePair(Of String, Object)("LastName", "Zed")}, Nothing, "stbl_Example_Persons")
+        Dim lGrid = Grid(DataObject("stbv_Example_Persons", "LastName", "FirstName", "LastName"))
+        Dim lView = CType(lGrid.MainView, afGridView)
+        Dim lItems = lGrid.afGridPopupMenu.Manager.Items
+        lItems("EnableRowSelection" & lGrid.Name).PerformClick()
+        Assert.Equal(DevExpress.XtraGrid.Views.Grid.GridMultiSelectMode.RowSelect, lView.OptionsSelection.MultiSelectMode)
+        lItems("EnableBlockSelection" & lGrid.Name).PerformClick()
+        Assert.Equal(DevExpress.XtraGrid.Views.Grid.GridMultiSelectMode.CellSelect, lView.OptionsSelection.MultiSelectMode)
+
+        ' A right click on the row indicator, then Delete: the row goes, not just the cell.
+        Dim lRow = lView.RowCount - 1
+        lView.ClearSelection()
+        lView.SelectCell(lRow, lView.Columns("FirstName"))
+        Dim lIndicator = lGrid.Controls.OfType(Of DataGridView)().First().GetCellDisplayRectangle(-1, lRow, False)
+        GetType(Control).GetMethod("OnMouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(lGrid, {New MouseEventArgs(MouseButtons.Right, 1, lIndicator.X + 2, lIndicator.Y + 2, 0)})
+        gAnswer = DialogResult.Yes
+        lItems("Delete" & lGrid.Name).PerformClick()
+        Assert.Empty(Read("LastName = 'Zed'", "FirstName"))
+        Assert.Equal(4, lView.RowCount)
+    End Sub
+
+    <Fact>
     Public Sub NavigatorDialogsChangeWhatIsLoaded()
         Dim lForm = Persons()
         Dim lNavigator = lForm.DataNavigator
@@ -254,6 +277,31 @@ Public Class WinDataTests
     End Sub
 
     <Fact>
+    Public Sub TheSavedDefaultFilterIsAppliedWhenTheFormOpens()
+        Dim lForm = Persons()
+        Try
+            ' Saved as the label shows it, with the field's alias.
+            lForm.DataNavigator.DataSource.RecordSource.FilterString = "[LastName] Like '%Ber%'"
+            gAnswer = DialogResult.Yes
+            ClickNavigator(lForm.DataNavigator, "SetDefaultFilter")
+            lForm.Close()
+
+            Dim lNavigator = Persons().DataNavigator
+            Dim lPersons = lNavigator.DataSource
+            Assert.Equal({"Bo"}, Column(CType(lPersons.DataSource, DataTable), "FirstName"))
+            ClickNavigator(lNavigator, "Reload")
+            Assert.Equal(1, gBoxes.Count)
+            Assert.Equal({"Bo"}, Column(CType(lPersons.DataSource, DataTable), "FirstName"))
+        Finally
+            Dim lReset As New afProcedureCall("sstp_WinClient_UserSetting_SetDefaultFilter")
+            lReset.Parameters.Add("Filter", "")
+            lReset.Parameters.Add("Project", "Braletix.Example")
+            lReset.Parameters.Add("Form", "PersonsForm")
+            afAccessLayer.ExecProcedure(lReset)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub LookupsShowTheirRecordSource()
         Dim lDepartments = DataObject("stbv_Example_Departments", "Name", "Name")
         lDepartments.RefreshDataSource()
@@ -265,6 +313,13 @@ Public Class WinDataTests
         lLookup.Properties.DisplayMember = "Name"
         lLookup.EditValue = New Guid("d0000000-0000-0000-0000-000000000003")
         Assert.Equal("Support", lLookup.Text)
+        Dim lGridLookupEdit As New afGridLookupEdit
+        lForm.Controls.Add(lGridLookupEdit)
+        lGridLookupEdit.Properties.DataSource = lDepartments
+        lGridLookupEdit.Properties.ValueMember = "PrimKey"
+        lGridLookupEdit.Properties.DisplayMember = "Name"
+        lGridLookupEdit.EditValue = New Guid("d0000000-0000-0000-0000-000000000003")
+        Assert.Equal("Support", lGridLookupEdit.Text)
 
         Dim lCombo As New Braletix.Win.Controls.Utils.afComboBox.afComboBoxRepositoryItem
         lCombo.RecordSource.ViewName = "stbv_Example_Departments"
