@@ -892,16 +892,17 @@ namespace DevExpress.XtraEditors
             if (grid == null)
             {
                 grid = new DevExpress.XtraGrid.GridControl { Size = new Size(Math.Max(Width, 320), 200) };
-                grid.MainView = view;
                 grid.Surface.CellClick += (s, e) =>
                 {
                     var col = e.ColumnIndex >= 0 ? grid.Surface.Columns[e.ColumnIndex].Tag as DevExpress.XtraGrid.Columns.GridColumn : null;
-                    var row = view.GetRow(e.RowIndex);
+                    var row = Properties.View.GetRow(e.RowIndex);
                     if (col == null || row == null || FieldOf(row, col.FieldName) == null) return;
                     SetValueFromUser(FieldOf(row, Properties.ValueMember) ?? row);
                     drop?.Close();
                 };
             }
+            // A View given after the default one replaces it in the drop-down.
+            grid.MainView = view;
             if (!ReferenceEquals(grid.DataSource, Properties.DataSource)) grid.DataSource = Properties.DataSource;
             return grid;
         }
