@@ -411,13 +411,16 @@ namespace DevExpress.XtraEditors
     /// <summary>An editor with a TextBox.</summary>
     public class TextEdit : BaseEdit
     {
+        bool typing;
         public TextEdit() { }
         public override string EditorTypeName { get { return "TextEdit"; } }
         internal override RepositoryItem CreateDefaultRepositoryItem() { return new RepositoryItemTextEdit(); }
         internal override Control CreateInnerControl()
         {
             var t = new TextBox { BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle };
-            t.TextChanged += (s, e) => { if (!syncing) { SetValueFromUser(ParseText(t.Text)); OnTextChanged(EventArgs.Empty); } };
+            // While the user types, the value follows the text but does not rewrite it (a date
+            // parsed from "11/4" would replace the year still to be typed); leaving shows it formatted.
+            t.TextChanged += (s, e) => { if (!syncing) { typing = true; try { SetValueFromUser(ParseText(t.Text)); } finally { typing = false; } OnTextChanged(EventArgs.Empty); } };
             t.Leave += (s, e) => { if (!syncing) UpdateDisplay(); };
             return t;
         }
@@ -434,7 +437,7 @@ namespace DevExpress.XtraEditors
         }
         internal override void UpdateDisplay()
         {
-            if (Box == null) return;
+            if (Box == null || typing) return;
             string text = Box.Focused ? Properties.GetEditText(EditValue) : Properties.GetDisplayText(EditValue);
             if (Box.Text == text) return;
             bool was = syncing; syncing = true;
@@ -605,10 +608,14 @@ namespace DevExpress.XtraEditors
             if (qe.Cancel) return;
             if (dropDown == null)
             {
-                dropDown = new ToolStripDropDown { Padding = Padding.Empty, AutoClose = true };
-                dropDown.Closed += (s, e) =>
+                dropDown = new PopupDropDown { Padding = Padding.Empty, AutoClose = true };
+                // Closed, or hidden by its popup control (Mono raises no Closed then), the drop-down
+                // ends as DevExpress's popup does: CloseUp, and the focus back on the editor.
+                dropDown.VisibleChanged += (s, e) =>
                 {
+                    if (dropDown.Visible) return;
                     OnPopupClosed(PopupCloseMode.Normal);
+                    Focus();
                 };
             }
             dropDown.Items.Clear();
@@ -620,6 +627,20 @@ namespace DevExpress.XtraEditors
             dropDown.Show(this, new Point(0, Height));
         }
         public override void ClosePopup() { if (dropDown != null && dropDown.Visible) dropDown.Close(); else base.ClosePopup(); }
+    }
+
+    /// <summary>
+    /// The drop-down of a popup editor. Mono keeps the keyboard for a shown drop-down until it is
+    /// dismissed, which closing or hiding it (PopupControl.Parent.Hide()) does not do: hidden, it
+    /// lets the keyboard go as Escape does.
+    /// </summary>
+    internal class PopupDropDown : ToolStripDropDown
+    {
+        protected override void OnVisibleChanged(EventArgs e)
+        {
+            if (!Visible) ProcessDialogKey(Keys.Escape);
+            base.OnVisibleChanged(e);
+        }
     }
 
     public class PopupContainerControl : Panel
@@ -885,16 +906,17 @@ namespace DevExpress.XtraEditors
             if (grid == null)
             {
                 grid = new DevExpress.XtraGrid.GridControl { Size = new Size(Math.Max(Width, 320), 200) };
-                grid.MainView = view;
                 grid.Surface.CellClick += (s, e) =>
                 {
                     var col = e.ColumnIndex >= 0 ? grid.Surface.Columns[e.ColumnIndex].Tag as DevExpress.XtraGrid.Columns.GridColumn : null;
-                    var row = view.GetRow(e.RowIndex);
+                    var row = Properties.View.GetRow(e.RowIndex);
                     if (col == null || row == null || FieldOf(row, col.FieldName) == null) return;
                     SetValueFromUser(FieldOf(row, Properties.ValueMember) ?? row);
                     drop?.Close();
                 };
             }
+            // A View given after the default one replaces it in the drop-down.
+            grid.MainView = view;
             if (!ReferenceEquals(grid.DataSource, Properties.DataSource)) grid.DataSource = Properties.DataSource;
             return grid;
         }
@@ -918,7 +940,7 @@ namespace DevExpress.XtraEditors
         void ShowGrid()
         {
             var g = Grid(); if (g == null) return;
-            if (drop == null) { drop = new ToolStripDropDown { Padding = Padding.Empty }; drop.Items.Add(new ToolStripControlHost(g) { Margin = Padding.Empty, AutoSize = false, Size = g.Size }); }
+            if (drop == null) { drop = new PopupDropDown { Padding = Padding.Empty }; drop.Items.Add(new ToolStripControlHost(g) { Margin = Padding.Empty, AutoSize = false, Size = g.Size }); }
             drop.Show(this, new Point(0, Height));
         }
     }

@@ -201,10 +201,14 @@ namespace DevExpress.XtraGrid
         public void EndUpdate() { RefreshDataSource(); }
         public void ShowPrintPreview() { (mainView as ColumnView)?.ShowPrintPreview(); }
         public void ExportToXls(string path) { (mainView as ColumnView)?.ExportToXls(path); }
+        /// <summary>
+        /// A list that loads itself is first asked for its rows once the form has been shown, after
+        /// the Load events of the form and its controls, as DevExpress's grid loads when first displayed.
+        /// </summary>
         protected override void OnHandleCreated(EventArgs e)
         {
             base.OnHandleCreated(e);
-            if (!loaded) { loaded = true; if (initCount == 0) ForceInitialize(); Load?.Invoke(this, EventArgs.Empty); (mainView as ColumnView)?.ApplyServerSort(); }
+            if (!loaded) { loaded = true; if (initCount == 0) ForceInitialize(); Load?.Invoke(this, EventArgs.Empty); BeginInvoke((Action)(() => (mainView as ColumnView)?.ApplyServerSort())); }
         }
         protected override void OnGotFocus(EventArgs e) { base.OnGotFocus(e); Surface.Focus(); }
         /// <summary>Bound before it had a binding context, the views take the source's position now.</summary>
@@ -297,7 +301,7 @@ namespace DevExpress.XtraGrid.Columns
     [DesignTimeVisible(false), ToolboxItem(false)]
     public class GridColumn : Component
     {
-        string fieldName, caption, name; bool visible; int visibleIndex = -1, width = 75; RepositoryItem columnEdit;
+        string fieldName, caption, name; bool visible; int visibleIndex = -1, width = 75; RepositoryItem columnEdit; FixedStyle fixedStyle;
         internal ColumnView view;
         public GridColumn() { }
         public ColumnView View { get { return view; } }
@@ -331,7 +335,7 @@ namespace DevExpress.XtraGrid.Columns
         public bool ReadOnly { get { return OptionsColumn.ReadOnly; } }
         public int ColumnHandle { get { return view == null ? -1 : view.ColumnHandleOf(this); } }
         public int AbsoluteIndex { get { return view == null ? -1 : view.Columns.IndexOf(this); } }
-        public FixedStyle Fixed { get; set; }
+        public FixedStyle Fixed { get { return fixedStyle; } set { fixedStyle = value; view?.LayoutChanged(); } }
         public ColumnSortOrder SortOrder
         {
             get { var s = view?.SortInfo.FirstOrDefault(i => i.Column == this); return s == null ? ColumnSortOrder.None : s.SortOrder; }
@@ -1095,8 +1099,11 @@ namespace DevExpress.XtraGrid.Views.Base
             bool was = syncing; syncing = building = true;
             try
             {
+                // Mono's DataGridView fails to clear its columns while a cell is current.
+                s.CurrentCell = null;
                 s.Columns.Clear();
-                foreach (var c in VisibleColumns)
+                // Columns fixed left come first (frozen, at their own width), those fixed right last.
+                foreach (var c in VisibleColumns.OrderBy(x => x.Fixed == FixedStyle.Left ? 0 : x.Fixed == FixedStyle.Right ? 2 : 1))
                 {
                     DataGridViewColumn dc;
                     var type = c.ColumnType;
@@ -1107,7 +1114,7 @@ namespace DevExpress.XtraGrid.Views.Base
                     dc.HeaderText = c.GetTextCaption();
                     dc.Width = Math.Max(c.MinWidth, c.Width);
                     dc.ReadOnly = !c.OptionsColumn.AllowEdit || c.OptionsColumn.ReadOnly;
-                    dc.Frozen = c.Fixed == FixedStyle.Left;
+                    if (c.Fixed == FixedStyle.Left) { dc.AutoSizeMode = DataGridViewAutoSizeColumnMode.None; dc.Frozen = true; }
                     dc.SortMode = DataGridViewColumnSortMode.Programmatic;
                     dc.ToolTipText = c.ToolTip;
                     s.Columns.Add(dc);
@@ -1148,6 +1155,8 @@ namespace DevExpress.XtraGrid.Views.Base
             finally { syncing = was; }
             int nh = s.CurrentCell != null ? s.CurrentCell.RowIndex : (controller.VisibleCount > 0 ? 0 : GridControl.InvalidRowHandle);
             if (nh != focusedRowHandle) { syncing = true; try { FocusedRowHandle = nh; } finally { syncing = was; } }
+            // The first current cell also gives the view its focused column.
+            if (focusedColumn == null && s.CurrentCell != null) { syncing = true; try { FocusedColumn = s.Columns[s.CurrentCell.ColumnIndex].Tag as GridColumn; } finally { syncing = was; } }
             RowCountChanged?.Invoke(this, EventArgs.Empty);
         }
         void OnCellValueNeeded(object sender, DataGridViewCellValueEventArgs e)
