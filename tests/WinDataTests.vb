@@ -359,20 +359,22 @@ Public Class WinDataTests
             Assert.False(lForm.gDirtyIndicator.IsDirty)
             Assert.Equal({"Boris"}, Read("LastName = 'Berg'", "FirstName"))
 
-            ' A pending change the database refuses (Email is unique) asks whether to drop it;
+            ' A typed change the database refuses (Email is unique) asks whether to drop it;
             ' Yes drops it.
             Dim lRow = lForm.DataNavigator.DataSource.CurrentRow
-            lRow.BeginEdit()
-            lRow("Email") = "ada.lind@example.com"
+            Find(Of DevExpress.XtraEditors.TextEdit)(lForm, "cEmail").Controls(0).Text = "ada.lind@example.com"
+            lForm.ValidateChildren()
             gAnswer = DialogResult.Yes
             lForm.SaveCurrentRecord()
+            Pump()
             Assert.Single(gBoxes)
+            Assert.Equal("bo.berg@example.com", Find(Of DevExpress.XtraEditors.TextEdit)(lForm, "cEmail").Text)
             Assert.Equal("bo.berg@example.com", lRow("Email"))
             Assert.Equal({"bo.berg@example.com"}, Read("LastName = 'Berg'", "Email"))
         Finally
             lFirstName.Controls(0).Text = "Bo"
             lForm.ValidateChildren()
-            lSave.PerformClick()
+            lForm.SaveCurrentRecord()
         End Try
         Assert.Equal({"Bo"}, Read("LastName = 'Berg'", "FirstName"))
     End Sub

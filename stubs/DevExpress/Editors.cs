@@ -390,6 +390,16 @@ namespace DevExpress.XtraEditors
         protected override void OnKeyPress(KeyPressEventArgs e) { base.OnKeyPress(e); properties.RaiseKeyPress(this, e); }
         protected override void OnEnter(EventArgs e) { base.OnEnter(e); properties.RaiseEnter(this, e); }
         protected override void OnLeave(EventArgs e) { base.OnLeave(e); properties.RaiseLeave(this, e); }
+        /// <summary>
+        /// .NET's Binding begins an edit on the current item before it writes the value (Mono's does
+        /// not): the row is saved when the edit ends, so a refused save reaches the one who ends it.
+        /// </summary>
+        protected override void OnValidating(CancelEventArgs e)
+        {
+            foreach (Binding b in DataBindings)
+                if (b.BindingManagerBase != null && b.BindingManagerBase.Position >= 0) (b.BindingManagerBase.Current as IEditableObject)?.BeginEdit();
+            base.OnValidating(e);
+        }
         protected override void OnClick(EventArgs e) { base.OnClick(e); properties.RaiseClick(this, e); }
         protected override void OnDoubleClick(EventArgs e) { base.OnDoubleClick(e); properties.RaiseDoubleClick(this, e); }
         protected override void OnGotFocus(EventArgs e)
