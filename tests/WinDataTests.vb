@@ -211,6 +211,33 @@ Public Class WinDataTests
     End Sub
 
     <Fact>
+    Public Sub GridPasteOverRowsSavesEachRow()
+        Dim lPersons = DataObject("stbv_Example_Persons", "LastName", "FirstName", "LastName")
+        Dim lGrid = Grid(lPersons)
+        Dim lView = CType(lGrid.MainView, afGridView)
+        lView.OptionsSelection.MultiSelectMode = DevExpress.XtraGrid.Views.Grid.GridMultiSelectMode.RowSelect
+        Braletix.Win.ClipboardData.SetXmlSpreadsheet(Nothing, New List(Of Object()) From {New Object() {"Ny", "Eke"}, New Object() {"Ola", "Lind"}})
+        Try
+            ' Over the focused row and the one below it: the other row is saved at once, the
+            ' focused one as an edited row is, here before Paste Append adds the rows anew.
+            lView.FocusedRowHandle = 2
+            lView.ClearSelection()
+            lView.SelectRow(2)
+            lView.SelectRow(3)
+            lGrid.afGridPopupMenu.Manager.Items("Paste" & lGrid.Name).PerformClick()
+            Assert.Equal({"Ola"}, Read("LastName = 'Lind'", "FirstName"))
+            lGrid.afGridPopupMenu.Manager.Items("PasteAppend" & lGrid.Name).PerformClick()
+            Assert.Equal({"Ny", "Ny"}, Read("LastName = 'Eke'", "FirstName"))
+        Finally
+            For Each lKey In Read("LastName IN ('Eke', 'Lind')", "PrimKey").Where(Function(k) Not k.StartsWith("e0000000"))
+                afAccessLayer.DelData("stbl_Example_Persons", lKey)
+            Next
+            afAccessLayer.PutData("stbv_Example_Persons", New List(Of KeyValuePair(Of String, Object)) From {New KeyValuePair(Of String, Object)("FirstName", "Dina")}, "e0000000-0000-0000-0000-000000000004", Nothing, Nothing, "stbl_Example_Persons")
+            afAccessLayer.PutData("stbv_Example_Persons", New List(Of KeyValuePair(Of String, Object)) From {New KeyValuePair(Of String, Object)("FirstName", "Ada")}, "e0000000-0000-0000-0000-000000000001", Nothing, Nothing, "stbl_Example_Persons")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub NavigatorDialogsChangeWhatIsLoaded()
         Dim lForm = Persons()
         Dim lNavigator = lForm.DataNavigator

@@ -840,11 +840,14 @@ namespace DevExpress.XtraGrid.Views.Base
             syncing = true;
             try
             {
-                if (row is IEditableObject eo) eo.BeginEdit();
+                // Only the focused row is edited until focus leaves it; other rows take the value at once.
+                if (row is IEditableObject eo && rowHandle == focusedRowHandle) eo.BeginEdit();
                 pd.SetValue(row, value ?? (row is DataRowView ? (object)DBNull.Value : null));
             }
             finally { syncing = false; }
             Surface?.InvalidateRow(Math.Max(0, Math.Min(rowHandle, Math.Max(0, RowCount - 1))));
+            // An open editor on that cell shows the new value; Mono's DataGridView would post its old text back.
+            var s = Surface; if (s != null && s.IsCurrentCellInEditMode && s.CurrentCell.RowIndex == rowHandle && s.CurrentCell.OwningColumn.Tag == col) s.RefreshEdit();
             CellValueChanged?.Invoke(this, new CellValueChangedEventArgs(rowHandle, col, value));
         }
         public void SetFocusedRowCellValue(GridColumn column, object value) { SetRowCellValue(focusedRowHandle, column, value); }

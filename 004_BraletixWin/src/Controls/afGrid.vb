@@ -1258,6 +1258,10 @@ Namespace Controls
                     If PasteTable.Rows.Count > 1 Then
                         ' NEW ROW PASTE PROCEDURE
 
+                        ' The focused row's pending edit is saved first; AcceptChanges below would
+                        ' mark it unchanged without saving it.
+                        view.UpdateCurrentRow()
+
                         Dim RecSource As afRecordSource = New afRecordSource(Ds.RecordSource)
                         ' The table that BulkCopy returns is what gets merged locally; PasteTable
                         ' itself is never added to the grid's table.
@@ -1278,8 +1282,7 @@ Namespace Controls
 
                         CType(DirectCast(DataSource, afDataObject).DataSource, DataTable).Merge(loadedData)
                         ' AcceptChanges marks the merged rows as unchanged, so they are not
-                        ' treated as pending inserts after BulkCopy has already stored them. It
-                        ' also accepts any other pending edits in that table.
+                        ' treated as pending inserts after BulkCopy has already stored them.
                         CType(DirectCast(DataSource, afDataObject).DataSource, DataTable).AcceptChanges()
 
                         view.EndDataUpdate()
