@@ -211,29 +211,36 @@ Public Class WinDataTests
     End Sub
 
     <Fact>
-    Public Sub GridPasteOverRowsSavesEachRow()
+    Public Sub GridCopyAndPasteOverCellsSaveEachRow()
         Dim lPersons = DataObject("stbv_Example_Persons", "LastName", "FirstName", "LastName")
         Dim lGrid = Grid(lPersons)
         Dim lView = CType(lGrid.MainView, afGridView)
-        lView.OptionsSelection.MultiSelectMode = DevExpress.XtraGrid.Views.Grid.GridMultiSelectMode.RowSelect
-        Braletix.Win.ClipboardData.SetXmlSpreadsheet(Nothing, New List(Of Object()) From {New Object() {"Ny", "Eke"}, New Object() {"Ola", "Lind"}})
+        Dim lSelect = Sub(pRows As Integer())
+                          lView.ClearSelection()
+                          For Each lRow In pRows
+                              lView.SelectCell(lRow, lView.Columns("FirstName"))
+                              lView.SelectCell(lRow, lView.Columns("LastName"))
+                          Next
+                      End Sub
         Try
-            ' Over the focused row and the one below it: the other row is saved at once, the
-            ' focused one as an edited row is, here before Paste Append adds the rows anew.
+            ' In cell selection (the default) a block of Bo Berg and Cai Dahl is copied and pasted
+            ' over the focused row and the one below it: the other row is saved at once, the
+            ' focused one as an edited row is, here before Paste Append adds the block anew.
+            lSelect({0, 1})
+            lGrid.afGridPopupMenu.Manager.Items("Copy" & lGrid.Name).PerformClick()
             lView.FocusedRowHandle = 2
-            lView.ClearSelection()
-            lView.SelectRow(2)
-            lView.SelectRow(3)
+            lSelect({2, 3})
             lGrid.afGridPopupMenu.Manager.Items("Paste" & lGrid.Name).PerformClick()
-            Assert.Equal({"Ola"}, Read("LastName = 'Lind'", "FirstName"))
+            Assert.Equal({"Cai", "Cai"}, Read("LastName = 'Dahl'", "FirstName"))
             lGrid.afGridPopupMenu.Manager.Items("PasteAppend" & lGrid.Name).PerformClick()
-            Assert.Equal({"Ny", "Ny"}, Read("LastName = 'Eke'", "FirstName"))
+            Assert.Equal({"Bo", "Bo", "Bo"}, Read("LastName = 'Berg'", "FirstName"))
         Finally
-            For Each lKey In Read("LastName IN ('Eke', 'Lind')", "PrimKey").Where(Function(k) Not k.StartsWith("e0000000"))
+            For Each lKey In Read("LastName IN ('Berg', 'Dahl')", "PrimKey").Where(Function(k) Not k.StartsWith("e0000000"))
                 afAccessLayer.DelData("stbl_Example_Persons", lKey)
             Next
-            afAccessLayer.PutData("stbv_Example_Persons", New List(Of KeyValuePair(Of String, Object)) From {New KeyValuePair(Of String, Object)("FirstName", "Dina")}, "e0000000-0000-0000-0000-000000000004", Nothing, Nothing, "stbl_Example_Persons")
-            afAccessLayer.PutData("stbv_Example_Persons", New List(Of KeyValuePair(Of String, Object)) From {New KeyValuePair(Of String, Object)("FirstName", "Ada")}, "e0000000-0000-0000-0000-000000000001", Nothing, Nothing, "stbl_Example_Persons")
+            For Each lPerson In {({"e0000000-0000-0000-0000-000000000004", "Dina", "Eke"}), ({"e0000000-0000-0000-0000-000000000001", "Ada", "Lind"})}
+                afAccessLayer.PutData("stbv_Example_Persons", New List(Of KeyValuePair(Of String, Object)) From {New KeyValuePair(Of String, Object)("FirstName", lPerson(1)), New KeyValuePair(Of String, Object)("LastName", lPerson(2))}, lPerson(0), Nothing, Nothing, "stbl_Example_Persons")
+            Next
         End Try
     End Sub
 

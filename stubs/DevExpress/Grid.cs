@@ -958,6 +958,8 @@ namespace DevExpress.XtraGrid.Views.Base
                 .OrderBy(c => c.RowIndex).ThenBy(c => c.ColumnIndex)
                 .Select(c => new GridCell(c.RowIndex, (GridColumn)c.OwningColumn.Tag)).ToArray();
         }
+        /// <summary>The columns of the selected cells in one row.</summary>
+        public GridColumn[] GetSelectedCells(int rowHandle) { return GetSelectedCells().Where(c => c.RowHandle == rowHandle).Select(c => c.Column).ToArray(); }
         public void SelectRow(int rowHandle)
         {
             selectedRows.Add(rowHandle);

@@ -1793,7 +1793,7 @@ Namespace Controls
                    view.GetSelectedCells().Length = 1 AndAlso _
                    view.VisibleColumns.Count > 1 Then
 
-                    Dim cell As GridCell = view.GetSelectedCells(0)
+                    Dim cell As GridCell = view.GetSelectedCells()(0)
 
                     If cell.Column.OptionsColumn.AllowEdit = True AndAlso cell.Column.OptionsColumn.ReadOnly = False AndAlso _
                        view.OptionsBehavior.Editable = True Then

@@ -28,7 +28,7 @@ Namespace Controls.Utils.afBandedGrid
                     ' A single cell is cleared only in cell-select mode with more than one visible
                     ' column. Otherwise the key falls through to row deletion.
                     If View.OptionsSelection.MultiSelectMode = GridMultiSelectMode.CellSelect AndAlso View.GetSelectedCells.Length = 1 AndAlso View.VisibleColumns.Count > 1 Then
-                        Dim vc As GridCell = View.GetSelectedCells(0)
+                        Dim vc As GridCell = View.GetSelectedCells()(0)
                         If vc.Column.OptionsColumn.AllowEdit AndAlso vc.Column.OptionsColumn.ReadOnly = False AndAlso View.OptionsBehavior.Editable Then
                             View.SetRowCellValue(vc.RowHandle, vc.Column, Nothing)
                         End If

@@ -73,7 +73,7 @@ Public Class afGridHandler
             ' deleting its row.
             If View.OptionsSelection.MultiSelectMode = DevExpress.XtraGrid.Views.Grid.GridMultiSelectMode.CellSelect _
                 AndAlso View.GetSelectedCells.Length = 1 AndAlso View.VisibleColumns.Count > 1 Then
-                Dim gcell As DevExpress.XtraGrid.Views.Base.GridCell = View.GetSelectedCells(0)
+                Dim gcell As DevExpress.XtraGrid.Views.Base.GridCell = View.GetSelectedCells()(0)
                 If gcell.Column.OptionsColumn.AllowEdit AndAlso Not gcell.Column.OptionsColumn.ReadOnly _
                      AndAlso View.OptionsBehavior.Editable Then
                     ' Only editable columns in an editable view are cleared. Otherwise Delete does
