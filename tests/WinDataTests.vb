@@ -234,6 +234,11 @@ Public Class WinDataTests
             Assert.Equal({"Cai", "Cai"}, Read("LastName = 'Dahl'", "FirstName"))
             lGrid.afGridPopupMenu.Manager.Items("PasteAppend" & lGrid.Name).PerformClick()
             Assert.Equal({"Bo", "Bo", "Bo"}, Read("LastName = 'Berg'", "FirstName"))
+
+            ' The banded grid appends the block as well.
+            Dim lBanded = Grid(DataObject("stbv_Example_Persons", "LastName", "FirstName", "LastName"), "afBandedGridView")
+            lBanded.afGridPopupMenu.Manager.Items("PasteAppend" & lBanded.Name).PerformClick()
+            Assert.Equal({"Cai", "Cai", "Cai", "Cai"}, Read("LastName = 'Dahl'", "FirstName"))
         Finally
             For Each lKey In Read("LastName IN ('Berg', 'Dahl')", "PrimKey").Where(Function(k) Not k.StartsWith("e0000000"))
                 afAccessLayer.DelData("stbl_Example_Persons", lKey)

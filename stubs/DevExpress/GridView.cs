@@ -475,8 +475,9 @@ namespace DevExpress.XtraGrid.Views.BandedGrid
         public BandedGridView(GridControl ownerGrid) : base(ownerGrid) { }
         protected override string ViewName { get { return "BandedGridView"; } }
         internal override string BaseInfoFallback { get { return "BandedGridView"; } }
+        // Columns is ColumnView's (a BandedGridColumnCollection): a second, typed Columns would leave
+        // Mono's late binder two members and no Columns(name) call.
         protected override GridColumnCollection CreateColumnCollection() { return new BandedGridColumnCollection(this); }
-        public new BandedGridColumnCollection Columns { get { return (BandedGridColumnCollection)base.Columns; } }
         public GridBandCollection Bands { get; } = new GridBandCollection();
         public new DevExpress.XtraGrid.Views.BandedGrid.ViewInfo.BandedGridHitInfo CalcHitInfo(Point pt)
         {
