@@ -396,9 +396,9 @@ Public Class WinDataTests
     Public Sub GridSortAndGroupBecomeTheOrderBy()
         Dim lPersons = DataObject("stbv_Example_Persons", "LastName", "FirstName", "LastName", "IsActive")
         Dim lView = CType(Grid(lPersons).MainView, afGridView)
+        ' A column grouped after another is sorted leads the sort.
+        lView.Columns("FirstName").SortOrder = DevExpress.Data.ColumnSortOrder.Descending
         lView.Columns("IsActive").GroupIndex = 0
-        lView.SortInfo.ClearAndAddRange({New DevExpress.XtraGrid.Columns.GridColumnSortInfo(lView.Columns("IsActive"), DevExpress.Data.ColumnSortOrder.Ascending),
-                                         New DevExpress.XtraGrid.Columns.GridColumnSortInfo(lView.Columns("FirstName"), DevExpress.Data.ColumnSortOrder.Descending)})
         Assert.Equal({"IsActive Asc", "FirstName Desc"}, lPersons.RecordSource.OrderByColumns.Select(Function(c) c.Name & If(c.Direction = eDescAsc.Desc, " Desc", " Asc")))
         Assert.Equal({"Cai", "Dina", "Bo", "Ada"}, Column(CType(lPersons.DataSource, DataTable), "FirstName"))
 

@@ -338,7 +338,8 @@ namespace DevExpress.XtraGrid.Columns
             set { view?.SetColumnSort(this, value); }
         }
         public ColumnSortMode SortMode { get; set; }
-        public int GroupIndex { get; set; } = -1;
+        int groupIndex = -1;
+        public int GroupIndex { get { return groupIndex; } set { if (groupIndex == value) return; groupIndex = value; view?.SortGroupsFirst(this); } }
         public DevExpress.Data.UnboundColumnType UnboundType { get; set; }
         public RepositoryItem ColumnEdit
         {
@@ -1041,12 +1042,20 @@ namespace DevExpress.XtraGrid.Views.Base
             controller.FilterExpression = activeFilterString;
             RefreshData();
         }
-        public void ClearSorting() { sortInfo.Clear(); }
+        /// <summary>Clears the sort of the columns that do not group.</summary>
+        public void ClearSorting() { sortInfo.ClearAndAddRange(sortInfo.Where(s => s.Column.GroupIndex >= 0).ToArray()); }
         internal void SetColumnSort(GridColumn column, ColumnSortOrder order)
         {
             var existing = sortInfo[column];
             if (existing != null) sortInfo.Remove(existing);
             if (order != ColumnSortOrder.None) sortInfo.Add(new GridColumnSortInfo(column, order));
+        }
+        /// <summary>Grouped columns lead the sort list in group order, a newly grouped one ascending.</summary>
+        internal void SortGroupsFirst(GridColumn column)
+        {
+            var list = sortInfo.ToList();
+            if (column.GroupIndex >= 0 && sortInfo[column] == null) list.Add(new GridColumnSortInfo(column, ColumnSortOrder.Ascending));
+            sortInfo.ClearAndAddRange(list.OrderBy(i => i.Column.GroupIndex < 0 ? int.MaxValue : i.Column.GroupIndex).ToArray());
         }
         bool sorting;
         void OnSortInfoChanged()
@@ -1078,7 +1087,7 @@ namespace DevExpress.XtraGrid.Views.Base
             var cur = col.SortOrder;
             var next = cur == ColumnSortOrder.Ascending ? ColumnSortOrder.Descending : ColumnSortOrder.Ascending;
             sorting = true;
-            try { if ((Control.ModifierKeys & Keys.Shift) == 0) sortInfo.Clear(); SetColumnSort(col, next); }
+            try { if ((Control.ModifierKeys & Keys.Shift) == 0) ClearSorting(); SetColumnSort(col, next); }
             finally { sorting = false; }
             OnSortInfoChanged();
         }

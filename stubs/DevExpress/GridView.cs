@@ -362,9 +362,11 @@ namespace DevExpress.XtraGrid.Views.Grid
             };
             if (column != null)
             {
-                add(GridStringId.MenuColumnSortAscending, (s, e) => { if (OptionsCustomization.AllowSort) { SortInfo.Clear(); column.SortOrder = DevExpress.Data.ColumnSortOrder.Ascending; } });
-                add(GridStringId.MenuColumnSortDescending, (s, e) => { if (OptionsCustomization.AllowSort) { SortInfo.Clear(); column.SortOrder = DevExpress.Data.ColumnSortOrder.Descending; } });
+                add(GridStringId.MenuColumnSortAscending, (s, e) => { if (OptionsCustomization.AllowSort) { ClearSorting(); column.SortOrder = DevExpress.Data.ColumnSortOrder.Ascending; } });
+                add(GridStringId.MenuColumnSortDescending, (s, e) => { if (OptionsCustomization.AllowSort) { ClearSorting(); column.SortOrder = DevExpress.Data.ColumnSortOrder.Descending; } });
                 add(GridStringId.MenuColumnClearSorting, (s, e) => ClearSorting());
+                if (OptionsCustomization.AllowGroup && column.OptionsColumn.AllowGroup != DefaultBoolean.False)
+                    add(column.GroupIndex < 0 ? GridStringId.MenuColumnGroup : GridStringId.MenuColumnUnGroup, (s, e) => column.GroupIndex = column.GroupIndex < 0 ? GroupCount : -1);
             }
             add(optionsView.ShowAutoFilterRow ? GridStringId.MenuColumnAutoFilterRowHide : GridStringId.MenuColumnAutoFilterRowShow, (s, e) => optionsView.ShowAutoFilterRow = !optionsView.ShowAutoFilterRow);
             add(GridStringId.MenuColumnFilterEditor, (s, e) => ShowFilterEditor(column));

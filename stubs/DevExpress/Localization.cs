@@ -19,7 +19,7 @@ namespace DevExpress.XtraEditors.Controls
 
 namespace DevExpress.XtraGrid.Localization
 {
-    public enum GridStringId { ColumnViewExceptionMessage, MenuColumnAutoFilterRowShow, MenuColumnAutoFilterRowHide, MenuColumnClearSorting, MenuColumnFilterEditor, MenuColumnSortAscending, MenuColumnSortDescending }
+    public enum GridStringId { ColumnViewExceptionMessage, MenuColumnAutoFilterRowShow, MenuColumnAutoFilterRowHide, MenuColumnClearSorting, MenuColumnFilterEditor, MenuColumnSortAscending, MenuColumnSortDescending, MenuColumnGroup, MenuColumnUnGroup }
     public class GridLocalizer : XtraLocalizer<GridStringId>
     {
         static GridLocalizer active = new GridLocalizer();
