@@ -449,8 +449,17 @@ namespace DevExpress.XtraEditors
         public string SelectedText { get { return Box.SelectedText; } set { Box.SelectedText = value; } }
         public void Select(int start, int length) { Box.Select(start, length); }
         public override void SelectAll() { Box.SelectAll(); }
-        public void Copy() { Box.Copy(); }
-        public void Paste() { Box.Paste(); }
+        // A list editor (a ComboBox inside) copies its selected or shown text; an editable one pastes into its text.
+        public void Copy()
+        {
+            if (Box != null) Box.Copy();
+            else if (Inner is System.Windows.Forms.ComboBox c && c.Text.Length > 0) Clipboard.SetText(c.DropDownStyle != ComboBoxStyle.DropDownList && c.SelectionLength > 0 ? c.SelectedText : c.Text);
+        }
+        public void Paste()
+        {
+            if (Box != null) Box.Paste();
+            else if (Inner is System.Windows.Forms.ComboBox c && c.DropDownStyle != ComboBoxStyle.DropDownList && Clipboard.ContainsText()) c.SelectedText = Clipboard.GetText();
+        }
         public void Cut() { Box.Cut(); }
         public void Undo() { Box.Undo(); }
         public void DeselectAll() { Box.DeselectAll(); }

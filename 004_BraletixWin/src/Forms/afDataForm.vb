@@ -315,12 +315,11 @@ Public Class afDataForm
                         tDataObject.RefreshDataSource()
 
                     Case "cCMCopy"
-                        ' Copy and paste are sent as keystrokes to whichever control has focus
-                        ' when the menu closes.
-                        SendKeys.Send("^(c)")
+                        ' Copy and paste act on the editor whose menu it is.
+                        If TypeOf Me.gLastActiveEditor Is TextEdit Then DirectCast(Me.gLastActiveEditor, TextEdit).Copy()
 
                     Case "cCMPaste"
-                        SendKeys.Send("^(v)")
+                        If TypeOf Me.gLastActiveEditor Is TextEdit Then DirectCast(Me.gLastActiveEditor, TextEdit).Paste()
                 End Select
             End With
         End If
