@@ -361,6 +361,38 @@ Public Class WinDataTests
         Assert.Equal({"Bo"}, Read("LastName = 'Berg'", "FirstName"))
     End Sub
 
+    <Fact>
+    Public Sub DataFormFieldMenuCopiesPastesAndFiltersFor()
+        Dim lForm = Persons()
+        Dim lItems = lForm.afContextMenu.Manager.Items
+        Dim lMenuOf = Function(pName As String) As DevExpress.XtraEditors.TextEdit
+                          Dim lEdit = Find(Of DevExpress.XtraEditors.TextEdit)(lForm, pName)
+                          For Each lEvent In {"OnMouseDown", "OnMouseUp"}
+                              GetType(Control).GetMethod(lEvent, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(lEdit, {New MouseEventArgs(MouseButtons.Right, 1, 2, 2, 0)})
+                          Next
+                          Pump()
+                          lEdit.SelectAll()
+                          Return lEdit
+                      End Function
+        ' Copy and Paste act on the field whose menu it is.
+        lMenuOf("cFirstName")
+        lItems("cCMCopy").PerformClick()
+        Dim lLastName = lMenuOf("cLastName")
+        lItems("cCMPaste").PerformClick()
+        Assert.Equal("Bo", lLastName.Text)
+        lLastName.Text = "Berg"
+
+        ' Text typed into Filter For (in the third menu shown) filters the field when the menu closes.
+        lMenuOf("cFirstName")
+        Dim lMenu = CType(GetType(DevExpress.XtraBars.PopupMenu).GetField("menu", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(lForm.afContextMenu), ContextMenuStrip)
+        Dim lFilterFor = CType(lMenu.Items.OfType(Of ToolStripControlHost)().Single().Control, DevExpress.XtraEditors.TextEdit)
+        lFilterFor.Controls(0).Focus()
+        lFilterFor.Controls(0).Text = "Ca"
+        lForm.afContextMenu.HidePopup()
+        Pump()
+        Assert.Equal({"Cai"}, Column(CType(lForm.DataNavigator.DataSource.DataSource, DataTable), "FirstName"))
+    End Sub
+
     Private Shared Function Rule(ByVal pName As String, ParamArray pArguments As Object()) As String
         Return CStr(GetType(afGridView).GetMethod(pName, BindingFlags.Static Or BindingFlags.NonPublic).Invoke(Nothing, pArguments))
     End Function

@@ -224,9 +224,9 @@ namespace DevExpress.XtraBars
     /// <summary>An editor in a bar: a RepositoryItem shown by its editor control.</summary>
     public class BarEditItem : BarItem
     {
-        RepositoryItem edit; object editValue; int width = 100;
+        RepositoryItem edit; object editValue; int width = 100; bool pushing;
         public event EventHandler EditValueChanged;
-        public event EventHandler HiddenEditor;
+        public event ItemClickEventHandler HiddenEditor;
         public event EventHandler ShownEditor;
         public BarEditItem() { }
         public BarEditItem(BarManager manager, RepositoryItem edit) { Edit = edit; manager?.Items.Add(this); }
@@ -239,7 +239,9 @@ namespace DevExpress.XtraBars
             {
                 if (Equals(editValue, value)) return;
                 editValue = value;
-                foreach (var v in views) if (v is ToolStripControlHost h && h.Control is BaseEdit be) be.EditValue = value;
+                // The editors share the repository item and so each other's EditValueChanged: only a value the user typed is taken.
+                pushing = true;
+                try { foreach (var v in views) if (v is ToolStripControlHost h && h.Control is BaseEdit be) be.EditValue = value; } finally { pushing = false; }
                 EditValueChanged?.Invoke(this, EventArgs.Empty);
             }
         }
@@ -249,10 +251,16 @@ namespace DevExpress.XtraBars
             if (edit != null) editor.UseProperties(edit);
             editor.EditValue = editValue;
             editor.Width = link != null && link.UserWidth > 0 ? link.UserWidth : width;
-            editor.EditValueChanged += (s, e) => EditValue = editor.EditValue;
-            editor.Enter += (s, e) => ShownEditor?.Invoke(this, EventArgs.Empty);
-            editor.Leave += (s, e) => HiddenEditor?.Invoke(this, EventArgs.Empty);
+            editor.EditValueChanged += (s, e) => { if (!pushing) EditValue = editor.EditValue; };
+            // In a menu, where the editor gets no Enter or Leave under Mono, it is shown when focused and
+            // closes with the menu; Enter closes the menu.
+            bool shown = false;
+            Action hide = () => { if (!shown) return; shown = false; HiddenEditor?.Invoke(this, new ItemClickEventArgs(this, link)); };
+            editor.GotFocus += (s, e) => { shown = true; ShownEditor?.Invoke(this, EventArgs.Empty); };
+            editor.Leave += (s, e) => hide();
             var host = new ToolStripControlHost(editor) { AutoSize = false, Width = editor.Width };
+            host.OwnerChanged += (s, e) => { if (host.Owner is ToolStripDropDown d) d.Closed += (o, a) => hide(); };
+            editor.KeyDown += (s, e) => { if (e.KeyCode == Keys.Enter && host.Owner is ToolStripDropDown d) { e.Handled = true; d.Close(ToolStripDropDownCloseReason.Keyboard); } };
             return host;
         }
         internal override void UpdateView(ToolStripItem v)
