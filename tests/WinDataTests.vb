@@ -234,6 +234,45 @@ Public Class WinDataTests
     End Sub
 
     <Fact>
+    Public Sub GridCopyAndPasteOverCellsSaveEachRow()
+        Dim lPersons = DataObject("stbv_Example_Persons", "LastName", "FirstName", "LastName")
+        Dim lGrid = Grid(lPersons)
+        Dim lView = CType(lGrid.MainView, afGridView)
+        Dim lSelect = Sub(pRows As Integer())
+                          lView.ClearSelection()
+                          For Each lRow In pRows
+                              lView.SelectCell(lRow, lView.Columns("FirstName"))
+                              lView.SelectCell(lRow, lView.Columns("LastName"))
+                          Next
+                      End Sub
+        Try
+            ' In cell selection (the default) a block of Bo Berg and Cai Dahl is copied and pasted
+            ' over the focused row and the one below it: the other row is saved at once, the
+            ' focused one as an edited row is, here before Paste Append adds the block anew.
+            lSelect({0, 1})
+            lGrid.afGridPopupMenu.Manager.Items("Copy" & lGrid.Name).PerformClick()
+            lView.FocusedRowHandle = 2
+            lSelect({2, 3})
+            lGrid.afGridPopupMenu.Manager.Items("Paste" & lGrid.Name).PerformClick()
+            Assert.Equal({"Cai", "Cai"}, Read("LastName = 'Dahl'", "FirstName"))
+            lGrid.afGridPopupMenu.Manager.Items("PasteAppend" & lGrid.Name).PerformClick()
+            Assert.Equal({"Bo", "Bo", "Bo"}, Read("LastName = 'Berg'", "FirstName"))
+
+            ' The banded grid appends the block as well.
+            Dim lBanded = Grid(DataObject("stbv_Example_Persons", "LastName", "FirstName", "LastName"), "afBandedGridView")
+            lBanded.afGridPopupMenu.Manager.Items("PasteAppend" & lBanded.Name).PerformClick()
+            Assert.Equal({"Cai", "Cai", "Cai", "Cai"}, Read("LastName = 'Dahl'", "FirstName"))
+        Finally
+            For Each lKey In Read("LastName IN ('Berg', 'Dahl')", "PrimKey").Where(Function(k) Not k.StartsWith("e0000000"))
+                afAccessLayer.DelData("stbl_Example_Persons", lKey)
+            Next
+            For Each lPerson In {({"e0000000-0000-0000-0000-000000000004", "Dina", "Eke"}), ({"e0000000-0000-0000-0000-000000000001", "Ada", "Lind"})}
+                afAccessLayer.PutData("stbv_Example_Persons", New List(Of KeyValuePair(Of String, Object)) From {New KeyValuePair(Of String, Object)("FirstName", lPerson(1)), New KeyValuePair(Of String, Object)("LastName", lPerson(2))}, lPerson(0), Nothing, Nothing, "stbl_Example_Persons")
+            Next
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub NavigatorDialogsChangeWhatIsLoaded()
         Dim lForm = Persons()
         Dim lNavigator = lForm.DataNavigator
@@ -379,6 +418,38 @@ Public Class WinDataTests
         Assert.Equal({"Bo"}, Read("LastName = 'Berg'", "FirstName"))
     End Sub
 
+    <Fact>
+    Public Sub DataFormFieldMenuCopiesPastesAndFiltersFor()
+        Dim lForm = Persons()
+        Dim lItems = lForm.afContextMenu.Manager.Items
+        Dim lMenuOf = Function(pName As String) As DevExpress.XtraEditors.TextEdit
+                          Dim lEdit = Find(Of DevExpress.XtraEditors.TextEdit)(lForm, pName)
+                          For Each lEvent In {"OnMouseDown", "OnMouseUp"}
+                              GetType(Control).GetMethod(lEvent, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(lEdit, {New MouseEventArgs(MouseButtons.Right, 1, 2, 2, 0)})
+                          Next
+                          Pump()
+                          lEdit.SelectAll()
+                          Return lEdit
+                      End Function
+        ' Copy and Paste act on the field whose menu it is.
+        lMenuOf("cFirstName")
+        lItems("cCMCopy").PerformClick()
+        Dim lLastName = lMenuOf("cLastName")
+        lItems("cCMPaste").PerformClick()
+        Assert.Equal("Bo", lLastName.Text)
+        lLastName.Text = "Berg"
+
+        ' Text typed into Filter For (in the third menu shown) filters the field when the menu closes.
+        lMenuOf("cFirstName")
+        Dim lMenu = CType(GetType(DevExpress.XtraBars.PopupMenu).GetField("menu", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(lForm.afContextMenu), ContextMenuStrip)
+        Dim lFilterFor = CType(lMenu.Items.OfType(Of ToolStripControlHost)().Single().Control, DevExpress.XtraEditors.TextEdit)
+        lFilterFor.Controls(0).Focus()
+        lFilterFor.Controls(0).Text = "Ca"
+        lForm.afContextMenu.HidePopup()
+        Pump()
+        Assert.Equal({"Cai"}, Column(CType(lForm.DataNavigator.DataSource.DataSource, DataTable), "FirstName"))
+    End Sub
+
     Private Shared Function Rule(ByVal pName As String, ParamArray pArguments As Object()) As String
         Return CStr(GetType(afGridView).GetMethod(pName, BindingFlags.Static Or BindingFlags.NonPublic).Invoke(Nothing, pArguments))
     End Function
@@ -414,9 +485,9 @@ Public Class WinDataTests
     Public Sub GridSortAndGroupBecomeTheOrderBy()
         Dim lPersons = DataObject("stbv_Example_Persons", "LastName", "FirstName", "LastName", "IsActive")
         Dim lView = CType(Grid(lPersons).MainView, afGridView)
+        ' A column grouped after another is sorted leads the sort.
+        lView.Columns("FirstName").SortOrder = DevExpress.Data.ColumnSortOrder.Descending
         lView.Columns("IsActive").GroupIndex = 0
-        lView.SortInfo.ClearAndAddRange({New DevExpress.XtraGrid.Columns.GridColumnSortInfo(lView.Columns("IsActive"), DevExpress.Data.ColumnSortOrder.Ascending),
-                                         New DevExpress.XtraGrid.Columns.GridColumnSortInfo(lView.Columns("FirstName"), DevExpress.Data.ColumnSortOrder.Descending)})
         Assert.Equal({"IsActive Asc", "FirstName Desc"}, lPersons.RecordSource.OrderByColumns.Select(Function(c) c.Name & If(c.Direction = eDescAsc.Desc, " Desc", " Asc")))
         Assert.Equal({"Cai", "Dina", "Bo", "Ada"}, Column(CType(lPersons.DataSource, DataTable), "FirstName"))
 

@@ -342,7 +342,8 @@ namespace DevExpress.XtraGrid.Columns
             set { view?.SetColumnSort(this, value); }
         }
         public ColumnSortMode SortMode { get; set; }
-        public int GroupIndex { get; set; } = -1;
+        int groupIndex = -1;
+        public int GroupIndex { get { return groupIndex; } set { if (groupIndex == value) return; groupIndex = value; view?.SortGroupsFirst(this); } }
         public DevExpress.Data.UnboundColumnType UnboundType { get; set; }
         public RepositoryItem ColumnEdit
         {
@@ -845,11 +846,14 @@ namespace DevExpress.XtraGrid.Views.Base
             syncing = true;
             try
             {
-                if (row is IEditableObject eo) eo.BeginEdit();
+                // Only the focused row is edited until focus leaves it; other rows take the value at once.
+                if (row is IEditableObject eo && rowHandle == focusedRowHandle) eo.BeginEdit();
                 pd.SetValue(row, value ?? (row is DataRowView ? (object)DBNull.Value : null));
             }
             finally { syncing = false; }
             Surface?.InvalidateRow(Math.Max(0, Math.Min(rowHandle, Math.Max(0, RowCount - 1))));
+            // An open editor on that cell shows the new value; Mono's DataGridView would post its old text back.
+            var s = Surface; if (s != null && s.IsCurrentCellInEditMode && s.CurrentCell.RowIndex == rowHandle && s.CurrentCell.OwningColumn.Tag == col) s.RefreshEdit();
             CellValueChanged?.Invoke(this, new CellValueChangedEventArgs(rowHandle, col, value));
         }
         public void SetFocusedRowCellValue(GridColumn column, object value) { SetRowCellValue(focusedRowHandle, column, value); }
@@ -960,6 +964,8 @@ namespace DevExpress.XtraGrid.Views.Base
                 .OrderBy(c => c.RowIndex).ThenBy(c => c.ColumnIndex)
                 .Select(c => new GridCell(c.RowIndex, (GridColumn)c.OwningColumn.Tag)).ToArray();
         }
+        /// <summary>The columns of the selected cells in one row.</summary>
+        public GridColumn[] GetSelectedCells(int rowHandle) { return GetSelectedCells().Where(c => c.RowHandle == rowHandle).Select(c => c.Column).ToArray(); }
         public void SelectRow(int rowHandle)
         {
             selectedRows.Add(rowHandle);
@@ -1041,12 +1047,20 @@ namespace DevExpress.XtraGrid.Views.Base
             controller.FilterExpression = activeFilterString;
             RefreshData();
         }
-        public void ClearSorting() { sortInfo.Clear(); }
+        /// <summary>Clears the sort of the columns that do not group.</summary>
+        public void ClearSorting() { sortInfo.ClearAndAddRange(sortInfo.Where(s => s.Column.GroupIndex >= 0).ToArray()); }
         internal void SetColumnSort(GridColumn column, ColumnSortOrder order)
         {
             var existing = sortInfo[column];
             if (existing != null) sortInfo.Remove(existing);
             if (order != ColumnSortOrder.None) sortInfo.Add(new GridColumnSortInfo(column, order));
+        }
+        /// <summary>Grouped columns lead the sort list in group order, a newly grouped one ascending.</summary>
+        internal void SortGroupsFirst(GridColumn column)
+        {
+            var list = sortInfo.ToList();
+            if (column.GroupIndex >= 0 && sortInfo[column] == null) list.Add(new GridColumnSortInfo(column, ColumnSortOrder.Ascending));
+            sortInfo.ClearAndAddRange(list.OrderBy(i => i.Column.GroupIndex < 0 ? int.MaxValue : i.Column.GroupIndex).ToArray());
         }
         bool sorting;
         void OnSortInfoChanged()
@@ -1078,7 +1092,7 @@ namespace DevExpress.XtraGrid.Views.Base
             var cur = col.SortOrder;
             var next = cur == ColumnSortOrder.Ascending ? ColumnSortOrder.Descending : ColumnSortOrder.Ascending;
             sorting = true;
-            try { if ((Control.ModifierKeys & Keys.Shift) == 0) sortInfo.Clear(); SetColumnSort(col, next); }
+            try { if ((Control.ModifierKeys & Keys.Shift) == 0) ClearSorting(); SetColumnSort(col, next); }
             finally { sorting = false; }
             OnSortInfoChanged();
         }

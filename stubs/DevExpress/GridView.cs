@@ -364,9 +364,11 @@ namespace DevExpress.XtraGrid.Views.Grid
             };
             if (column != null)
             {
-                add(GridStringId.MenuColumnSortAscending, (s, e) => { if (OptionsCustomization.AllowSort) { SortInfo.Clear(); column.SortOrder = DevExpress.Data.ColumnSortOrder.Ascending; } });
-                add(GridStringId.MenuColumnSortDescending, (s, e) => { if (OptionsCustomization.AllowSort) { SortInfo.Clear(); column.SortOrder = DevExpress.Data.ColumnSortOrder.Descending; } });
+                add(GridStringId.MenuColumnSortAscending, (s, e) => { if (OptionsCustomization.AllowSort) { ClearSorting(); column.SortOrder = DevExpress.Data.ColumnSortOrder.Ascending; } });
+                add(GridStringId.MenuColumnSortDescending, (s, e) => { if (OptionsCustomization.AllowSort) { ClearSorting(); column.SortOrder = DevExpress.Data.ColumnSortOrder.Descending; } });
                 add(GridStringId.MenuColumnClearSorting, (s, e) => ClearSorting());
+                if (OptionsCustomization.AllowGroup && column.OptionsColumn.AllowGroup != DefaultBoolean.False)
+                    add(column.GroupIndex < 0 ? GridStringId.MenuColumnGroup : GridStringId.MenuColumnUnGroup, (s, e) => column.GroupIndex = column.GroupIndex < 0 ? GroupCount : -1);
             }
             add(optionsView.ShowAutoFilterRow ? GridStringId.MenuColumnAutoFilterRowHide : GridStringId.MenuColumnAutoFilterRowShow, (s, e) => optionsView.ShowAutoFilterRow = !optionsView.ShowAutoFilterRow);
             add(GridStringId.MenuColumnFilterEditor, (s, e) => ShowFilterEditor(column));
@@ -477,8 +479,9 @@ namespace DevExpress.XtraGrid.Views.BandedGrid
         public BandedGridView(GridControl ownerGrid) : base(ownerGrid) { }
         protected override string ViewName { get { return "BandedGridView"; } }
         internal override string BaseInfoFallback { get { return "BandedGridView"; } }
+        // Columns is ColumnView's (a BandedGridColumnCollection): a second, typed Columns would leave
+        // Mono's late binder two members and no Columns(name) call.
         protected override GridColumnCollection CreateColumnCollection() { return new BandedGridColumnCollection(this); }
-        public new BandedGridColumnCollection Columns { get { return (BandedGridColumnCollection)base.Columns; } }
         public GridBandCollection Bands { get; } = new GridBandCollection();
         public new DevExpress.XtraGrid.Views.BandedGrid.ViewInfo.BandedGridHitInfo CalcHitInfo(Point pt)
         {
