@@ -228,7 +228,6 @@ namespace DevExpress.XtraBars
         RepositoryItem edit; object editValue; int width = 100; bool pushing;
         public event EventHandler EditValueChanged;
         public event ItemClickEventHandler HiddenEditor;
-        public event EventHandler ShownEditor;
         public BarEditItem() { }
         public BarEditItem(BarManager manager, RepositoryItem edit) { Edit = edit; manager?.Items.Add(this); }
         public RepositoryItem Edit { get { return edit; } set { edit = value; } }
@@ -257,7 +256,7 @@ namespace DevExpress.XtraBars
             // closes with the menu; Enter closes the menu.
             bool shown = false;
             Action hide = () => { if (!shown) return; shown = false; HiddenEditor?.Invoke(this, new ItemClickEventArgs(this, link)); };
-            editor.GotFocus += (s, e) => { shown = true; ShownEditor?.Invoke(this, EventArgs.Empty); };
+            editor.GotFocus += (s, e) => shown = true;
             editor.Leave += (s, e) => hide();
             var host = new ToolStripControlHost(editor) { AutoSize = false, Width = editor.Width };
             host.OwnerChanged += (s, e) => { if (host.Owner is ToolStripDropDown d) d.Closed += (o, a) => hide(); };
