@@ -221,12 +221,13 @@ Public Class WinDataTests
         lItems("EnableBlockSelection" & lGrid.Name).PerformClick()
         Assert.Equal(DevExpress.XtraGrid.Views.Grid.GridMultiSelectMode.CellSelect, lView.OptionsSelection.MultiSelectMode)
 
-        ' A right click on the row indicator, then Delete: the row goes, not just the cell.
+        ' A cell of the first row is selected; a right click on another row's indicator, then Delete: that row goes, not the first.
         Dim lRow = lView.RowCount - 1
         lView.ClearSelection()
-        lView.SelectCell(lRow, lView.Columns("FirstName"))
-        Dim lIndicator = lGrid.Controls.OfType(Of DataGridView)().First().GetCellDisplayRectangle(-1, lRow, False)
-        GetType(Control).GetMethod("OnMouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(lGrid, {New MouseEventArgs(MouseButtons.Right, 1, lIndicator.X + 2, lIndicator.Y + 2, 0)})
+        lView.SelectCell(0, lView.Columns("FirstName"))
+        Dim lSurface = lGrid.Controls.OfType(Of DataGridView)().First()
+        Dim lIndicator = lSurface.GetCellDisplayRectangle(-1, lRow, False)
+        GetType(DataGridView).GetMethod("OnMouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(lSurface, {New MouseEventArgs(MouseButtons.Right, 1, lIndicator.X + 2, lIndicator.Y + 2, 0)})
         gAnswer = DialogResult.Yes
         lItems("Delete" & lGrid.Name).PerformClick()
         Assert.Empty(Read("LastName = 'Zed'", "FirstName"))

@@ -72,6 +72,13 @@ namespace DevExpress.XtraGrid
             ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.DisableResizing;
             ColumnHeadersHeight = 22;
         }
+        // The surface raises no CellMouseDown for a row header; its view takes the click after the surface's own selection.
+        protected override void OnMouseDown(MouseEventArgs e)
+        {
+            base.OnMouseDown(e);
+            var hit = HitTest(e.X, e.Y);
+            if (View != null && hit.Type == DataGridViewHitTestType.RowHeader) View.OnIndicatorMouseDown(hit.RowIndex);
+        }
         protected override bool ProcessDataGridViewKey(KeyEventArgs e)
         {
             if (View != null)
@@ -1268,6 +1275,22 @@ namespace DevExpress.XtraGrid.Views.Base
                 var cell = Surface[e.ColumnIndex, e.RowIndex];
                 if (!cell.Selected) { Surface.ClearSelection(); Surface.CurrentCell = cell; cell.Selected = true; }
             }
+        }
+        // A row indicator focuses its row; in cell multi-select it selects the row's cells, keeps a selection that holds the row and adds to one with Ctrl.
+        internal void OnIndicatorMouseDown(int row)
+        {
+            var s = Surface;
+            var cells = s.Rows[row].Cells.Cast<DataGridViewCell>().Where(c => c.Visible).ToList();
+            if (cells.Count == 0) return;
+            var selected = s.SelectedCells.Cast<DataGridViewCell>().ToList();
+            bool ctrl = (Control.ModifierKeys & Keys.Control) != 0;
+            var current = s.CurrentCell != null ? cells.FirstOrDefault(c => c.ColumnIndex == s.CurrentCell.ColumnIndex) : null;
+            s.CurrentCell = current ?? cells[0];
+            if (!s.MultiSelect || s.SelectionMode != DataGridViewSelectionMode.CellSelect) return;
+            bool held = cells.Any(c => selected.Contains(c));
+            s.ClearSelection();
+            if (ctrl || held) foreach (var c in selected) c.Selected = true;
+            if (ctrl || !held) foreach (var c in cells) c.Selected = true;
         }
         void OnSurfaceMouseDown(object sender, MouseEventArgs e) { RaiseMouseDown(e); }
         void OnSurfaceMouseUp(object sender, MouseEventArgs e)
