@@ -491,7 +491,7 @@ namespace DevExpress.XtraBars
         internal void RaiseItemClick(ItemClickEventArgs e) { ItemClick?.Invoke(this, e); ItemPress?.Invoke(this, e); }
         public void CloseMenus() { }
         public void HideToolBarsPopup() { }
-        public void ForceInitialize() { Arrange(); }
+        public void ForceInitialize() { Arrange(false); }
         public void BeginUpdate() { initCount++; }
         public void EndUpdate() { if (initCount > 0) initCount--; if (initCount == 0) Arrange(); }
         public void BeginInit() { initCount++; }
@@ -510,8 +510,8 @@ namespace DevExpress.XtraBars
             return d;
         }
 
-        /// <summary>Puts each bar's strip into the dock control of its edge.</summary>
-        void Arrange()
+        /// <summary>Puts each bar's strip into the dock control of its edge; a bar already there is built anew unless rebuild is false.</summary>
+        void Arrange(bool rebuild = true)
         {
             if (form == null) return;
             foreach (var bar in bars)
@@ -521,7 +521,7 @@ namespace DevExpress.XtraBars
                 var dock = DockFor(style);
                 var c = bar.Control;
                 if (c.Parent != dock) { c.Dock = DockStyle.Top; dock.Controls.Add(c); c.BringToFront(); }
-                else bar.Rebuild();
+                else if (rebuild) bar.Rebuild();
                 dock.Arrange();
             }
             foreach (var d in dockControls) d.Arrange();
@@ -598,6 +598,14 @@ namespace DevExpress.XtraBars.Controls
             set { strip = value; strip.Dock = DockStyle.Fill; Controls.Add(strip); Height = strip.PreferredSize.Height; }
         }
         public override Size GetPreferredSize(Size proposedSize) { return strip == null ? Size.Empty : new Size(strip.PreferredSize.Width, strip.PreferredSize.Height); }
+        /// <summary>Paints the bar now: its strip with the items, and the controls that items host.</summary>
+        public new void Update()
+        {
+            base.Update();
+            if (strip == null) return;
+            strip.Update();
+            foreach (Control c in strip.Controls) c.Update();
+        }
     }
 }
 
