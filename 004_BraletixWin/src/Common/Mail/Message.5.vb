@@ -255,7 +255,7 @@ Namespace Common.Mail
 
                         Dim vCall As New afProcedureCall("sstp_Mail_MessageSaveRecipient")
                         vCall.Parameters.Add("MessageRef", gMessageRef, SqlDbType.UniqueIdentifier)
-                        vCall.Parameters.Add("Name", vNameEmail.Name, SqlDbType.VarChar, 12)
+                        vCall.Parameters.Add("Name", vNameEmail.Name, SqlDbType.VarChar, 200)
                         vCall.Parameters.Add("EMail", vNameEmail.Email, SqlDbType.VarChar)
                         vCall.Parameters.Add("Type", vType, SqlDbType.VarChar)
                         vCall.Parameters.Add("SortOrder", n, SqlDbType.Int)
