@@ -273,7 +273,11 @@ Public Class DataAccessTests
         Dim lKey = afAccessLayer.AddData("stbv_Example_Files", Fields("FileName", "pending"), New afSelectColumnCollection(), "stbl_Example_Files").Rows(0)("PrimKey").ToString()
 
         Dim lFiles As New afFileStoreLayer()
+        ' The counter ends at the file's own size: the last block counts the bytes read.
+        Dim lProgress As New List(Of Integer)
+        AddHandler lFiles.ProgressUpdated, Sub(pProgress As Integer, pText As String, pRate As String, ByRef pCancel As Boolean) lProgress.Add(pProgress)
         lFiles.InsertFile(lPath, "stbv_Example_Files", lKey)
+        Assert.Equal(100, lProgress.Last())
         Dim lBack As New MemoryStream()
         lFiles.GetFile(lBack, "stbv_Example_Files", lKey)
         Assert.Equal(lData, lBack.ToArray())

@@ -131,7 +131,7 @@ Namespace Data
 			intTicks = Environment.TickCount
 			fse.InsertFileData(fsd, buffer, i, (i < BufferSize))
 
-			totalBytes += BufferSize
+			totalBytes += i
 			Try : RaiseEvent ProgressUpdated(totalBytes / fileSize * 100, String.Format(Localization.VelrevanLocalizer.Active.GetLocalizedString(Localization.VelrevanString.afFileStoreLayer_Sizeof), GetFormattedSize(totalBytes), GetFormattedSize(fileSize)), GetFormattedSize(BufferSize / ((Environment.TickCount - intTicks) / 1000)), DummyBool) : Catch : End Try
 
 		Loop While (i = BufferSize)
@@ -176,7 +176,7 @@ Namespace Data
 			intTicks = Environment.TickCount
 			fse.InsertFileData(fsd, buffer, i, (i < BufferSize))
 
-			totalBytes += BufferSize
+			totalBytes += i
 			Try
 				RaiseEvent ProgressUpdated(totalBytes / fileSize * 100, String.Format(Localization.VelrevanLocalizer.Active.GetLocalizedString(Localization.VelrevanString.afFileStoreLayer_Sizeof), GetFormattedSize(totalBytes), GetFormattedSize(fileSize)), GetFormattedSize(BufferSize / ((Environment.TickCount - intTicks) / 1000)), cancel)
 				If cancel Then Exit Sub
