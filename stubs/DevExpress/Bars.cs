@@ -599,13 +599,8 @@ namespace DevExpress.XtraBars.Controls
         }
         public override Size GetPreferredSize(Size proposedSize) { return strip == null ? Size.Empty : new Size(strip.PreferredSize.Width, strip.PreferredSize.Height); }
         /// <summary>Paints the bar now: its strip with the items, and the controls that items host.</summary>
-        public new void Update()
-        {
-            base.Update();
-            if (strip == null) return;
-            strip.Update();
-            foreach (Control c in strip.Controls) c.Update();
-        }
+        public new void Update() { Invalidate(true); Paint(this); }
+        static void Paint(Control control) { control.Update(); foreach (Control c in control.Controls) Paint(c); }
     }
 }
 
