@@ -1276,7 +1276,7 @@ namespace DevExpress.XtraGrid.Views.Base
                 if (!cell.Selected) { Surface.ClearSelection(); Surface.CurrentCell = cell; cell.Selected = true; }
             }
         }
-        // A row indicator focuses its row; in cell multi-select it selects the row's cells, keeps a selection that holds the row and adds to one with Ctrl.
+        // A row indicator focuses its row, keeping the rows selected in row multi-select; in cell multi-select it selects the row's cells, keeps a selection that holds the row and adds to one with Ctrl.
         internal void OnIndicatorMouseDown(int row)
         {
             var s = Surface;
@@ -1285,7 +1285,10 @@ namespace DevExpress.XtraGrid.Views.Base
             var selected = s.SelectedCells.Cast<DataGridViewCell>().ToList();
             bool ctrl = (Control.ModifierKeys & Keys.Control) != 0;
             var current = s.CurrentCell != null ? cells.FirstOrDefault(c => c.ColumnIndex == s.CurrentCell.ColumnIndex) : null;
+            var rows = s.SelectedRows.Cast<DataGridViewRow>().ToList();
             s.CurrentCell = current ?? cells[0];
+            // Setting the current cell clears the rows that the surface selected; in row multi-select they stay.
+            if (s.MultiSelect && s.SelectionMode == DataGridViewSelectionMode.FullRowSelect) foreach (var r in rows) r.Selected = true;
             if (!s.MultiSelect || s.SelectionMode != DataGridViewSelectionMode.CellSelect) return;
             bool held = cells.Any(c => selected.Contains(c));
             s.ClearSelection();
