@@ -599,7 +599,7 @@ namespace DevExpress.XtraBars.Controls
         }
         public override Size GetPreferredSize(Size proposedSize) { return strip == null ? Size.Empty : new Size(strip.PreferredSize.Width, strip.PreferredSize.Height); }
         /// <summary>Paints the bar now: its strip with the items, and the controls that items host.</summary>
-        public new void Update() { Invalidate(true); Paint(this); }
+        public new void Update() { Invalidate(true); foreach (Control c in Controls) Paint(c); base.Update(); }
         static void Paint(Control control) { control.Update(); foreach (Control c in control.Controls) Paint(c); }
     }
 }
