@@ -212,23 +212,36 @@ Public Class WinDataTests
 
     <Fact>
     Public Sub GridMenuSwitchesTheSelectionModeAndDeletesTheRowsOfTheIndicator()
-        afAccessLayer.AddData("stbv_Example_Persons", New List(Of KeyValuePair(Of String, Object)) From {New KeyValuePair(Of String, Object)("FirstName", "Gone"), New KeyValuePair(Of String, Object)("LastName", "Zed")}, Nothing, "stbl_Example_Persons")
+        For Each lFirstName In {"Gone", "Went", "Left"}
+            afAccessLayer.AddData("stbv_Example_Persons", New List(Of KeyValuePair(Of String, Object)) From {New KeyValuePair(Of String, Object)("FirstName", lFirstName), New KeyValuePair(Of String, Object)("LastName", "Zed")}, Nothing, "stbl_Example_Persons")
+        Next
         Dim lGrid = Grid(DataObject("stbv_Example_Persons", "LastName", "FirstName", "LastName"))
         Dim lView = CType(lGrid.MainView, afGridView)
         Dim lItems = lGrid.afGridPopupMenu.Manager.Items
+        Dim lSurface = lGrid.Controls.OfType(Of DataGridView)().First()
+        Dim lRightClick = Sub(pColumn As Integer, pRow As Integer)
+                              Dim lCell = lSurface.GetCellDisplayRectangle(pColumn, pRow, False)
+                              GetType(DataGridView).GetMethod("OnMouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(lSurface, {New MouseEventArgs(MouseButtons.Right, 1, lCell.X + 2, lCell.Y + 2, 0)})
+                          End Sub
         lItems("EnableRowSelection" & lGrid.Name).PerformClick()
         Assert.Equal(DevExpress.XtraGrid.Views.Grid.GridMultiSelectMode.RowSelect, lView.OptionsSelection.MultiSelectMode)
+
+        ' Two rows that the surface selected stay selected on a right click on a cell of one of them; Delete takes both.
+        lView.ClearSelection()
+        lSurface.Rows(lView.RowCount - 1).Selected = True
+        lSurface.Rows(lView.RowCount - 2).Selected = True
+        lRightClick(0, lView.RowCount - 1)
+        gAnswer = DialogResult.Yes
+        lItems("Delete" & lGrid.Name).PerformClick()
+        Assert.Single(Read("LastName = 'Zed'", "FirstName"))
+
         lItems("EnableBlockSelection" & lGrid.Name).PerformClick()
         Assert.Equal(DevExpress.XtraGrid.Views.Grid.GridMultiSelectMode.CellSelect, lView.OptionsSelection.MultiSelectMode)
 
         ' A cell of the first row is selected; a right click on another row's indicator, then Delete: that row goes, not the first.
-        Dim lRow = lView.RowCount - 1
         lView.ClearSelection()
         lView.SelectCell(0, lView.Columns("FirstName"))
-        Dim lSurface = lGrid.Controls.OfType(Of DataGridView)().First()
-        Dim lIndicator = lSurface.GetCellDisplayRectangle(-1, lRow, False)
-        GetType(DataGridView).GetMethod("OnMouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(lSurface, {New MouseEventArgs(MouseButtons.Right, 1, lIndicator.X + 2, lIndicator.Y + 2, 0)})
-        gAnswer = DialogResult.Yes
+        lRightClick(-1, lView.RowCount - 1)
         lItems("Delete" & lGrid.Name).PerformClick()
         Assert.Empty(Read("LastName = 'Zed'", "FirstName"))
         Assert.Equal(4, lView.RowCount)

@@ -73,10 +73,17 @@ namespace DevExpress.XtraGrid
             ColumnHeadersHeight = 22;
         }
         // The surface raises no CellMouseDown for a row header; its view takes the click after the surface's own selection.
+        // The surface selects on any button: a right click on a selected cell or on a row that holds one keeps the selection.
         protected override void OnMouseDown(MouseEventArgs e)
         {
-            base.OnMouseDown(e);
             var hit = HitTest(e.X, e.Y);
+            bool keep = e.Button == MouseButtons.Right && hit.RowIndex >= 0 && (hit.Type == DataGridViewHitTestType.Cell ? this[hit.ColumnIndex, hit.RowIndex].Selected
+                : hit.Type == DataGridViewHitTestType.RowHeader && Rows[hit.RowIndex].Cells.Cast<DataGridViewCell>().Any(c => c.Selected));
+            var rows = keep ? SelectedRows.Cast<DataGridViewRow>().ToList() : null;
+            var cells = keep ? SelectedCells.Cast<DataGridViewCell>().ToList() : null;
+            base.OnMouseDown(e);
+            if (keep && SelectionMode == DataGridViewSelectionMode.FullRowSelect) foreach (var r in rows) r.Selected = true;
+            else if (keep) foreach (var c in cells) c.Selected = true;
             if (View != null && hit.Type == DataGridViewHitTestType.RowHeader) View.OnIndicatorMouseDown(hit.RowIndex);
         }
         protected override bool ProcessDataGridViewKey(KeyEventArgs e)
