@@ -219,10 +219,10 @@ Public Class WinDataTests
         Dim lView = CType(lGrid.MainView, afGridView)
         Dim lItems = lGrid.afGridPopupMenu.Manager.Items
         Dim lSurface = lGrid.Controls.OfType(Of DataGridView)().First()
-        Dim lRightClick = Sub(pColumn As Integer, pRow As Integer)
-                              Dim lCell = lSurface.GetCellDisplayRectangle(pColumn, pRow, False)
-                              GetType(DataGridView).GetMethod("OnMouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(lSurface, {New MouseEventArgs(MouseButtons.Right, 1, lCell.X + 2, lCell.Y + 2, 0)})
-                          End Sub
+        Dim lClick = Sub(pButton As MouseButtons, pColumn As Integer, pRow As Integer)
+                         Dim lCell = lSurface.GetCellDisplayRectangle(pColumn, pRow, False)
+                         GetType(DataGridView).GetMethod("OnMouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(lSurface, {New MouseEventArgs(pButton, 1, lCell.X + 2, lCell.Y + 2, 0)})
+                     End Sub
         lItems("EnableRowSelection" & lGrid.Name).PerformClick()
         Assert.Equal(DevExpress.XtraGrid.Views.Grid.GridMultiSelectMode.RowSelect, lView.OptionsSelection.MultiSelectMode)
 
@@ -230,7 +230,7 @@ Public Class WinDataTests
         lView.ClearSelection()
         lSurface.Rows(lView.RowCount - 1).Selected = True
         lSurface.Rows(lView.RowCount - 2).Selected = True
-        lRightClick(0, lView.RowCount - 1)
+        lClick(MouseButtons.Right, 0, lView.RowCount - 1)
         gAnswer = DialogResult.Yes
         lItems("Delete" & lGrid.Name).PerformClick()
         Assert.Single(Read("LastName = 'Zed'", "FirstName"))
@@ -238,10 +238,16 @@ Public Class WinDataTests
         lItems("EnableBlockSelection" & lGrid.Name).PerformClick()
         Assert.Equal(DevExpress.XtraGrid.Views.Grid.GridMultiSelectMode.CellSelect, lView.OptionsSelection.MultiSelectMode)
 
+        ' A left click on the indicator of the row that holds the selected cell selects the whole row.
+        lView.ClearSelection()
+        lView.SelectCell(0, lView.Columns("FirstName"))
+        lClick(MouseButtons.Left, -1, 0)
+        Assert.Equal(lView.VisibleColumns.Count, lView.GetSelectedCells().Length)
+
         ' A cell of the first row is selected; a right click on another row's indicator, then Delete: that row goes, not the first.
         lView.ClearSelection()
         lView.SelectCell(0, lView.Columns("FirstName"))
-        lRightClick(-1, lView.RowCount - 1)
+        lClick(MouseButtons.Right, -1, lView.RowCount - 1)
         lItems("Delete" & lGrid.Name).PerformClick()
         Assert.Empty(Read("LastName = 'Zed'", "FirstName"))
         Assert.Equal(4, lView.RowCount)
