@@ -84,7 +84,7 @@ namespace DevExpress.XtraGrid
             base.OnMouseDown(e);
             if (keep && SelectionMode == DataGridViewSelectionMode.FullRowSelect) foreach (var r in rows) r.Selected = true;
             else if (keep) foreach (var c in cells) c.Selected = true;
-            if (View != null && hit.Type == DataGridViewHitTestType.RowHeader) View.OnIndicatorMouseDown(hit.RowIndex, e.Button == MouseButtons.Right);
+            if (View != null && hit.Type == DataGridViewHitTestType.RowHeader) View.OnIndicatorMouseDown(hit.RowIndex, keep);
         }
         protected override bool ProcessDataGridViewKey(KeyEventArgs e)
         {
@@ -1283,8 +1283,8 @@ namespace DevExpress.XtraGrid.Views.Base
                 if (!cell.Selected) { Surface.ClearSelection(); Surface.CurrentCell = cell; cell.Selected = true; }
             }
         }
-        // A row indicator focuses its row, keeping the rows selected in row multi-select; in cell multi-select it selects the row's cells, adds to the selection with Ctrl, and a right click keeps a selection that holds the row.
-        internal void OnIndicatorMouseDown(int row, bool right)
+        // A row indicator focuses its row, keeping the rows selected in row multi-select; in cell multi-select it selects the row's cells, adds to the selection with Ctrl, and keeps the selection that a right click on the row held.
+        internal void OnIndicatorMouseDown(int row, bool held)
         {
             var s = Surface;
             var cells = s.Rows[row].Cells.Cast<DataGridViewCell>().Where(c => c.Visible).ToList();
@@ -1297,7 +1297,6 @@ namespace DevExpress.XtraGrid.Views.Base
             // Setting the current cell clears the rows that the surface selected; in row multi-select they stay.
             if (s.MultiSelect && s.SelectionMode == DataGridViewSelectionMode.FullRowSelect) foreach (var r in rows) r.Selected = true;
             if (!s.MultiSelect || s.SelectionMode != DataGridViewSelectionMode.CellSelect) return;
-            bool held = right && cells.Any(c => selected.Contains(c));
             s.ClearSelection();
             if (ctrl || held) foreach (var c in selected) c.Selected = true;
             if (ctrl || !held) foreach (var c in cells) c.Selected = true;
