@@ -32,6 +32,18 @@ namespace DevExpress.XtraEditors
         public XtraForm() { }
         [Browsable(false)] public UserLookAndFeel LookAndFeel { get { return lookAndFeel; } }
         public Image Glyph { get; set; }
+        /// <summary>
+        /// Activated again after a message box or dialog, an MDI parent under Mono first clears the active control of each
+        /// container between its active child and the control that had the focus, then focuses the child's own active
+        /// control: a SplitContainer then keeps the focus. The parent gives it back to the control that had it.
+        /// </summary>
+        protected override void WndProc(ref Message m)
+        {
+            Control focused = m.Msg == 0x0006 /* WM_ACTIVATE */ && m.WParam != IntPtr.Zero && IsMdiContainer ? ActiveMdiChild : null;
+            while (focused is ContainerControl c && c.ActiveControl != null) focused = c.ActiveControl;
+            base.WndProc(ref m);
+            if (focused != null && !focused.Focused && focused.FindForm() == ActiveMdiChild) focused.Focus();
+        }
     }
 
     public class XtraUserControl : UserControl
