@@ -72,6 +72,15 @@ namespace DevExpress.XtraGrid
             ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.DisableResizing;
             ColumnHeadersHeight = 22;
         }
+        // Mono ends the edit on leaving, before the click that left focuses its control, and the focus goes with the editor: hand it on.
+        protected override void OnLeave(EventArgs e)
+        {
+            bool editorFocused = EditingControl != null && EditingControl.ContainsFocus;
+            base.OnLeave(e);
+            var form = FindForm();
+            if (editorFocused && form != null && !form.ContainsFocus)
+                BeginInvoke((Action)(() => { Control c = form; while (c is ContainerControl cc && cc.ActiveControl != null) c = cc.ActiveControl; if (!form.ContainsFocus) c.Focus(); }));
+        }
         // The surface raises no CellMouseDown for a row header; its view takes the click after the surface's own selection.
         // The surface selects on any button: a right click on a selected cell or on a row that holds one keeps the selection.
         protected override void OnMouseDown(MouseEventArgs e)
@@ -93,7 +102,11 @@ namespace DevExpress.XtraGrid
                 View.RaiseKeyDown(e);
                 if (e.Handled) return true;
             }
-            return base.ProcessDataGridViewKey(e);
+            // Mono's Escape drops the editor without focusing the surface again.
+            bool editing = IsCurrentCellInEditMode;
+            bool done = base.ProcessDataGridViewKey(e);
+            if (editing && !IsCurrentCellInEditMode && !ContainsFocus) Focus();
+            return done;
         }
     }
 
@@ -1175,7 +1188,9 @@ namespace DevExpress.XtraGrid.Views.Base
                     int h = controller.GetControllerRow(currency.Position);
                     if (h >= 0 && h < count)
                     {
-                        int col = s.CurrentCell != null ? s.CurrentCell.ColumnIndex : FirstVisibleSurfaceColumn();
+                        // The view keeps its focused column over new rows, where the surface has put its current cell in the first.
+                        var fc = s.Columns.Cast<DataGridViewColumn>().FirstOrDefault(c => focusedColumn != null && c.Tag == focusedColumn && c.Visible);
+                        int col = fc != null ? fc.Index : s.CurrentCell != null ? s.CurrentCell.ColumnIndex : FirstVisibleSurfaceColumn();
                         if (col >= 0) try { s.CurrentCell = s[col, h]; } catch (Exception) { }
                     }
                 }
