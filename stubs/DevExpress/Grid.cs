@@ -78,7 +78,7 @@ namespace DevExpress.XtraGrid
             bool editorFocused = EditingControl != null && EditingControl.ContainsFocus;
             base.OnLeave(e);
             var form = FindForm();
-            if (editorFocused && form != null && !form.ContainsFocus)
+            if (editorFocused && form != null)
                 BeginInvoke((Action)(() => { Control c = form; while (c is ContainerControl cc && cc.ActiveControl != null) c = cc.ActiveControl; if (!form.ContainsFocus) c.Focus(); }));
         }
         // The surface raises no CellMouseDown for a row header; its view takes the click after the surface's own selection.
