@@ -251,9 +251,10 @@ Public Class afAccessLayer
         DoChangeSqlPassword = New dlgChangeSqlPassword(AddressOf afSqlAccessLayer.SqlChangePassword)
         DoLogActivity = New dlgLogActivity(AddressOf afSqlAccessLayer.SqlLogActivity)
         ' Must be set before the authenticate call below, because ExecProcedure throws while
-        ' Initialized is False. If that call fails, the flag stays True and later init calls
-        ' return early without authenticating.
+        ' Initialized is False. If that call fails, the flag is set back to False so a later
+        ' init call authenticates again.
         Initialized = True
+        Try
 
         If HttpContext.Current IsNot Nothing Then
             Try
@@ -310,6 +311,10 @@ Public Class afAccessLayer
             .UserMode = dr("UserMode").ToString
             .DefaultCalendarRef = dr("DefaultCalendarRef").ToString
         End With
+        Catch
+            Initialized = False
+            Throw
+        End Try
 
     End Sub
     Public Shared Function GetData(ByVal RecordSource As afRecordSource) As DataTable
