@@ -597,7 +597,7 @@ Public Class afSqlAccessLayer
                 Dim Count As Integer
                 If (UserSession.User Is Nothing OrElse UserSession.User.IsDeveloper) Then
                     For Count = 0 To ex1.Errors.Count - 1
-                        SQLExceptionString.Append(String.Format("Index #{1}{0}Message: {2}{0}LineNumber: {3}{0}Source: {4}{0}Procedure: {5}{0}Severity Level: {6}{0}{0}", Environment.NewLine, Count.ToString(), ex1.Errors(Count).Message, ex1.Errors(Count).LineNumber, ex1.Errors(Count).Source, ex1.Errors(Count).Procedure, ex1.Errors(Count).Number))
+                        SQLExceptionString.Append(String.Format("Index #{1}{0}Message: {2}{0}LineNumber: {3}{0}Source: {4}{0}Procedure: {5}{0}Severity Level: {6}{0}{0}", Environment.NewLine, Count.ToString(), ex1.Errors(Count).Message, ex1.Errors(Count).LineNumber, ex1.Errors(Count).Source, ex1.Errors(Count).Procedure, ex1.Errors(Count).Class))
                     Next
                     SQLExceptionString.AppendLine(String.Format("DBObjectID: {0}{1}", DBObjectID, Environment.NewLine))
                     SQLExceptionString.Append(Environment.NewLine)
@@ -685,13 +685,16 @@ Public Class afSqlAccessLayer
     Public Shared Event Execute As ExecuteEventHandler
 
     Private Shared gDebugInfoQueue As Queue(Of DebugInfo)
+    Private Shared ReadOnly gDebugInfoQueueLock As New Object()
     Public Shared ReadOnly Property DebugQueue() As Queue(Of DebugInfo)
         Get
-            If gDebugInfoQueue Is Nothing Then gDebugInfoQueue = New Queue(Of DebugInfo)
-            Do While gDebugInfoQueue.Count > 100
-                gDebugInfoQueue.Dequeue()
-            Loop
-            Return gDebugInfoQueue
+            SyncLock gDebugInfoQueueLock
+                If gDebugInfoQueue Is Nothing Then gDebugInfoQueue = New Queue(Of DebugInfo)
+                Do While gDebugInfoQueue.Count > 100
+                    gDebugInfoQueue.Dequeue()
+                Loop
+                Return gDebugInfoQueue
+            End SyncLock
         End Get
     End Property
 
@@ -732,7 +735,9 @@ Public Class afSqlAccessLayer
         Catch ex As Exception
             pDebugInfo.Text = "ERROR: " & ex.Message
         Finally
-            DebugQueue.Enqueue(pDebugInfo)
+            SyncLock gDebugInfoQueueLock
+                DebugQueue.Enqueue(pDebugInfo)
+            End SyncLock
             RaiseEvent Execute(pDebugInfo)
         End Try
     End Sub
