@@ -16,7 +16,11 @@ Public Class DataUtilities
         Using mergeHelpDs As New DataSet
             'The meregehelp table is used to place the data before merging it into the gui dataset.
             Dim ParentRow As DataRow = CType(Relation.ParentTable, DataTable).Rows(pParentRowIndex)
-            mergeHelpDs.Merge(ParentRow.GetChildRows(Relation))
+            Dim ChildRows As DataRow() = ParentRow.GetChildRows(Relation)
+            If ChildRows.Length = 0 Then
+                Return Relation.ChildTable.Clone()
+            End If
+            mergeHelpDs.Merge(ChildRows)
             Return mergeHelpDs.Tables(0)
         End Using
 
