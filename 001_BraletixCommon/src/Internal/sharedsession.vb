@@ -17,7 +17,10 @@ Public Class SharedSession
     Public Shared Function GetValue() As String
         Dim oStreamReader As New StreamReader(SessionStateFile)
         Dim sSessionData As String
-        sSessionData = oStreamReader.ReadLine
+        sSessionData = oStreamReader.ReadToEnd
+        If sSessionData.EndsWith(Environment.NewLine) Then
+            sSessionData = sSessionData.Substring(0, sSessionData.Length - Environment.NewLine.Length)
+        End If
         oStreamReader.Close()
         Return sSessionData
     End Function
