@@ -15,7 +15,13 @@ Public Class Serialization
 
 		Using pStringWriter As New StringWriter
 			Dim posType = pObject.GetType()
-			Dim xs = New XmlSerializer(posType, New Type() {GetType(String())})
+			Dim xs As XmlSerializer
+			SyncLock gHashTable
+				If Not gHashTable.ContainsKey(posType) Then
+					gHashTable.Add(posType, New XmlSerializer(posType, New Type() {GetType(String())}))
+				End If
+				xs = DirectCast(gHashTable(posType), XmlSerializer)
+			End SyncLock
 			xs.Serialize(pStringWriter, pObject)
 
 			Return pStringWriter.ToString
@@ -25,12 +31,16 @@ Public Class Serialization
 
 	Public Shared Function DeSerializeObject(pSerializedString As String, pType As Type) As Object
 
-		If Not gHashTable.ContainsKey(pType.Name) Then
-			Dim xs = New XmlSerializer(pType, New Type() {GetType(String())})
-			gHashTable.Add(pType.Name, xs)
-		End If
+		Dim poSerializer As XmlSerializer
+		SyncLock gHashTable
+			If Not gHashTable.ContainsKey(pType) Then
+				Dim xs = New XmlSerializer(pType, New Type() {GetType(String())})
+				gHashTable.Add(pType, xs)
+			End If
+			poSerializer = DirectCast(gHashTable(pType), XmlSerializer)
+		End SyncLock
 		Dim poTextReader As New StringReader(pSerializedString)
-		Return DirectCast(gHashTable(pType.Name), XmlSerializer).Deserialize(poTextReader)
+		Return poSerializer.Deserialize(poTextReader)
 
 	End Function
 
