@@ -84,9 +84,12 @@ Public Class UserSession
 
         End Get
         Set(ByVal value As VelrevanUser)
-            ' The setter writes only the shared field, so under a web host the value read back
-            ' still comes from the session.
-            gUser = value
+            ' Under a web host the value is stored in the session, otherwise in the shared field.
+            If HttpContext.Current Is Nothing = False Then
+                HttpContext.Current.Session("VelrevanUser") = value
+            Else
+                gUser = value
+            End If
         End Set
     End Property
 
@@ -317,8 +320,10 @@ Public Class UserSession
     ''' </summary>
     ''' <remarks></remarks>
     Public Shared Sub LoadFromDevConnectionString()
-        ' Unlike the other registry methods, this one has no DisableRegistry or web host
-        ' check.
+        ' Dont load from registry if disable registry
+        If gDisableRegistry Then Exit Sub
+        If HttpContext.Current Is Nothing = False Then Exit Sub
+
         With New RegistrySettings
             Dim vSqlConnectionStringBuilder As New SqlConnectionStringBuilder
             ' Assigning a malformed connection string makes the builder throw.
