@@ -42,6 +42,8 @@ Friend Class ConfigurationSettings
                     lAppSettings.Add(lChildNode.Attributes("key").Value, lChildNode.Attributes("value").Value)
                 Next
             Catch xException As XmlException
+            Finally
+                If lXmlReader IsNot Nothing Then lXmlReader.Close()
             End Try
             Return lAppSettings
         End Get
