@@ -86,7 +86,7 @@ Public Class CriteriaValidator
     ''' Two operands joined by AND. Each is a name starting with a letter, such a name in
     ''' brackets, or an integer, e.g. "1 AND 10".
     ''' </summary>
-    Private Shared gBetweenRightValueRegex As New Regex("[\+-]?(?:[a-z][\w\.]*|(?:\[[a-z][\w\.]*\])|\d+)\s+AND\s+[\+-]?(?:[a-z][\w\.]*|(?:\[[a-z][\w\.]*\])|\d+)", RegexOptions.IgnoreCase)
+    Private Shared gBetweenRightValueRegex As New Regex("^[\+-]?(?:[a-z][\w\.]*|(?:\[[a-z][\w\.]*\])|\d+)\s+AND\s+[\+-]?(?:[a-z][\w\.]*|(?:\[[a-z][\w\.]*\])|\d+)", RegexOptions.IgnoreCase)
     Private Shared gComparisonOperatorRegexBase As Object = "^(?:(?:(?<op>{0}))|(?:(?<op>{1})(\s+|\()))"
     Private Shared gComparisonOperatorRegex As Regex
     Private Shared gLogicOperatorRegexBase As Object = "^(?:(?<op>{0})(\s+|\())"
@@ -139,6 +139,7 @@ Public Class CriteriaValidator
         ' A Nothing criteria makes Regex.Replace in Preprocess throw ArgumentNullException. An
         ' empty criteria never enters the loop and passes.
         gCriteria = pCriteria
+        gBracketDepth = 0
 
         ' Function calls are rewritten before parsing. Error positions therefore refer to the
         ' rewritten text, not to the caller's input.
@@ -171,10 +172,14 @@ Public Class CriteriaValidator
             ' Reported as 1-based: lLastPosition is the 0-based start of the last step plus
             ' one.
             Throw New ArgumentException(String.Format("Comparison operator expected at position {0}", lLastPosition), "criteria")
-        ElseIf gState = ValidatorState.LeftValue Then
+        ElseIf gState = ValidatorState.LeftValue OrElse (gState = ValidatorState.OpeningBracket AndAlso gCriteria.Trim().Length > 0) Then
             Throw New ArgumentException(String.Format("Left value expected at position {0}", lLastPosition), "criteria")
-        ElseIf gState = ValidatorState.RightValue Then
+        ElseIf gState = ValidatorState.RightValue OrElse gState = ValidatorState.BetweenRightValue OrElse gState = ValidatorState.SetMemberType OrElse gState = ValidatorState.SetMember Then
             Throw New ArgumentException(String.Format("Right value expected at position {0}", lLastPosition), "criteria")
+        ElseIf gState = ValidatorState.SetOpeningBracket Then
+            Throw New ArgumentException(String.Format("'(' expected at position {0}", lLastPosition), "criteria")
+        ElseIf gState = ValidatorState.SetClosingBracket Then
+            Throw New ArgumentException(String.Format("',' or ')' expected at position {0}", lLastPosition), "criteria")
         End If
 
         If gBracketDepth > 0 Then
@@ -256,7 +261,7 @@ Public Class CriteriaValidator
             ' The whitespace or "(" the regex required after a word operator is not consumed.
             ' This leaves "(" for MatchSetOpeningBracket.
             gPosition += lComparisonOperator.Length
-            If lComparisonOperator.Equals("IN", StringComparison.OrdinalIgnoreCase) OrElse lComparisonOperator.Equals("NOT IN", StringComparison.OrdinalIgnoreCase) Then
+            If lComparisonOperator.Equals("IN", StringComparison.OrdinalIgnoreCase) OrElse Regex.IsMatch(lComparisonOperator, "^NOT\s+IN$", RegexOptions.IgnoreCase) Then
                 gState = ValidatorState.SetOpeningBracket
             ElseIf lComparisonOperator.EndsWith("BETWEEN", StringComparison.OrdinalIgnoreCase) Then
                 gState = ValidatorState.BetweenRightValue
@@ -314,7 +319,7 @@ Public Class CriteriaValidator
             gPosition += lValueMatch.Length
             gState = If(pIsInSet, ValidatorState.SetClosingBracket, ValidatorState.ClosingBracket)
         Else
-            Throw New ArgumentException(String.Format("Right value expected at position {0}", gCriteria.Length), "criteria")
+            Throw New ArgumentException(String.Format("Right value expected at position {0}", gPosition), "criteria")
         End If
     End Sub
 
@@ -392,14 +397,14 @@ Public Class CriteriaValidator
     Protected Sub Preprocess()
         gCriteria = Regex.Replace(gCriteria, "NEWID\(\)", "''", RegexOptions.IgnoreCase)
         gCriteria = Regex.Replace(gCriteria, "SUSER_SNAME\(\)", "''", RegexOptions.IgnoreCase)
-        gCriteria = Regex.Replace(gCriteria, "ISNUMERIC\((\s*[A-Z]?[0-9]?[_]?[[]?[]]?)*\)", "0", RegexOptions.IgnoreCase)
-        gCriteria = Regex.Replace(gCriteria, "ABS\((\s*[A-Z]?[0-9]?[_]?[[]?[]]?)*\)", "0", RegexOptions.IgnoreCase)
-        gCriteria = Regex.Replace(gCriteria, "LEFT\((\s*[A-Z]?[0-9]?[_]?[[]?[]]?)*[,](\s*[0-5]?)*\)", "''", RegexOptions.IgnoreCase)
-        gCriteria = Regex.Replace(gCriteria, "RIGHT\((\s*[A-Z]?[0-9]?[_]?[[]?[]]?)*[,](\s*[0-5]?)*\)", "''", RegexOptions.IgnoreCase)
-        gCriteria = Regex.Replace(gCriteria, "SUBSTRING\((\s*[A-Z]?[0-9]?[_]?[[]?[]]?)*[,](\s*[0-5]?)*[,](\s*[0-9]?)*\)", "''", RegexOptions.IgnoreCase)
+        gCriteria = Regex.Replace(gCriteria, "ISNUMERIC\([\sA-Z0-9_\[\]]*\)", "0", RegexOptions.IgnoreCase)
+        gCriteria = Regex.Replace(gCriteria, "ABS\([\sA-Z0-9_\[\]]*\)", "0", RegexOptions.IgnoreCase)
+        gCriteria = Regex.Replace(gCriteria, "LEFT\([\sA-Z0-9_\[\]]*[,][\s0-5]*\)", "''", RegexOptions.IgnoreCase)
+        gCriteria = Regex.Replace(gCriteria, "RIGHT\([\sA-Z0-9_\[\]]*[,][\s0-5]*\)", "''", RegexOptions.IgnoreCase)
+        gCriteria = Regex.Replace(gCriteria, "SUBSTRING\([\sA-Z0-9_\[\]]*[,][\s0-5]*[,][\s0-9]*\)", "''", RegexOptions.IgnoreCase)
         gCriteria = Regex.Replace(gCriteria, "GET([UTC]*)DATE\(\)", "0", RegexOptions.IgnoreCase)
         gCriteria = Regex.Replace(gCriteria, "GET([UTC]*)DATE\(\)(\s*)([-]|[+])\s*([0-9]?[0-9]?[0-9])", "0", RegexOptions.IgnoreCase)
-        gCriteria = Regex.Replace(gCriteria, "CAST\((?<fieldname>[A-Z]*)\s*AS\s*.*\)\)", "${fieldname}", RegexOptions.IgnoreCase)
+        gCriteria = Regex.Replace(gCriteria, "CAST\((?<fieldname>[A-Z]*)\s*AS\s*\w*\s*\([\w\s,]*\)\)", "${fieldname}", RegexOptions.IgnoreCase)
         gCriteria = Regex.Replace(gCriteria, "CONVERT\(([A-Z]*),\s*(?<fieldname>[A-Z]*)\)", "${fieldname}", RegexOptions.IgnoreCase)
         ' CHARINDEX('x', Field, 1) > 0 becomes Field LIKE '%x%'.
         gCriteria = Regex.Replace(gCriteria, "CHARINDEX\(\s*'(?<fieldcriteria>[A-Z]*)'\s*,\s*(?<fieldname>[A-Z]*)\s*,\s*([0-9]*)([ ]*)\)\s*>\s*([0-9]*)", "${fieldname} LIKE '%${fieldcriteria}%'", RegexOptions.IgnoreCase)
