@@ -7,7 +7,7 @@ Public Class SimpleCriteriaValidator
   Private gCriteria As String
 
   ' --- Holds the regular expressions for black listing --- '
-  Private Shared gFilterRegexBase As Object = ";|[^\w](?:GO|EXISTS|SELECT)(?:[^\w]+|$)|(?:{0})(?:\s*\()"
+  Private Shared gFilterRegexBase As Object = ";|--|/\*|\*/|[^\w](?:GO|EXISTS|SELECT|INSERT|UPDATE|DELETE|MERGE|DROP|ALTER|CREATE|TRUNCATE|EXEC|EXECUTE|GRANT|REVOKE|DENY|DECLARE|SHUTDOWN|KILL|BACKUP|RESTORE|BULK|DBCC|WAITFOR)(?:[^\w]+|$)|(?:{0})(?:\s*\()"
   Private Shared gFilterRegex As Regex
 
   ' --- List of black listed SQL functions --- '
