@@ -11,13 +11,14 @@ Friend Class ConfigurationSettings
                 Return settingsCollection
             End If
             Try
-                Dim reader As New Xml.XmlTextReader(configFile)
-                ' Stops external DTDs and entities from being fetched.
-                reader.XmlResolver = Nothing
                 Dim xmlDoc As New Xml.XmlDocument
-                ' Load parses the whole file before any entry is added, so malformed XML
-                ' yields an empty collection.
-                xmlDoc.Load(reader)
+                Using reader As New Xml.XmlTextReader(configFile)
+                    ' Stops external DTDs and entities from being fetched.
+                    reader.XmlResolver = Nothing
+                    ' Load parses the whole file before any entry is added, so malformed XML
+                    ' yields an empty collection.
+                    xmlDoc.Load(reader)
+                End Using
 
                 Dim config As Xml.XmlNode = xmlDoc.SelectSingleNode("configuration")
 
