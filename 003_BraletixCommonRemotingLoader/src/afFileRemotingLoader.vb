@@ -97,6 +97,8 @@ Public Class afFileRemotingLoader
         Else
             ' This is raised through the constructor, so no loader can be created in
             ' forwarding mode without this file.
+            AppDomain.Unload(gAppDomain)
+            gAppDomain = Nothing
             Throw New Exception("afRemoteFilestoreLayer2 does not exist at: " & assemblypath)
         End If
     End Sub
