@@ -42,6 +42,7 @@ Public Class afRemotingLoader
     Private Shared gAppDomainAssembly As Assembly
     Private Shared gRemotingLoader As Object
     Private Shared gRemotingLoaderType As System.Type
+    Private Shared ReadOnly gInitLock As New Object()
 
     ''' <summary>
     ''' Unlike the Shared domain fields, this flag belongs to each instance and is set only by
@@ -73,8 +74,9 @@ Public Class afRemotingLoader
         Return lease
     End Function
     Public Sub InitializeDMZRemoting()
-        ' The early return needs all four Shared fields. If any one is Nothing, a fresh domain
-        ' is created and every field is reassigned.
+        SyncLock gInitLock
+        ' The early return needs all four Shared fields. If any one is Nothing, the existing
+        ' domain is reused (or a fresh one created) and the other fields are reassigned.
         If Not gAppDomain Is Nothing Then
             If Not gAppDomainAssembly Is Nothing Then
                 If Not gRemotingLoader Is Nothing Then
@@ -89,7 +91,7 @@ Public Class afRemotingLoader
         ' The new domain probes for its assemblies in the bin folder under this domain's base
         ' directory.
         libPath.ApplicationBase = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "bin") & IO.Path.DirectorySeparatorChar
-        gAppDomain = AppDomain.CreateDomain("RemotingLoader", Nothing, libPath)
+        If gAppDomain Is Nothing Then gAppDomain = AppDomain.CreateDomain("RemotingLoader", Nothing, libPath)
         Dim assemblypath As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "bin", "Braletix.Common.Remoting2.dll")
         If File.Exists(assemblypath) Then
             Dim memberAsm As Assembly = Assembly.LoadFrom(assemblypath)
@@ -103,6 +105,7 @@ Public Class afRemotingLoader
         Else
             Throw New Exception("afRemoteSqlAccessLayer2 does not exist at: " & assemblypath)
         End If
+        End SyncLock
     End Sub
 
 #Region "SQL Functions"
