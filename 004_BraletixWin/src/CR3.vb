@@ -535,6 +535,7 @@ Public NotInheritable Class CR3
 		' GetReportInfo returns Nothing when the procedure returns no rows.
 		If lrecord Is Nothing Then
 			XtraMessageBox.Show("Report was not found")
+			lReportLauncher.Dispose()
 			Exit Sub
 		End If
 
@@ -570,14 +571,18 @@ Public NotInheritable Class CR3
 			lReportLauncher.ShowHeaderPanel = True
 		End If
 
-		lReportLauncher.ShowDialog(MainInstance)
-
 		' center report on the MainInstance
 		Try
 			lReportLauncher.Location = New Point(MainInstance.Left + (MainInstance.Width - lReportLauncher.Width) / 2, MainInstance.Top + (MainInstance.Height - lReportLauncher.Height) / 2)
+			lReportLauncher.StartPosition = FormStartPosition.Manual
 		Catch ex As Exception
 			'Do nothing — normal procedure will take over
 		End Try
+
+		lReportLauncher.ShowDialog(MainInstance)
+		' A launcher handed to a preview ("return to this dialog") is shown again when that preview
+		' closes, so only a launcher that was not handed on is released here.
+		If Not lReportLauncher.ReturnsFromPreview Then lReportLauncher.Dispose()
 
 	End Sub
 
@@ -1005,11 +1010,13 @@ Public NotInheritable Class CR3
 					lRpt = New Reporting.afReportAR(pReportID, pProcedureCall)
 				Else
 					lRpt = New Reporting.afReportAR(pReportID, pFilterCriteria)
+					lRpt.FilterName = pFilterName
 					lRpt.HideFilterString = pHideFilterString
 				End If
 
 				lRpt.HeaderText = pHeaderText
 				lRpt.ReportFooterText = pReportFooterText
+				lRpt.afParameters = pafParameters
 				lRpt.LoadLayoutAndData()
 
 				Dim lViewCnSettings As New afRecordSource("stbv_WinClient_ReportsSettings")

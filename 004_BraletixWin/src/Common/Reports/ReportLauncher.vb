@@ -97,6 +97,16 @@ Public Class ReportLauncher
         End Set
     End Property
 
+    ''' <summary>
+    ''' True once Preview handed this launcher to a report preview, which shows it again when it
+    ''' closes.
+    ''' </summary>
+    Friend ReadOnly Property ReturnsFromPreview() As Boolean
+        Get
+            Return gHide
+        End Get
+    End Property
+
     Private Sub cPreview_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cPreview.Click
         Dim lFilterName As String
         Dim lHeader As String = Nothing
