@@ -33,6 +33,7 @@ Public Class ChangePassword
             afSqlAccessLayer.ConnectionString = UserSession.ConnectionString
         Catch ex As Exception
             CR3.HandleException(ex)
+            Exit Sub
         End Try
         DialogResult = DialogResult.OK
         Close()
