@@ -214,11 +214,13 @@ Public Class AddressBook
     Public Sub AddItems(ByVal pRecipient As RecipientType)
 
         Dim lNameEmailAdress As NameEmail
-        ' The selected row numbers from the active tab's grid are looked up by position in that
-        ' tab's DataTable.
-        Dim lRows() As Integer = GetActiveView.GetSelectedRows
+        ' The selected row handles from the active tab's grid are resolved to data rows by that
+        ' grid's view. Group rows have no data row and are skipped.
+        Dim lView As DevExpress.XtraGrid.Views.Grid.GridView = GetActiveView()
+        Dim lRows() As Integer = lView.GetSelectedRows
         For Each lrow As Integer In lRows
-            Dim drow As System.Data.DataRow = GetActiveDataSource.Rows(lrow)
+            Dim drow As System.Data.DataRow = lView.GetDataRow(lrow)
+            If drow Is Nothing Then Continue For
             Dim lEmailField As String
             ' Contact list members keep the address in an "EMail" column, while the other tabs use
             ' "EmailAddress". DataRow column lookup ignores case when there is no exact match, so
