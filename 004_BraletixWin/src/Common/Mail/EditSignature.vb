@@ -77,9 +77,13 @@ Public Class EditSignature
             ' O''Neil.
             lRS.WhereClause = "SenderEmail='" & Replace(Convert.ToString(cSenderEmail.EditValue), "'", "''") & "'"
             lDT = afAccessLayer.GetData(lRS)
-            ' With no matching row or any error, the exception is swallowed and the editor keeps
-            ' its previous content.
-            cMessageHTML.Document.Body.InnerHtml = lDT.Rows(0)(0)
+            ' With no matching row or a null signature the editor is cleared; on any other error
+            ' the exception is swallowed and the editor keeps its previous content.
+            If lDT.Rows.Count > 0 AndAlso Not IsDBNull(lDT.Rows(0)(0)) Then
+                cMessageHTML.Document.Body.InnerHtml = lDT.Rows(0)(0)
+            Else
+                cMessageHTML.Document.Body.InnerHtml = ""
+            End If
         Catch ex As Exception
 
         End Try
