@@ -26,6 +26,7 @@ Partial Public Class Message
     Private gShowSaveToDraft As Boolean = True
     Private gFilePanelAdded As Boolean = False
     Private gDraft As Boolean = False
+    Private gShowReadReceipt As Boolean = True
 
 #Region " Properties "
     Public Property ShowSaveToDraftMessage() As String
@@ -147,14 +148,15 @@ Partial Public Class Message
     ''' </summary>
     ''' <value>True/False</value>
     ''' <returns>True/False</returns>
-    ''' <remarks>Defaults to False</remarks>
+    ''' <remarks>Defaults to True</remarks>
     Public Property Show_ReadReceipt() As Boolean
         Get
-            ' Reports the checkbox's Visible flag directly, so the value follows the control
-            ' rather than a separate field.
-            Return cReadReceiptCbx.Visible
+            ' Reports the requested value held in a separate field, so it does not depend on
+            ' whether the form is currently shown.
+            Return gShowReadReceipt
         End Get
         Set(ByVal Value As Boolean)
+            gShowReadReceipt = Value
             cReadReceiptCbx.Visible = Value
 
             ' A visible read-receipt box takes the second column of the address panel, so cTo
