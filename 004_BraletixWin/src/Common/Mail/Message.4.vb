@@ -55,6 +55,7 @@ Namespace Common.Mail
                             uAttachment.FileSaved = True
                         Catch ex As Exception
                             CR3.HandleException(ex)
+                            Error_Found = True
                         End Try
                     Else
                         '**************File transfer implement on the mail screen*************
@@ -74,10 +75,11 @@ Namespace Common.Mail
                             uAttachment.FileSaved = True
                         Catch ex As Exception
                             CR3.HandleException(ex)
+                            Error_Found = True
                         End Try
                         'If the attachement was without a file reference, store it on the file store
                         '*******************File Transfer***********************
-                        If uAttachment.FileRef Is Nothing Then
+                        If uAttachment.FileRef Is Nothing AndAlso uAttachment.FileSaved = True Then
                             If pSendMailDescrete = True Then
                                 FStoreLayer = New afFileStoreLayer
                                 FStoreLayer.InsertFile(uAttachment.FileName, "stbv_Mail_MessagesFiles", FilePath)
@@ -95,15 +97,29 @@ Namespace Common.Mail
             If Not FileDialogTransfer Is Nothing Then
                 ' FinishSending runs only after all uploads complete. A cancel goes to
                 ' EnableSendButton, which may call InsertFiles again.
-                AddHandler FileDialogTransfer.AllFilesCompleted, AddressOf FinishSending
+                ' A row that could not be saved keeps the message a draft, and Send is enabled
+                ' again once the other uploads are done.
+                If Error_Found Then
+                    AddHandler FileDialogTransfer.AllFilesCompleted, Sub()
+                                                                         gDraft = True
+                                                                         cSend.Enabled = True
+                                                                     End Sub
+                Else
+                    AddHandler FileDialogTransfer.AllFilesCompleted, AddressOf FinishSending
+                End If
                 AddHandler FileDialogTransfer.CancelAppears, AddressOf EnableSendButton
                 FileDialogTransfer.DeleteUploadedFiles = False
                 FileDialogTransfer.ShowMessages = False
                 FileDialogTransfer.ShowDialog()
             Else
                 ' No dialog means nothing waits on uploads (discrete mode, or only file store
-                ' attachments), so sending continues at once.
-                FinishSending()
+                ' attachments), so sending continues at once unless a row could not be saved.
+                If Error_Found Then
+                    gDraft = True
+                    cSend.Enabled = True
+                Else
+                    FinishSending()
+                End If
             End If
         End Sub
 
@@ -262,7 +278,7 @@ Namespace Common.Mail
 
             If FilesWithPath IsNot Nothing AndAlso FilesWithPath.Length > 0 Then
                 ' One temp folder per form, created on the first upload. Every copy goes there,
-                ' and a later file with the same name overwrites the earlier copy.
+                ' and a later file whose name is already there is copied into its own subfolder.
                 If gTempFolder Is Nothing Then
                     gTempFolder = IO.Path.GetTempPath & Guid.NewGuid.ToString & IO.Path.DirectorySeparatorChar
                 End If
@@ -273,8 +289,13 @@ Namespace Common.Mail
                 ' both. The attachment points to the temp copy, so changes made to the original
                 ' after this are not sent. Cancelling leaves FileNames empty and adds nothing.
                 For i = 0 To FilesWithPath.Length - 1
-                    File.Copy(FilesWithPath(i), gTempFolder & FilesNoPath(i), True)
-                    AddFileToPanel(New Attachment(gTempFolder & FilesNoPath(i)))
+                    Dim CopyFolder As String = gTempFolder
+                    If File.Exists(CopyFolder & FilesNoPath(i)) Then
+                        CopyFolder = gTempFolder & Guid.NewGuid.ToString & IO.Path.DirectorySeparatorChar
+                        Directory.CreateDirectory(CopyFolder)
+                    End If
+                    File.Copy(FilesWithPath(i), CopyFolder & FilesNoPath(i), True)
+                    AddFileToPanel(New Attachment(CopyFolder & FilesNoPath(i)))
                 Next
             End If
 
@@ -465,17 +486,23 @@ Namespace Common.Mail
                 Addresses = Nothing
                 Select Case pRecipientType
                     Case RecipientType.MailTo
-                        If cTo.EditValue.ToString <> "" Then
+                        If cTo.EditValue Is Nothing Then
+                            Return Recipients.GetList(pRecipientType)
+                        ElseIf cTo.EditValue.ToString <> "" Then
                             FormattedText = FormatForSplit(cTo.EditValue.ToString)
                             Addresses = FormattedText.Split(";"c)
                         End If
                     Case RecipientType.MailCc
-                        If cCc.EditValue.ToString <> "" Then
+                        If cCc.EditValue Is Nothing Then
+                            Return Recipients.GetList(pRecipientType)
+                        ElseIf cCc.EditValue.ToString <> "" Then
                             FormattedText = FormatForSplit(cCc.EditValue.ToString)
                             Addresses = FormattedText.Split(";"c)
                         End If
                     Case RecipientType.MailBcc
-                        If cBcc.EditValue.ToString <> "" Then
+                        If cBcc.EditValue Is Nothing Then
+                            Return Recipients.GetList(pRecipientType)
+                        ElseIf cBcc.EditValue.ToString <> "" Then
                             FormattedText = FormatForSplit(cBcc.EditValue.ToString)
                             Addresses = FormattedText.Split(";"c)
                         End If
