@@ -43,7 +43,7 @@ Partial Public Class Message
 
                         If ds.Tables(0).Rows.Count = 1 Then
                             ' This son-of-a-gun has found one match already, so let's just insert the records and be done with it !
-                            Recipient = New NameEmail(CStr(ds.Tables(0).Rows(0)("Name")), CStr(ds.Tables(0).Rows(0)("EMailAddress")), RecipientType.MailTo)
+                            Recipient = New NameEmail(CStr(ds.Tables(0).Rows(0)("Name")), CStr(ds.Tables(0).Rows(0)("EMailAddress")), pRecipientType)
                             wNewNameEmailCollection.Add(Recipient)
                         ElseIf ds.Tables(0).Rows.Count > 0 Then
                             ' More than one match, so let's pop up a search dialog.
@@ -338,7 +338,7 @@ Partial Public Class Message
         Dim wResult As DialogResult
         wResult = wFileDialog.ShowDialog()
         If (wResult = DialogResult.OK) Then
-            cMessageHTML.Document.ExecCommand("InsertImage", True, 0)
+            cMessageHTML.Document.ExecCommand("InsertImage", False, wFileDialog.FileName)
         End If
         cMessageHTML.Focus()
     End Sub
