@@ -47,7 +47,7 @@ Public Class NameEmail
       If pNameEmailList.Trim = "" Then
         'there is nothing,
         Return New NameEmail() {}
-      ElseIf pNameEmailList.IndexOf("¤") = 0 Then
+      ElseIf pNameEmailList.IndexOf("¤") < 0 Then
         'there's no seperate nameemail.
         Return New NameEmail(0) {New NameEmail(pNameEmailList)}
       Else
