@@ -103,6 +103,7 @@ Public Class Address
                     Dim cCaption As String = Braletix.Win.Localization.VelrevanLocalizer.Active.GetLocalizedString(Win.Localization.VelrevanString.af_Mail_Error)
                     Dim cMsg As String = String.Format(Braletix.Win.Localization.VelrevanLocalizer.Active.GetLocalizedString(Win.Localization.VelrevanString.af_Mail_EmailInvalid), Address)
                     cValue.BackColor = Color.LightSalmon
+                    MessageBox.Show(cMsg, cCaption, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     Ok_AddressCollection = False
                 Else
                     If cValue.Text Is Nothing Or cValue.Text = "" Then
@@ -121,7 +122,7 @@ Public Class Address
         Dim IsInCorrect As Boolean
         Dim AddressCell As String = Nothing
 
-        EMailAddressCollection = FormatFilter(cValue.Text).Split(";")
+        EMailAddressCollection = FormatFilter((cValue.Text)).Split(";")
         IsInCorrect = True
         For Each AddressCell In EMailAddressCollection
             ' The flag stays True only when every piece matches or the box is empty. The pattern
@@ -158,7 +159,12 @@ Public Class Address
             ' Remove matches on the address, so the empty display name does not matter. An
             ' unparsable filter throws, and the collection is left unchanged.
             Dim removeAddress As New MailAddress(pFilter, "")
-            gAddressCollection.Remove(removeAddress)
+            For Each existing As MailAddress In gAddressCollection
+                If String.Equals(existing.Address, removeAddress.Address, StringComparison.OrdinalIgnoreCase) Then
+                    gAddressCollection.Remove(existing)
+                    Exit For
+                End If
+            Next
         Catch ex As Exception
 
         End Try
@@ -225,6 +231,7 @@ Public Class Address
         If cAddressBook.DialogResult = Windows.Forms.DialogResult.OK Then
             RaiseEvent Refresh_Recipients()
         End If
+        cAddressBook.Dispose()
         cValue.Focus()
     End Sub
 #End Region
