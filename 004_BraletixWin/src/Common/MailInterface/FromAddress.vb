@@ -254,7 +254,9 @@ Public Class FromAddress
             End Try
         Else
             ' The list is found by gListName, the same name it was created with.
+            Dim vOldList As Control = cPanelValue.Controls(gListName)
             cPanelValue.Controls.RemoveByKey(gListName)
+            If vOldList IsNot Nothing Then Me.BeginInvoke(New MethodInvoker(AddressOf vOldList.Dispose))
             cValue.Dock = DockStyle.Fill
         End If
 
