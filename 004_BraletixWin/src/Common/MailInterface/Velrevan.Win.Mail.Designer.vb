@@ -304,7 +304,7 @@ Partial Class MessageWindow
         Me.cComboboxFontName.MenuManager = Me.BarManager
         Me.cComboboxFontName.Name = "cComboboxFontName"
         Me.cComboboxFontName.Properties.Buttons.AddRange(New DevExpress.XtraEditors.Controls.EditorButton() {New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo)})
-        Me.cComboboxFontName.Properties.Items.AddRange(New Object() {"Arial", "Arial black", "Comic San MS", "Curier New", "Lucida Console", "Tahoma", "Times New Roman", "Trebuchet MS", "Verdana"})
+        Me.cComboboxFontName.Properties.Items.AddRange(New Object() {"Arial", "Arial black", "Comic Sans MS", "Courier New", "Lucida Console", "Tahoma", "Times New Roman", "Trebuchet MS", "Verdana"})
         Me.cComboboxFontName.Size = New System.Drawing.Size(100, 20)
         Me.cComboboxFontName.TabIndex = 8
         Me.cComboboxFontName.TabStop = False
