@@ -419,7 +419,7 @@ Public Class MessageWindow : Inherits Braletix.Win.Forms.afForm
                 Dim vShortName As String
                 For Each vFullName In vFiles
                     For Each vShortName In vDialog.SafeFileNames
-                        If vFullName.Contains(vShortName) Then
+                        If String.Equals(System.IO.Path.GetFileName(vFullName), vShortName, StringComparison.Ordinal) Then
                             'Found Match - Add New Attachment 
                             gMessageBody.Attachments.Add(New Braletix.Common.Mail.Attachment(vShortName, vFullName))
                         End If
@@ -440,7 +440,7 @@ Public Class MessageWindow : Inherits Braletix.Win.Forms.afForm
             Try
                 vAtt = CType(CType(Me.cAttachmentsHolder.SelectedLink.Item, DevExpress.XtraNavBar.NavElement).Tag, Braletix.Common.Mail.Attachment)
                 gMessageBody.Attachments.Remove(vAtt)
-                Show_Attachments()
+                Attachment_List_Formed()
             Catch ex As System.Exception
             End Try
         End If
@@ -473,8 +473,9 @@ Public Class MessageWindow : Inherits Braletix.Win.Forms.afForm
             Process.Start(pAtt.FilePath)
 
         Catch ex As System.Exception
-            If CType(ex, System.ComponentModel.Win32Exception).ErrorCode = -2147467259 Then
+            If TypeOf ex Is System.ComponentModel.Win32Exception AndAlso CType(ex, System.ComponentModel.Win32Exception).ErrorCode = -2147467259 Then
             End If
+            XtraMessageBox.Show(ex.Message)
         End Try
     End Sub
 
@@ -548,6 +549,7 @@ Public Class MessageWindow : Inherits Braletix.Win.Forms.afForm
             vArr(vArr.Length - 1) = CType(pList.SelectedItem, String)
             Dim vPart As String
             For Each vPart In vArr
+                If vText.Length > 0 Then vText.Append(";")
                 vText.Append(vPart)
             Next
             Me.pListObject.cValue.Text = vText.ToString() 'SELECT_EMAIL_ADDRESS....<XXX@XX.XXX>..
@@ -647,6 +649,9 @@ Public Class MessageWindow : Inherits Braletix.Win.Forms.afForm
 
     End Sub
     Private Sub PrintDocument(ByVal sender As System.Object, ByVal e As System.Windows.Forms.WebBrowserDocumentCompletedEventArgs)
+        Dim vWB As System.Windows.Forms.WebBrowser = CType(sender, System.Windows.Forms.WebBrowser)
+        RemoveHandler vWB.DocumentCompleted, AddressOf Me.PrintDocument
+        Me.BeginInvoke(New MethodInvoker(AddressOf vWB.Dispose))
     End Sub
 
     Private Sub cReply_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles cButton_Reply.ItemClick
@@ -729,7 +734,7 @@ Public Class MessageWindow : Inherits Braletix.Win.Forms.afForm
             Case "X-Large"
                 vFS = 6
             Case Else
-                vFS = "13px"
+                vFS = 3
         End Select
 
         cMessageHTML.Document.ExecCommand("fontsize", False, vFS)
@@ -751,6 +756,7 @@ Public Class MessageWindow : Inherits Braletix.Win.Forms.afForm
         If gMessageBody.Type = Braletix.Common.Mail.Type.Draft Or _
            gMessageBody.Type = Braletix.Common.Mail.Type.Outbox Or _
            gMessageBody.Type = Braletix.Common.Mail.Type.Sent Or _
+           gMessageBody.Type = Braletix.Common.Mail.Type.WasDraft Or _
            gMessageBody.Type = Braletix.Common.Mail.Type.WasSent Then
             Return False
         Else
