@@ -212,6 +212,8 @@ Public Class ReportLauncher
                         lParameter.ParameterType = ParameterType.DateTime
                     Case "Double"
                         lParameter.ParameterType = ParameterType.Double
+                    Case "Boolean"
+                        lParameter.ParameterType = ParameterType.Boolean
                 End Select
                 lParameterCollection.Add(lParameter)
             Next
