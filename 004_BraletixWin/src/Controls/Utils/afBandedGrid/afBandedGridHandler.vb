@@ -50,7 +50,7 @@ Namespace Controls.Utils.afBandedGrid
 
                             Dim z As Integer = 0
                             For Each I2 As Integer In i
-                                row(z) = CType(View.DataSource, Data.afDataObject).DataSource.rows(CInt(I2))
+                                row(z) = View.GetDataRow(I2)
                                 z += 1
                             Next
                             Dim dbRecordSource As afRecordSource = CType(View.DataSource, Data.afDataObject).RecordSource
@@ -60,6 +60,7 @@ Namespace Controls.Utils.afBandedGrid
 
                             For n As Integer = 0 To row.Length - 1
                                 Dim r As DataRow = row(n)
+                                If r Is Nothing Then Continue For
                                 Try
                                     ' Targets uniqueTable when it is set, else ViewName, keyed by
                                     ' the row's PrimKey. The grid row is removed only after the
