@@ -50,7 +50,7 @@ Namespace Controls.Utils.afComboBox
         lBinding = Me.afLookup.DataBindings(0)
       End If
 
-      Dim rsDesigner As New afGridLookup.afGridLookupDesigner(Nothing, Nothing, Nothing, 0, lBinding, Component.Site.Container.Components, Me.afLookup.Site.Name, False, True, False)
+      Using rsDesigner As New afGridLookup.afGridLookupDesigner(Nothing, Nothing, Nothing, 0, lBinding, Component.Site.Container.Components, Me.afLookup.Site.Name, False, True, False)
       rsDesigner.ShowDialog()
 
       If rsDesigner.DialogResult = DialogResult.OK Then
@@ -71,6 +71,7 @@ Namespace Controls.Utils.afComboBox
         SetChildProperty("ValueMember", rsDesigner.ValueMember)
         SetChildProperty("ForceReloadPopup", rsDesigner.ForcePopupReload)
       End If
+      End Using
     End Sub
 
 #Region "component properties delegates"
