@@ -121,8 +121,8 @@ Public Class afGridHandler
                             Dim j As Integer
 
                             ' All DataRows are taken before any removal, since removing rows
-                            ' shifts table indexes. Each row handle is used as the row's index in
-                            ' the table.
+                            ' shifts table indexes. Each row handle is mapped to its DataRow by the
+                            ' view, and group rows are skipped.
                             Dim arr As Integer() = View.GetSelectedRows()
 
                             ReDim dr(arr.Length - 1)
@@ -130,11 +130,15 @@ Public Class afGridHandler
                             'Initialize all datarows
                             For Each rowhandle As Integer In arr
 
-                                dr(i) = DirectCast(DirectCast(View.DataSource, Braletix.Win.Data.afDataObject).DataSource, DataTable).Rows(rowhandle)
-
-                                i += 1
+                                Dim selRow As DataRow = View.GetDataRow(rowhandle)
+                                If selRow IsNot Nothing Then
+                                    dr(i) = selRow
+                                    i += 1
+                                End If
 
                             Next
+
+                            ReDim Preserve dr(i - 1)
 
                             RecordSource = DirectCast(View.DataSource, Braletix.Win.Data.afDataObject).RecordSource
 
