@@ -71,6 +71,7 @@ Public Class afGridLookupContainer
     Private Sub SetPopupValue()
         Dim aRow As DataRow = Nothing
         aRow = afGridView1.GetDataRow(afGridView1.FocusedRowHandle)
+        If aRow Is Nothing Then Exit Sub
         Me.SelectedRow = aRow
         If Not gButtonEdit Is Nothing Then
             If Not gButtonEdit.OwnerEdit Is Nothing Then
@@ -170,7 +171,7 @@ Public Class afGridLookupContainer
             For aCnt As Integer = 0 To aArray.Length - 1
 
 
-                Dim aControlStr As String = aArray(aCnt).Substring(aArray(aCnt).IndexOf("<") + 1).Replace("%", "")
+                Dim aControlStr As String = aArray(aCnt).Substring(aArray(aCnt).LastIndexOf("<") + 1).Replace("%", "")
                 Dim aControl As Object = Nothing
                 Dim aValue As String = ""
                 If Not gButtonEdit.OwnerEdit Is Nothing AndAlso aControlStr.Length > 0 Then
@@ -179,7 +180,9 @@ Public Class afGridLookupContainer
                             aControl = gButtonEdit.OwnerEdit.FindForm.Controls.Find(aControlStr, True)(0)
                         End If
                     ElseIf aControlStr.Contains(".") Then
-                        aControl = gButtonEdit.OwnerEdit.FindForm.Controls.Find(aControlStr.Split(".")(0), True)(0)
+                        If gButtonEdit.OwnerEdit.FindForm.Controls.Find(aControlStr.Split(".")(0), True).Length > 0 Then
+                            aControl = gButtonEdit.OwnerEdit.FindForm.Controls.Find(aControlStr.Split(".")(0), True)(0)
+                        End If
                     End If
                     aValue = GetControlValue(aControl, aControlStr)
                     If Not aValue Is Nothing Then
@@ -250,17 +253,19 @@ Public Class afGridLookupContainer
     Private Function GetControlValue(ByVal pControl As Control, ByVal pControlName As String) As Object
         Dim aValue As Object = Nothing
         If TypeOf pControl Is DevExpress.XtraEditors.TextEdit Then
-            aValue = CType(pControl, DevExpress.XtraEditors.TextEdit).EditValue.ToString
+            aValue = Convert.ToString(CType(pControl, DevExpress.XtraEditors.TextEdit).EditValue)
         ElseIf TypeOf pControl Is DevExpress.XtraEditors.TextEdit Then
-            aValue = CType(pControl, DevExpress.XtraEditors.TextEdit).EditValue.ToString
+            aValue = Convert.ToString(CType(pControl, DevExpress.XtraEditors.TextEdit).EditValue)
         ElseIf TypeOf pControl Is Braletix.Win.Controls.afGridLookup Then
-            aValue = CType(pControl, Braletix.Win.Controls.afGridLookup).EditValue.ToString
+            aValue = Convert.ToString(CType(pControl, Braletix.Win.Controls.afGridLookup).EditValue)
         ElseIf TypeOf pControl Is DevExpress.XtraEditors.ComboBoxEdit Then
-            aValue = CType(pControl, DevExpress.XtraEditors.ComboBoxEdit).EditValue.ToString
+            aValue = Convert.ToString(CType(pControl, DevExpress.XtraEditors.ComboBoxEdit).EditValue)
         ElseIf TypeOf pControl Is Braletix.Win.Controls.afGrid Then
             Dim dso As afDataObject = CType(pControl, Braletix.Win.Controls.afGrid).DataSource
-            Dim aDataRow As DataRow = CType(dso.Current, DataRowView).Row
-            aValue = aDataRow.Item(pControlName.Split(".")(1))
+            If dso.Current IsNot Nothing Then
+                Dim aDataRow As DataRow = CType(dso.Current, DataRowView).Row
+                aValue = Convert.ToString(aDataRow.Item(pControlName.Split(".")(1)))
+            End If
         End If
         Return aValue
     End Function
