@@ -141,6 +141,9 @@ Public Class afGridLookupDesigner
             cDataMember.Enabled = False
             cName.Enabled = False
         End If
+        If Me.gDisableValueMember Then
+            cValueMember.Enabled = False
+        End If
 
         FillColumnsWidthTable()
         ' The splitter is placed so that Panel1 matches the popup width. For example, a popup
@@ -159,8 +162,13 @@ Public Class afGridLookupDesigner
 
     Private Sub cOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cOk.Click
         RecordSource = afRecordSourceControl.GetRecordSourceWithValues
-        ' cRows and cPopupWidth must hold numbers here. CInt throws on empty or non-numeric text.
-        gRows = CInt(cRows.Text)
+        ' cPopupWidth must hold a number here. CInt throws on empty or non-numeric text.
+        Try
+            gRows = CInt(cRows.Text)
+        Catch ex As Exception
+            XtraMessageBox.Show("The number of rows must be a number")
+            Exit Sub
+        End Try
         If RecordSource.SelectColumns(cValueMember.Text) Is Nothing Then
             If ColumnWithAliasExist(cValueMember.Text) Then
                 ValueMember = cValueMember.Text
@@ -193,7 +201,7 @@ Public Class afGridLookupDesigner
         ControlName = cName.Text
         If gTempCollection Is Nothing Then
             RecordSource.SelectColumns = GetColumnOrdered(afRecordSourceControl.GetRecordSourceWithValues.SelectColumns)
-        Else
+        ElseIf gTempCollection.Count > 0 Then
             RecordSource.SelectColumns = GetColumnOrdered(gTempCollection)
         End If
     End Sub
@@ -313,18 +321,18 @@ Public Class afGridLookupDesigner
         If Not gComponentCollection Is Nothing Then
             Dim i As Integer
             For i = 0 To gComponentCollection.Count - 1
-                ' A new name is suggested only when ControlName does not already start with "c".
+                ' A new name is suggested only when ControlName is set and does not already start with "c".
                 ' The suggested name is "c" plus the chosen field, bumped by GetName when another
                 ' component already uses that name.
                 If (gComponentCollection(i).Site.Container.Components(i).Site.Name = "c" & CType(sender, DevExpress.XtraEditors.ComboBoxEdit).EditValue And "c" & CType(sender, DevExpress.XtraEditors.ComboBoxEdit).EditValue <> ControlName) AndAlso _
-                Not ControlName.StartsWith("c") Then
+                Not ControlName Is Nothing AndAlso Not ControlName.StartsWith("c") Then
                     cName.Text = GetName("c" & CType(sender, DevExpress.XtraEditors.ComboBoxEdit).EditValue)
                     pFound = True
                 End If
             Next
             ' With no clash, the name is "c" plus the field. For example, the field City gives
             ' cCity.
-            If pFound = False AndAlso Not ControlName.StartsWith("c") Then
+            If pFound = False AndAlso Not ControlName Is Nothing AndAlso Not ControlName.StartsWith("c") Then
                 gChanged = True
                 cName.Text = "c" & CType(sender, DevExpress.XtraEditors.ComboBoxEdit).EditValue
             End If
