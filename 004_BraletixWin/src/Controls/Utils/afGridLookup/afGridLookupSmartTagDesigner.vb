@@ -77,6 +77,7 @@ Namespace Controls.Utils.afGridLookup
                 SetChildProperty("PopUpWidth", fFrm.PopUpWidth)
                 SetChildProperty("ForceReloadPopup", fFrm.ForcePopupReload)
             End If
+            fFrm.Dispose()
 
         End Sub
 
