@@ -61,8 +61,10 @@ Namespace Controls.Utils.afLookupEdit
         If Not Me.DataSource Is Nothing AndAlso Not Me.OwnerEdit.EditValue Is Nothing Then
 
 
-            Dim rows As System.Data.DataRow()
-            If TypeOf (Me.DataSource) Is afDataObject Then
+            Dim rows As System.Data.DataRow() = New System.Data.DataRow() {}
+            If String.IsNullOrEmpty(Me.OwnerEdit.EditValue.ToString()) Then
+                ' An empty value is not looked up.
+            ElseIf TypeOf (Me.DataSource) Is afDataObject Then
                 ' Single quotes are doubled for the filter literal, so it's becomes 'it''s'. An
                 ' afDataObject is unwrapped to its DataTable, and any other DataSource must itself
                 ' be a DataTable.
@@ -109,8 +111,10 @@ Namespace Controls.Utils.afLookupEdit
 				If Not (CType(connector, DevExpress.XtraGrid.Columns.GridColumn).View Is Nothing) Then
 					Dim grid As DevExpress.XtraGrid.GridControl = CType(connector, DevExpress.XtraGrid.Columns.GridColumn).View.GridControl
 					If TypeOf grid.Views.Item(0) Is Utils.afGrid.afGridView Then
+						RemoveHandler CType(CType(grid, Global.Braletix.Win.Controls.afGrid).Views.Item(0), Utils.afGrid.afGridView).CustomRowCellEdit, New DevExpress.XtraGrid.Views.Grid.CustomRowCellEditEventHandler(AddressOf OnDataBindGridControl)
 						AddHandler CType(CType(grid, Global.Braletix.Win.Controls.afGrid).Views.Item(0), Utils.afGrid.afGridView).CustomRowCellEdit, New DevExpress.XtraGrid.Views.Grid.CustomRowCellEditEventHandler(AddressOf OnDataBindGridControl)
 					ElseIf TypeOf grid.Views.Item(0) Is Utils.afBandedGrid.afBandedGridView Then
+						RemoveHandler CType(CType(grid, Global.Braletix.Win.Controls.afGrid).Views.Item(0), Utils.afBandedGrid.afBandedGridView).CustomRowCellEdit, New DevExpress.XtraGrid.Views.Grid.CustomRowCellEditEventHandler(AddressOf OnDataBindGridControl)
 						AddHandler CType(CType(grid, Global.Braletix.Win.Controls.afGrid).Views.Item(0), Utils.afBandedGrid.afBandedGridView).CustomRowCellEdit, New DevExpress.XtraGrid.Views.Grid.CustomRowCellEditEventHandler(AddressOf OnDataBindGridControl)
 					End If
 				End If
@@ -118,6 +122,7 @@ Namespace Controls.Utils.afLookupEdit
 				gVGridRow = connector
 				If Not (CType(connector, DevExpress.XtraVerticalGrid.Rows.RowProperties).Row.Grid Is Nothing) Then
 					Dim grid As DevExpress.XtraVerticalGrid.VGridControl = CType(connector, DevExpress.XtraVerticalGrid.Rows.RowProperties).Row.Grid
+					RemoveHandler grid.CustomRecordCellEdit, New DevExpress.XtraVerticalGrid.Events.GetCustomRowCellEditEventHandler(AddressOf OnDataBindGridControl)
 					AddHandler grid.CustomRecordCellEdit, New DevExpress.XtraVerticalGrid.Events.GetCustomRowCellEditEventHandler(AddressOf OnDataBindGridControl)
 				End If
 			End If
@@ -129,19 +134,18 @@ Namespace Controls.Utils.afLookupEdit
 
 	Private Sub OnDataBindGridControl(ByVal sender As Object, ByVal e As DevExpress.XtraGrid.Views.Grid.CustomRowCellEditEventArgs)
 		Try
-			' gGridColumn holds the column from the latest Connect, and columns are matched by
-			' Name, ignoring case.
-			If e.Column.Name.Equals(gGridColumn.Name, StringComparison.InvariantCultureIgnoreCase) Then
+			' A column matches when it uses this item, or when its Name equals, ignoring case,
+			' that of gGridColumn, the column from the latest Connect.
+			If e.Column.ColumnEdit Is Me OrElse e.Column.Name.Equals(gGridColumn.Name, StringComparison.InvariantCultureIgnoreCase) Then
 				' Negative row handles, such as group and new-item rows, are skipped. The cell's
-				' value is read from the first view's afDataObject table at index RowHandle, not
-				' from e.CellValue.
+				' value is read from the first view at RowHandle, not from e.CellValue.
 				If Not Me.DataSource Is Nothing AndAlso e.RowHandle > -1 AndAlso Not String.IsNullOrEmpty(Me.ValueMember) AndAlso Not String.IsNullOrEmpty(Me.DisplayMember) AndAlso CType(CType(CType(e.Column.View, DevExpress.XtraGrid.Views.Base.BaseView).GridControl.Views(0), Object).DataSource, afDataObject).DataSource.Rows.Count > 0 Then
-					If Not TypeOf (CType(CType(CType(e.Column.View, DevExpress.XtraGrid.Views.Base.BaseView).GridControl.Views(0), Object).DataSource, afDataObject).DataSource.Rows(e.RowHandle)(e.Column.FieldName)) Is DBNull Then
+					If Not TypeOf (CType(CType(e.Column.View, DevExpress.XtraGrid.Views.Base.BaseView).GridControl.Views(0), Object).GetRowCellValue(e.RowHandle, e.Column)) Is DBNull Then
 						Dim rows As System.Data.DataRow()
 						If TypeOf (Me.DataSource) Is afDataObject Then
-							rows = CType(CType(Me.DataSource, afDataObject).DataSource, System.Data.DataTable).Select(Me.ValueMember & " = '" & CType(CType(CType(e.Column.View, DevExpress.XtraGrid.Views.Base.BaseView).GridControl.Views(0), Object).DataSource, afDataObject).DataSource.Rows(e.RowHandle)(e.Column.FieldName).ToString.Replace("'", "''") & "'")
+							rows = CType(CType(Me.DataSource, afDataObject).DataSource, System.Data.DataTable).Select(Me.ValueMember & " = '" & CType(CType(e.Column.View, DevExpress.XtraGrid.Views.Base.BaseView).GridControl.Views(0), Object).GetRowCellValue(e.RowHandle, e.Column).ToString.Replace("'", "''") & "'")
 						Else
-							rows = CType(Me.DataSource, System.Data.DataTable).Select(Me.ValueMember & " = '" & CType(CType(CType(e.Column.View, DevExpress.XtraGrid.Views.Base.BaseView).GridControl.Views(0), Object).DataSource, afDataObject).DataSource.Rows(e.RowHandle)(e.Column.FieldName).ToString.Replace("'", "''") & "'")
+							rows = CType(Me.DataSource, System.Data.DataTable).Select(Me.ValueMember & " = '" & CType(CType(e.Column.View, DevExpress.XtraGrid.Views.Base.BaseView).GridControl.Views(0), Object).GetRowCellValue(e.RowHandle, e.Column).ToString.Replace("'", "''") & "'")
 						End If
 						If rows.Length > 0 AndAlso Not String.IsNullOrEmpty(e.CellValue.ToString) Then
 							If Not e.CellValue.ToString.Equals(rows(0)(Me.ValueMember).ToString, StringComparison.InvariantCulture) Then
