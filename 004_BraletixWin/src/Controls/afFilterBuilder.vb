@@ -265,7 +265,7 @@ Public Class afFilterBuilder
                     ' typed there are not lost.
                     cFilterControl.FilterString = cFilterString.Text
                 End If
-            ElseIf cTabControl.TabIndex = 1 Then
+            ElseIf cTabControl.SelectedTabPageIndex = 1 Then
                 'Update the filterstring in Advanced tab
                 If Not cFilterString.Text = cFilterControl.FilterString Then
                     cFilterString.Text = cFilterControl.FilterString
@@ -355,6 +355,7 @@ Public Class afFilterBuilder
         vSelectedItem = cSavedFilters.Text
         RenameFilter:
         Dim vIRenameDlg As New RenameBox
+        vNewName = ""
 
         vIRenameDlg.Title = VelrevanLocalizer.Active.GetLocalizedString( VelrevanString.afFilterBuilder_SaveDialogTitle)
         vIRenameDlg.InfoText = VelrevanLocalizer.Active.GetLocalizedString( VelrevanString.afFilterBuilder_SaveDialogEnterFilterName)
@@ -409,17 +410,20 @@ Public Class afFilterBuilder
                     cOptionalComment.Text = Me.sviw_Database_MyFilters.CurrentRow("OptionalComment").ToString()
                     OptionalComment = cOptionalComment.Text.ToString()
                     OptionalHeaderText = cOptionalHeaderText.Text.ToString()
-                    ' A fresh context menu is built on every selection, so the Delete, Rename and
-                    ' Info actions always apply to the filter now selected.
-                    Dim ContextMenuStrip1 As New ContextMenuStrip
-                    ContextMenuStrip1.Items.Add(VelrevanLocalizer.Active.GetLocalizedString( VelrevanString.af_Delete), Nothing, AddressOf DeleteFilter)
-                    ContextMenuStrip1.Items.Add(VelrevanLocalizer.Active.GetLocalizedString( VelrevanString.af_Rename), Nothing, AddressOf RenameFilter)
-                    ContextMenuStrip1.Items.Add(VelrevanLocalizer.Active.GetLocalizedString( VelrevanString.afFilterBuilder_FilterInfo), Nothing, AddressOf FilterInfo)
+                    ' The context menu is built once and reused. Its Delete, Rename and Info
+                    ' actions always apply to the filter now selected.
+                    If Me.cSavedFilters.ContextMenuStrip Is Nothing Then
+                        Dim ContextMenuStrip1 As New ContextMenuStrip
+                        ContextMenuStrip1.Items.Add(VelrevanLocalizer.Active.GetLocalizedString( VelrevanString.af_Delete), Nothing, AddressOf DeleteFilter)
+                        ContextMenuStrip1.Items.Add(VelrevanLocalizer.Active.GetLocalizedString( VelrevanString.af_Rename), Nothing, AddressOf RenameFilter)
+                        ContextMenuStrip1.Items.Add(VelrevanLocalizer.Active.GetLocalizedString( VelrevanString.afFilterBuilder_FilterInfo), Nothing, AddressOf FilterInfo)
 
-                    Me.cSavedFilters.ContextMenuStrip = ContextMenuStrip1
+                        Me.cSavedFilters.ContextMenuStrip = ContextMenuStrip1
+                    End If
                 End If
             End If
-        Catch
+        Catch ex As Exception
+            CR3.HandleException(ex)
         End Try
     End Sub
     ''' <summary>
@@ -442,6 +446,7 @@ Public Class afFilterBuilder
         vIFilterDlg.ShowDialog()
         vSelectedItem = vIFilterDlg.gFilterName
         vCross = vIFilterDlg.gCrossDomain
+        vIFilterDlg.Dispose()
         ' An empty name, from cancelling or leaving the box blank, saves nothing.
         If vSelectedItem = "" Then Exit Sub
         Try
@@ -590,7 +595,7 @@ Public Class afFilterBuilder
             ' This is true when the editor's filter no longer equals the last value assigned
             ' through FilterString. In that case the saved filter is not reselected, so the user's
             ' unsaved edit is kept.
-            If Not gFilterString.Equals(FilterString) Then
+            If Not If(gFilterString, "").Equals(FilterString) Then
                 vCurrentFilterChanged = True
             End If
             ' Load saved filters for this view
@@ -885,7 +890,7 @@ Public Class afFilterBuilder
 
     Private Sub cFilterControl_FilterChanged(ByVal sender As Object, ByVal e As FilterChangedEventArgs) Handles cFilterControl.FilterChanged
         IsFilterSaved = False
-        If e.Action = FilterChangedAction.ValueChanged OrElse e.Action = FilterChangedAction.AddNode Then
+        If (e.Action = FilterChangedAction.ValueChanged OrElse e.Action = FilterChangedAction.AddNode) AndAlso TypeOf e.CurrentNode Is ClauseNode Then
             Dim ColumnName As String = (CType(e.CurrentNode, ClauseNode)).FirstOperand.PropertyName
             ' The editor type is compared exactly, not with TypeOf. Editors derived from
             ' RepositoryItemTextEdit, such as the date editor, therefore keep whatever operator
