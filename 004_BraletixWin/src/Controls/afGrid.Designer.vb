@@ -4,6 +4,9 @@ Namespace Controls
 
         Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
             Me.afGridBarManager.CloseMenus()
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
             MyBase.Dispose(disposing)
         End Sub
 
