@@ -130,7 +130,7 @@ Namespace Controls
 
                 Case "ExportXLS"
                     Dim sfd As New SaveFileDialog
-                    sfd.Filter = "*.xls|.xls"
+                    sfd.Filter = "*.xls|*.xls"
                     If sfd.ShowDialog = Windows.Forms.DialogResult.OK Then
                         ExportToXls(sfd.FileName)
                     End If
@@ -238,8 +238,10 @@ Namespace Controls
                                 If hj < Cells.GetCellInfo(actualColBox, 0).GetColumnFields().Length - 1 Then
                                     Row.Add(GetFieldValue(Cells.GetCellInfo(actualColBox, 0).GetColumnFields()(hj), actualColBox))
 
-                                Else
+                                ElseIf colArray.Length > 0 Then
                                     Row.Add(GetFieldValue(Cells.GetCellInfo(actualColBox, 0).GetColumnFields()(Cells.GetCellInfo(actualColBox, 0).GetColumnFields().Length - 1), actualColBox))
+                                Else
+                                    Row.Add(Nothing)
                                 End If
                             Next actualColBox
                             If Row.Count > 0 Then
@@ -264,8 +266,10 @@ Namespace Controls
                                 If rj < Cells.GetCellInfo(0, actualRow).GetRowFields().Length - 1 Then
                                     Row.Add(GetFieldValue(Cells.GetCellInfo(0, actualRow).GetRowFields()(rj), actualRow))
 
-                                Else
+                                ElseIf rowArray.Length > 0 Then
                                     Row.Add(GetFieldValue(Cells.GetCellInfo(0, actualRow).GetRowFields()(Cells.GetCellInfo(0, actualRow).GetRowFields().Length - 1), actualRow))
+                                Else
+                                    Row.Add(Nothing)
                                 End If
 
                             Next rj
