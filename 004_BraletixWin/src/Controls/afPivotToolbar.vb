@@ -60,6 +60,7 @@ Public Class afPivotToolbar
 
             Catch ex As Exception
                 CR3.HandleException(ex)
+                Return
             Finally
                 strm.Close()
             End Try
@@ -161,11 +162,12 @@ Public Class afPivotToolbar
                 End If
 
             Next
-            Me.afPivot.EndUpdate()
-            Me.afPivot.Refresh()
         Catch ex As Exception
-
+            CR3.HandleException(ex)
+        Finally
+            Me.afPivot.EndUpdate()
         End Try
+        Me.afPivot.Refresh()
     End Sub
 
 
