@@ -286,6 +286,7 @@ Partial Public Class afRecordSourceDesigner
             gFieldsTable = Braletix.Common.Data.afAccessLayer.GetData(lQuery)
         Catch ex As Exception
             CR3.HandleException(ex)
+            Return
         End Try
 
         ' These names must match the grid's FieldName values and the RowFilter strings in
@@ -299,6 +300,9 @@ Partial Public Class afRecordSourceDesigner
         gFieldsTable.Columns.Add("GroupBy", GetType(Integer))
 
         cFieldsGrid.DataSource = gFieldsTable
+
+        gExcludePrimKey = True
+        gContainsPrimKey = False
 
         For Each lDataRow As DataRow In CType(cFieldsGrid.DataSource, DataTable).Rows
 
