@@ -218,7 +218,7 @@ Namespace Controls
             Me.cItalicEdit.Name = "cItalicEdit"
             Me.cItalicEdit.Appearance.Font = New System.Drawing.Font("Tahoma", 11.0!, System.Drawing.FontStyle.Italic, System.Drawing.GraphicsUnit.World)
             Me.cItalicEdit.Tag = "Italic"
-            Me.cBoldEdit.Appearance.Options.UseFont = True
+            Me.cItalicEdit.Appearance.Options.UseFont = True
             '
             'cUnderlineEdit
             '
@@ -240,7 +240,7 @@ Namespace Controls
             Me.cStrikeoutEdit.Name = "cStrikeoutEdit"
             Me.cStrikeoutEdit.Appearance.Font = New System.Drawing.Font("Tahoma", 11.0!, System.Drawing.FontStyle.Strikeout, System.Drawing.GraphicsUnit.World)
             Me.cStrikeoutEdit.Tag = "Strikeout"
-            Me.cBoldEdit.Appearance.Options.UseFont = True
+            Me.cStrikeoutEdit.Appearance.Options.UseFont = True
             '
             'cLeftAlignEdit
             '
