@@ -21,9 +21,8 @@ Namespace Controls
         Public Property Rtf() As String
             Get
                 Dim RtfText As String = cRichTextBox.Rtf
-                ' VB has no escape sequences, so this literal is the two characters backslash and
-                ' zero. Only the last character is removed.
-                If RtfText.EndsWith("\0") Then
+                ' A trailing null character is removed. Only the last character is removed.
+                If RtfText.EndsWith(vbNullChar) Then
                     RtfText = RtfText.Substring(0, RtfText.Length - 1)
                 End If
                 Return RtfText
@@ -316,9 +315,11 @@ Namespace Controls
 
         Private Sub cSizeEdit_EditValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cSizeEdit.EditValueChanged
             Dim vFontSize As Single
-            ' When parsing fails the size stays 0, so the current selection size is used instead.
+            ' When parsing fails the size stays 0, so the current selection size is used instead,
+            ' or the text is left as it is when the selection mixes fonts.
             Single.TryParse(Me.cSizeEdit.EditValue, vFontSize)
             If vFontSize <= 0 Then
+                If Me.cRichTextBox.SelectionFont Is Nothing Then Return
                 vFontSize = Me.cRichTextBox.SelectionFont.Size
             End If
 
