@@ -70,10 +70,10 @@ Public Class afConfigureFilterListDlg
 
     Private Sub cFieldsListGridView_CustomRowCellEdit(ByVal sender As Object, ByVal e As DevExpress.XtraGrid.Views.Grid.CustomRowCellEditEventArgs) Handles cFieldsListGridView.CustomRowCellEdit
         If e.Column.Equals(Me.colValueListRecordSource) Then
-            ' Empty cells get the Build button, except in rows with handles at or below zero,
+            ' Empty cells get the Build button, except in rows with handles below zero,
             ' which include the auto filter row.
             If IsDBNull(e.CellValue) OrElse e.CellValue Is Nothing Then
-                If e.RowHandle <= 0 Then
+                If e.RowHandle < 0 Then
                     e.RepositoryItem = Nothing
                 Else
                     e.RepositoryItem = Me.cRepositoryItemRecordSourceBuilder
