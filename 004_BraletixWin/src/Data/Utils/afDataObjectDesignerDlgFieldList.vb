@@ -173,7 +173,7 @@ Public Class afDataObjectDesignerDlgFieldList
         pLabelX = 10 + (cTrackBarX.Value * 240)
         pControlX = pLabelX + 85
         For Each vColumn As Braletix.Common.Data.Columns.afSelectColumn In gBindingSource.RecordSource.SelectColumns
-            If vColumn.Name = pName Then
+            If If(String.IsNullOrEmpty(vColumn.FieldAlias), vColumn.Name, vColumn.FieldAlias) = pName Then
 
                 If Not String.IsNullOrEmpty(vColumn.FieldAlias) Then
                     vControlName = vColumn.FieldAlias
