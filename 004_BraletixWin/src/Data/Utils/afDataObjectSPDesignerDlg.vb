@@ -89,14 +89,14 @@ Public Class afDataObjectSPDesignerDlg
         Select Case pType
             Case "uniqueidentifier"
                 Return Chr(34) & "{" & pValue & "}" & Chr(34)
-            Case "varchar"
-                Return Chr(34) & pValue & Chr(34)
+            Case "varchar", "nchar", "ntext", "sysname", "xml"
+                Return Chr(34) & Replace(pValue, Chr(34), Chr(34) & Chr(34)) & Chr(34)
             Case "nvarchar"
-                Return Chr(34) & pValue & Chr(34)
+                Return Chr(34) & Replace(pValue, Chr(34), Chr(34) & Chr(34)) & Chr(34)
             Case "char"
-                Return Chr(34) & pValue & Chr(34)
+                Return Chr(34) & Replace(pValue, Chr(34), Chr(34) & Chr(34)) & Chr(34)
             Case "text"
-                Return Chr(34) & pValue & Chr(34)
+                Return Chr(34) & Replace(pValue, Chr(34), Chr(34) & Chr(34)) & Chr(34)
             Case Else
                 Return pValue
         End Select
