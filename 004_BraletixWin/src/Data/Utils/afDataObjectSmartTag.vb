@@ -83,8 +83,12 @@ Public Class afDataObjectSmartTag
     End Sub
 
     Private Sub cOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cOk.Click
-        ' RecordSource is taken before FillLinkedFields, which can throw; DialogResult is set only
-        ' after both succeed.
+        ' Unequal master and child lists are refused before anything is changed, so the dialog
+        ' stays open with RecordSource and LinkFields as they were.
+        If cSelectedMasterFields.Items.Count <> cSelectedChildFields.Items.Count Then
+            Windows.Forms.MessageBox.Show("Can not add linked fields, number of items selected is not correct")
+            Return
+        End If
         RecordSource = AfRecordSourceControl1.GetRecordSourceWithValues
         FillLinkedFields()
         ObjectName = cObjectName.Text
@@ -207,6 +211,7 @@ Public Class afDataObjectSmartTag
             oDataRecordSource.MaxRecords = 1500
             oDataRecordSource.WhereClause = "ViewName='" & Replace(pViewName, "'", "''") & "'"
             oDataRecordSource.IgnoreDesignTimeMaxRecords = True
+            oTable = Nothing
             Try
                 oTable = Global.Braletix.Common.Data.afAccessLayer.GetData(oDataRecordSource)
             Catch ex As Exception
@@ -254,8 +259,7 @@ Public Class afDataObjectSmartTag
             Next
         Else
             ' Both lists are paired by position, so the nth master field links to the nth child
-            ' field. LinkFields is already cleared when this throws, and cOk_Click has by then
-            ' replaced RecordSource but not set DialogResult.
+            ' field. cOk_Click refuses unequal lists first, so it never reaches this.
             Throw New Exception("Can not add linked fields, number of items selected is not correct")
         End If
 
