@@ -31,7 +31,10 @@ Namespace Data.Utils
                 ' The cast is direct, so an instance that is not an afDataObject throws here.
                 Dim pDataObject As afDataObject = CType(context.Instance, afDataObject)
                 Dim frm As New afDataObjectSmartTag(pDataObject, context.Container.Components, "test")
-                frm.ShowDialog()
+                If frm.ShowDialog() = System.Windows.Forms.DialogResult.Cancel Then
+                    frm.Dispose()
+                    Return value
+                End If
                 ' Writing through the PropertyDescriptor lets the designer see the change, not
                 ' just the object.
                 SetProperty("RecordSourceXML", frm.RecordSource.ToXML, pDataObject)
@@ -54,7 +57,9 @@ Namespace Data.Utils
                     pDataObject.LinkFields = Nothing
                 End If
 
-                Return frm.RecordSource
+                Dim pResult As Object = frm.RecordSource
+                frm.Dispose()
+                Return pResult
             End If
 
             Return MyBase.EditValue(context, provider, value)
