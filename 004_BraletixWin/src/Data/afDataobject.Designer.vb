@@ -122,6 +122,8 @@ Namespace Data
             End Get
             Set(ByVal value As afDataObject)
                 If gMasterBindingSource IsNot Nothing Then
+                    RemoveHandler gMasterBindingSource.CurrentChanged, AddressOf afDataObject_MasterBindingSourceChanged
+                    RemoveHandler gMasterBindingSource.NoRecords, AddressOf afDataObject_MasterHasNoRecords
                     RemoveHandler gMasterBindingSource.OnNewRowFocusChanged, AddressOf MasterNewRowFocusChanged
                 End If
 
@@ -374,6 +376,8 @@ Namespace Data
                 'We clear the datasource table from existing records
                 If Me.MasterDataSource IsNot Nothing AndAlso vNewRecordSource.MasterChildCriteria.Count = 0 Then
                     ClearDataSourceTable()
+                    Cursor.Current = Cursors.Default
+                    CR3.ClearInternalStatus()
                     Exit Sub
                 End If
 
@@ -429,9 +433,11 @@ Namespace Data
                         If pForceReload OrElse RefreshRequired() Then
                             vNewTable = afAccessLayer.GetData(vNewRecordSource)
                             gLastParentRecord.Clear()
-                            For Each vLinkField As MasterChild In LinkFields
-                                gLastParentRecord.Add(New KeyValuePair(Of String, Object)(vLinkField.Master, MasterDataSource.CurrentRow(vLinkField.Master)))
-                            Next
+                            If HasMaster Then
+                                For Each vLinkField As MasterChild In LinkFields
+                                    gLastParentRecord.Add(New KeyValuePair(Of String, Object)(vLinkField.Master, MasterDataSource.CurrentRow(vLinkField.Master)))
+                                Next
+                            End If
                         End If
                     End If
                 End If
@@ -465,18 +471,21 @@ Namespace Data
                         SuspendBinding()
                         CurrencyManager.SuspendBinding()
 
-                        vDataTable.Rows.Clear()
+                        Try
+                            vDataTable.Rows.Clear()
 
-                        If Me.DesignMode Then
-                            vDataTable.Columns.Clear()
-                        End If
+                            If Me.DesignMode Then
+                                vDataTable.Columns.Clear()
+                            End If
 
-                        vDataTable.Merge(vNewTable)
-                        vDataTable.AcceptChanges()
-                        Me.IsLoadingData = False
+                            vDataTable.Merge(vNewTable)
+                            vDataTable.AcceptChanges()
+                        Finally
+                            Me.IsLoadingData = False
 
-                        CurrencyManager.ResumeBinding()
-                        ResumeBinding()
+                            CurrencyManager.ResumeBinding()
+                            ResumeBinding()
+                        End Try
                         ' Mono's ResumeBinding does not push the reloaded current row into bound
                         ' editors as .NET's does; a reset of the bindings does.
                         ResetBindings(False)
@@ -507,7 +516,7 @@ Namespace Data
                 End If
             Next
 
-            If Me.LinkFields.Length <> 0 AndAlso gLastParentRecord.Count <> 0 Then Return False
+            If Me.LinkFields IsNot Nothing AndAlso Me.LinkFields.Length <> 0 AndAlso gLastParentRecord.Count <> 0 Then Return False
 
             Return True
         End Function
@@ -1087,9 +1096,9 @@ Namespace Data
             ElseIf TypeOf pValue Is Integer Then
                 Return String.Format("= {0}", pValue)
             ElseIf TypeOf pValue Is Double Then
-                Return String.Format("= {0}", pValue)
+                Return String.Format(System.Globalization.CultureInfo.InvariantCulture, "= {0:R}", pValue)
             ElseIf TypeOf pValue Is DateTime Then
-                Return String.Format("= '{0:yyyy-MM-dd}'", pValue)
+                Return String.Format(System.Globalization.CultureInfo.InvariantCulture, "= #{0:yyyy-MM-dd'T'HH:mm:ss.fffffff}#", pValue)
             Else
                 Return String.Format("= '{0}'", pValue.ToString.Replace("'", "''"))
             End If
