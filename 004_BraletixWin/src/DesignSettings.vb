@@ -21,7 +21,7 @@ Public Class DesignSettings
             Me.cServiceName.EditValue = UserSession.Service.DevServiceName
 
             Try
-                Using vRegKey As RegistryKey = Registry.LocalMachine.CreateSubKey("SOFTWARE\Developer Express")
+                Using vRegKey As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\Developer Express")
                     ' A missing value defaults to "true", so visual inheritance shows as disabled
                     ' unless the value is explicitly "false".
                     Me.mEnableVisualInheritance = Not Boolean.Parse(vRegKey.GetValue("DisableVisualInheritance", "true").ToString)
