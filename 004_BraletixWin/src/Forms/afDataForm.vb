@@ -383,11 +383,11 @@ Public Class afDataForm
                 Case DbType.Int16
                     tTempSb.Append(CInt(pValue))
                 Case DbType.Int32
-                    tTempSb.Append(DirectCast(pValue, Integer))
+                    tTempSb.Append(CInt(pValue))
                 Case DbType.Int64
                     tTempSb.Append(CLng(pValue))
                 Case DbType.Double
-                    tTempSb.Append(DirectCast(pValue, Double))
+                    tTempSb.Append(CDbl(pValue))
                     ' A culture that writes 3,5 yields 3.5. Replace acts on the whole builder,
                     ' field name included.
                     tTempSb.Replace(",", ".")
