@@ -286,7 +286,7 @@ Public Class afDataFormWithNavGrid
                 If Not lCtrl Is Nothing AndAlso lCtrl.IsModified Then
                     lCtrl.EditValue = lCtrl.OldEditValue
                     lCtrl.IsModified = False
-                Else
+                ElseIf Not lCtrl Is Nothing Then
                     lCtrl.EditValue = Nothing
                     lCtrl.BindingManager.CancelCurrentEdit()
                 End If
@@ -325,7 +325,7 @@ Public Class afDataFormWithNavGrid
         While Not TypeOf retval Is BaseEdit And Not retval.Parent Is Nothing
             retval = retval.Parent
         End While
-        Return retval
+        Return TryCast(retval, BaseEdit)
     End Function
 
     Private Sub DataNavigator_NavigatorButtonClicked(ByVal sender As Object, ByVal e As Controls.Utils.afDataNavigator.DataNavigatorEventArgs) Handles DataNavigator.NavigatorButtonClicked
