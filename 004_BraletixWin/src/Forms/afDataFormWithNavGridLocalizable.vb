@@ -42,8 +42,8 @@ Public Class afDataFormWithNavGridLocalizable
 
         Dim lWidth As Integer = cRightPanel.Width
         Dim lRegistryKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Omega AS\VelrevanR3\ObjectProperties\" & CR3ProjectName)
-        ' The width is clamped to at least 100 and stored plus 4. A width of 60 is stored as 104,
-        ' and a width of 278 as 282.
+        ' The width is clamped to at least 100 and stored plus 4, as afDataFormWithNavGrid stores
+        ' it; Shown takes the 4 off again. A width of 60 is stored as 104, and 278 as 282.
         If lWidth < 100 Then lWidth = 100
         lRegistryKey.SetValue("NavGridWidth", lWidth + 4)
         lRegistryKey.Close()
@@ -333,12 +333,15 @@ Public Class afDataFormWithNavGridLocalizable
     End Function
 
     Private Function GetActiveControlInSplitContainer() As DevExpress.XtraEditors.BaseEdit
-        Dim lControl As Control = Me
+        Dim lControl As Control = Me.ActiveControl
 
-        While Not TypeOf lControl Is DevExpress.XtraEditors.BaseEdit And Not lControl.Parent Is Nothing
+        While TypeOf lControl Is ContainerControl AndAlso Not CType(lControl, ContainerControl).ActiveControl Is Nothing
+            lControl = CType(lControl, ContainerControl).ActiveControl
+        End While
+        While Not lControl Is Nothing AndAlso Not TypeOf lControl Is DevExpress.XtraEditors.BaseEdit
             lControl = lControl.Parent
         End While
-        Return lControl
+        Return TryCast(lControl, DevExpress.XtraEditors.BaseEdit)
     End Function
 
     Private Sub DataNavigator_NavigatorButtonClicked(ByVal sender As Object, ByVal e As Braletix.Win.Controls.Utils.afDataNavigator.DataNavigatorEventArgs) Handles DataNavigator.NavigatorButtonClicked
@@ -359,7 +362,7 @@ Public Class afDataFormWithNavGridLocalizable
     Private Sub afDataFormWithNavGrid_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
 
         Dim lReg As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Omega AS\VelrevanR3\ObjectProperties\" & CR3ProjectName)
-        Dim lWidth As Integer = lReg.GetValue("NavGridWidth", Me.cRightPanel.Width)
+        Dim lWidth As Integer = CInt(lReg.GetValue("NavGridWidth", Me.cRightPanel.Width + 4)) - 4
         lReg.Close()
 
         ' The saved width is applied only when the form is an MDI child, and the current width is
