@@ -102,7 +102,7 @@ Namespace Localization.DevEx.XtraEditors
                     ' The three choices named in this text match the captions this class gives the
                     ' Yes, No and Cancel message box buttons, so renaming one of those captions
                     ' calls for the same change here.
-                    Return "Den innskrevne verdien er ugyldig. Vil du rette den?\r\n\r\nJa - returner til editoren og rett opp verdien.\r\nNei - La verdien være som den er.\r\nAvbryt - gå tilbake til forrige verdi.\r\n"
+                    Return "Den innskrevne verdien er ugyldig. Vil du rette den?" & vbCrLf & vbCrLf & "Ja - returner til editoren og rett opp verdien." & vbCrLf & "Nei - La verdien være som den er." & vbCrLf & "Avbryt - gå tilbake til forrige verdi." & vbCrLf
                 Case DevExpress.XtraEditors.Controls.StringId.UnknownPictureFormat
                     Return "Ukjent bilde format"
                 Case DevExpress.XtraEditors.Controls.StringId.DataEmpty
