@@ -70,7 +70,7 @@ Namespace Localization
                 Case Is = VelrevanString.afDataNavigator_SetMaxRecords_Title
                     Return "Установка максимального количества записей"
                 Case Is = VelrevanString.afDataNavigator_SetMaxRecords_Text
-                    Return "Используйте ползунок или введите максимальное количество записей,\nкоторое вы хотите отобразить. "
+                    Return "Используйте ползунок или введите максимальное количество записей," & vbCrLf & "которое вы хотите отобразить. "
                 Case Is = VelrevanString.afDataNavigator_SetMaxRecords_Suggestlink
                     Return "Нажмите здесь, чтобы определить лучшую скорость подключения"
                 Case Is = VelrevanString.afDataNavigator_SetMaxRecords_MaxRecordCount
@@ -154,7 +154,7 @@ Namespace Localization
                     ' total second.
                     Return "Загружается файл {0} из {1}"
                 Case Is = VelrevanString.afFileTransferDialog_FileNotFound
-                    Return "Нет выбранных файлов"
+                    Return "Файл не найден"
 
                     '   ExceptionHandler
                 Case Is = VelrevanString.afExceptionHandler_UnexpectedErrorOccured
