@@ -130,7 +130,7 @@ Public Class VelrevanLocalizer
             ' is passed, String.Format fails on {1}.
             Case VelrevanString.afFileTransferDialog_DownloadingFileOf : Return "Downloading file {0} of {1}"
             Case VelrevanString.afFileTransferDialog_UploadingFileOf : Return "Uploading file {0} of {1}"
-            Case VelrevanString.afFileTransferDialog_FileNotFound : Return "No files selected"
+            Case VelrevanString.afFileTransferDialog_FileNotFound : Return "File not found"
 
             Case VelrevanString.afExceptionHandler_UnexpectedErrorOccured : Return "An unexpected error occured."
             Case VelrevanString.afExceptionHandler_ApplicationError : Return "Application Error"
