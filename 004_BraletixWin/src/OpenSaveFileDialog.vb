@@ -151,6 +151,7 @@ Public Class OpenSaveFileDialog
                         lDialog = New afFileTransferDialog(Path.GetDirectoryName(dlgSave.FileName), Path.GetFileName(dlgSave.FileName), lView, PrimKey)
                         lDialog.ShowDialog()
                     End If
+                    dlgSave.Dispose()
                 End If
             End If
         Catch ex As Exception
