@@ -41,7 +41,7 @@ Public Class OpenSavePrompt
         If Not Nothing Is FileClass Then
             ' The extension key's default value names a class, and that class key's default value
             ' is the readable description.
-            FileString = Microsoft.Win32.Registry.GetValue("HKEY_CLASSES_ROOT\" & FileClass & "","","Unknown")
+            FileString = If(Microsoft.Win32.Registry.GetValue("HKEY_CLASSES_ROOT\" & FileClass & "","","Unknown"), "Unknown")
         End If
 
         Return FileString
