@@ -112,6 +112,7 @@ Public Class SaveLayoutDlg
 
         Catch ex As System.Exception
             CR3.HandleException(ex)
+            Return
         End Try
 
         Me.DialogResult = DialogResult.OK
