@@ -42,13 +42,13 @@ Public Class TransfereThread
                         If Not (lFile.Stream Is Nothing) Then
                             gFileStoreLayer.InsertFile(lFile.Stream, lFile.FileName, gViewName, lFile.PrimKey)
                         Else
+                            Dim lCopyFolder As String = Nothing
                             Try
                                 ' The file is opened only to test whether it can be read. If the
                                 ' open fails, the upload uses a copy instead.
-                                Dim lSR As New IO.StreamReader(lFile.FileName)
-                                Dim t As String = lSR.ReadLine
-                                lSR.Close()
-                                lSR.Dispose()
+                                Using lSR As New IO.StreamReader(lFile.FileName)
+                                    Dim t As String = lSR.ReadLine
+                                End Using
                             Catch ex As Exception
                                 vLocalCall_ProgressUpdated(0, "File is in used. Making a copy for upload.", "", False)
                                 ' GetTempPath ends with a separator, so this gives a fresh folder
@@ -56,13 +56,23 @@ Public Class TransfereThread
                                 Dim lNewTempPath As String = System.IO.Path.GetTempPath & Guid.NewGuid.ToString & System.IO.Path.DirectorySeparatorChar
                                 Dim lOriginalFI As New System.IO.FileInfo(lFile.FileName)
                                 IO.Directory.CreateDirectory(lNewTempPath)
+                                lCopyFolder = lNewTempPath
                                 System.IO.File.Copy(lFile.FileName, lNewTempPath & lOriginalFI.Name, True)
                                 ' The copy keeps the original file name, so GetItemByPath still
                                 ' finds this entry.
                                 lFile.FileName = lNewTempPath & lOriginalFI.Name
 
                             End Try
-                            gFileStoreLayer.InsertFile(lFile.FileName, gViewName, lFile.PrimKey)
+                            Try
+                                gFileStoreLayer.InsertFile(lFile.FileName, gViewName, lFile.PrimKey)
+                            Finally
+                                If lCopyFolder IsNot Nothing Then
+                                    Try
+                                        IO.Directory.Delete(lCopyFolder, True)
+                                    Catch
+                                    End Try
+                                End If
+                            End Try
                         End If
                         lFile.Processing = False
                         lFile.Prosessed = True
