@@ -302,8 +302,8 @@ Public Class afFileTransferDialog
 	End Sub
 
 	Private Sub afFileTransferDialog_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
-		gCanceled = True
-		gThread.Abort()
+		If gThread Is Nothing OrElse gThread.IsAlive Then gCanceled = True
+		If gThread IsNot Nothing Then gThread.Abort()
 	End Sub
 
 	Private Sub cCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cCancel.Click
@@ -316,7 +316,7 @@ Public Class afFileTransferDialog
 			' The timer polls until the worker thread has ended. An error then raises
 			' CancelAppears, and success raises AllFilesCompleted. Both paths close with
 			' DialogResult OK.
-			If gIsFinished And gThread.IsAlive = False Then
+			If gIsFinished AndAlso gThread.IsAlive = False Then
 				cCloser.Enabled = False
 				If gIsError = True Then
 					' Deletes the record of every file in the list, not only the ones that failed.
@@ -329,7 +329,8 @@ Public Class afFileTransferDialog
 				Close()
 			End If
 		Catch vEx As Exception
-
+			CR3.HandleException(vEx)
+			If Not cCloser.Enabled Then Close()
 		End Try
 	End Sub
 
