@@ -16,11 +16,11 @@ Public Class afFilterTreeFieldsCollection
 	End Property
 
 	Public Function Add(ByVal afFilterTreeField As afFilterTreeField) As Integer
-		' An entry whose Name equals the new one is removed before appending, so re-adding
-		' that name moves it to the end of the list.
+		' An entry whose Name equals the new one, ignoring case, is removed before appending,
+		' so re-adding that name moves it to the end of the list.
 		If Contains(afFilterTreeField.Name) Then
 			For Each preEx As afFilterTreeField In Me
-				If preEx.Name = afFilterTreeField.Name Then
+				If String.Equals(preEx.Name, afFilterTreeField.Name, StringComparison.InvariantCultureIgnoreCase) Then
 					' Leave the loop right after Remove, because the enumerator of a modified
 					' list throws on its next step.
 					Me.Remove(preEx)
