@@ -267,7 +267,7 @@ Public Class afFindAndReplaceDlg
                 gGrid.DefaultView.CloseEditor()
 
                 If TypeOf value Is String Then
-                    row(gSelectedCell.Value) = row(gSelectedCell.Value).Replace(cFindBox.Text, cReplaceBox.Text)
+                    row(gSelectedCell.Value) = Strings.Replace(row(gSelectedCell.Value).ToString, cFindBox.Text, cReplaceBox.Text, 1, -1, CompareMethod.Text)
                 ElseIf Me.cReplaceBox.EditValue Is Nothing Then
                     row(gSelectedCell.Value) = Me.cReplaceBox.EditValue
                 ElseIf TypeOf value Is DateTime Then
@@ -312,6 +312,9 @@ Public Class afFindAndReplaceDlg
         Else      ' search in whole grid
             Me.ReplaceInWholeGrid()
         End If
+
+        gSearchResults = Nothing
+        gSelectedCell = Nothing
 
         XtraMessageBox.Show("Replace operation complete", "Finished Replacing")
     End Sub
