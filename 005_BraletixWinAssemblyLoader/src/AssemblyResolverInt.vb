@@ -175,7 +175,13 @@ Public Class AssemblyResolverInt
                 assemblyFileName = Path.Combine(AssemblyStore.VerifyPrivateBinPath(), assemblyName & ".dll")
             End If
             If File.Exists(assemblyFileName) Then
-                assembly = System.Reflection.Assembly.Load(System.Reflection.AssemblyName.GetAssemblyName(assemblyFileName))
+                Try
+                    assembly = System.Reflection.Assembly.Load(System.Reflection.AssemblyName.GetAssemblyName(assemblyFileName))
+                Catch
+                    gResolverHeap.Remove(fullClassName)
+                    ClearStatus()
+                    Throw
+                End Try
             ElseIf Me.gForwardMapping.ContainsKey(assemblyName) Then
                 'Check for forwarding
                 fwAssemblyName = gForwardMapping(assemblyName)
