@@ -259,7 +259,8 @@ Public NotInheritable Class AssemblyStore
             If serverMajorVersion <= entry.MajorVersion Then
                 Dim assemblyPath As String
                 Dim libraryPath As String
-                If entry.UsesRoot Then
+                ' A root library is saved under the private path when a shared bin path is set.
+                If entry.UsesRoot AndAlso String.IsNullOrEmpty(UserSession.SharedBinPath) Then
                     libraryPath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetEntryAssembly.Location)
                 Else
                     libraryPath = BuildAssemblyPath(entry.Status)
@@ -410,7 +411,7 @@ Public NotInheritable Class AssemblyStore
 
     Public Shared Function VerifyReportDependencies(ByVal pReportID As String) As IEnumerable(Of String)
         Dim recordSource As New afRecordSource("stbv_WinClient_ReportsAssemblies")
-        recordSource.WhereClause = String.Format(String.Format("ReportID = '{0}'", If(pReportID, String.Empty).Replace("'", "''")))
+        recordSource.WhereClause = String.Format("ReportID = '{0}'", If(pReportID, String.Empty).Replace("'", "''"))
         With recordSource
             .SelectColumns.Add("AssemblyName")
         End With
