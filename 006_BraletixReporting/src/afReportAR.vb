@@ -37,6 +37,8 @@ Public Class afReportAR
     Private gCurrentRowID As Integer = 0
     Private gReportFooterText As String
     Private gafParameters As Dictionary(Of String, Object)
+    Private gSectionReports As New Dictionary(Of Section, ActiveReport)
+    Private gFieldReport As ActiveReport
 #End Region
 
 #Region "Public Properties"
@@ -275,6 +277,7 @@ Public Class afReportAR
                 lSection.Visible = False
             End If
             AddHandler lSection.Format, New System.EventHandler(AddressOf Section_Format)
+            gSectionReports(lSection) = pReport
         Next
 
         If Not pSubReport Then
@@ -306,7 +309,7 @@ Public Class afReportAR
     Protected Sub Section_Format(ByVal sender As Object, ByVal e As System.EventArgs)
         For Each lControl As ARControl In CType(sender, Section).Controls
             If TypeOf lControl Is SubReport Then
-                If Not lControl.Visible Then Exit Sub
+                If Not lControl.Visible Then Continue For
                 Dim lSubReport As SubReport = CType(lControl, SubReport)
                 Dim lAfSubReport As afSubReportAR = CType(gSubReports.Find(lSubReport.ReportName), afSubReportAR)
 
@@ -324,6 +327,7 @@ Public Class afReportAR
 
                 ' Each <%Field%> token takes the current row's value. Example: "CustomerID=<%ID%>"
                 ' becomes "CustomerID=42" when the field ID is 42.
+                gFieldReport = gSectionReports(CType(sender, Section))
                 CType(lAfSubReport.ReportDataObject.ReportRecordSources(0), afRecordSource).FilterString = Regex.Replace(lFilterString, "<%(?<FieldName>[a-zA-Z0-9_]+)%>", AddressOf ReplaceFieldValue)
 
                 lAfSubReport.ReportDataObject.RefreshDataSource()
@@ -347,7 +351,7 @@ Public Class afReportAR
                 End If
             End If
         Next
-        If CType(sender, Section).Type = SectionType.Detail Then
+        If CType(sender, Section).Type = SectionType.Detail AndAlso gSectionReports(CType(sender, Section)) Is Me Then
             ' Counts formatted detail sections so charts can find the parent row index. Since it
             ' is incremented after the controls are handled, the first detail section uses index
             ' 0.
@@ -361,8 +365,8 @@ Public Class afReportAR
     ''' </summary>
     Private Function ReplaceFieldValue(ByVal m As Match) As String
         Dim lFieldName As String = m.Groups("FieldName").Value
-        If Fields(lFieldName).Value IsNot Nothing Then
-            Return CStr(Fields(lFieldName).Value)
+        If gFieldReport.Fields(lFieldName).Value IsNot Nothing Then
+            Return CStr(gFieldReport.Fields(lFieldName).Value)
         Else
             Return String.Empty
         End If
@@ -373,6 +377,7 @@ Public Class afReportAR
     ''' export. Formats other than Pdf and Excel throw.
     ''' </summary>
     Public Overloads Sub SaveReport(ByVal pPath As String, ByVal pReportFormat As ReportFormat)
+        gCurrentRowID = 0
         Run()
         Select Case pReportFormat
             Case ReportFormat.Pdf
@@ -388,6 +393,7 @@ Public Class afReportAR
     End Sub
 
     Public Overloads Sub SaveReport(ByVal pStream As Stream, ByVal pReportFormat As ReportFormat)
+        gCurrentRowID = 0
         Run()
         Select Case pReportFormat
             Case ReportFormat.Pdf
