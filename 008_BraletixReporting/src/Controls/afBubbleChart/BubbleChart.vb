@@ -528,7 +528,9 @@ Namespace Controls.afBubbleChart
                     Graphics.FillRectangle(c.BackgroundBrush, j, i, DrawWidth, DrawHeight)
                     ' The 2 px pen straddles the cell edge by 1 px each way, so neighbouring cells
                     ' share their border line.
-                    Graphics.DrawRectangle(New Pen(c.BorderColor, 2), j, i, DrawWidth, DrawHeight)
+                    Using lCellPen As New Pen(c.BorderColor, 2)
+                        Graphics.DrawRectangle(lCellPen, j, i, DrawWidth, DrawHeight)
+                    End Using
                     Graphics.DrawString(c.Text, c.Font, c.FontBrush, j, i)
 
                     ' Only auto-placed bubbles in this cell are counted. Bubbles with their own
@@ -547,31 +549,34 @@ Namespace Controls.afBubbleChart
                             ' Bubbles are auto-placed in the order they were added. The 1st goes
                             ' to the centre, the 2nd to 5th to the centres of the top-left,
                             ' top-right, bottom-left and bottom-right quarters, and the 6th and
-                            ' later back to the centre. Placement uses the declared c.Width and
-                            ' r.Height. Example: a cell at j=100, i=0 sized 200x100 with a 30x30
+                            ' later back to the centre. Placement uses the drawn cell width and
+                            ' height. Example: a cell at j=100, i=0 sized 200x100 with a 30x30
                             ' bubble puts slot 1 at (185, 35) and slot 2 at (135, 10).
-                            lBubble.X = c.Width / 2 + j - lBubble.Width / 2
-                            lBubble.Y = r.Height / 2 + i - lBubble.Height / 2
+                            lBubble.X = DrawWidth / 2 + j - lBubble.Width / 2
+                            lBubble.Y = DrawHeight / 2 + i - lBubble.Height / 2
                             Select Case count
                                 Case 2
-                                    lBubble.X = j + c.Width / 4 - lBubble.Width / 2
-                                    lBubble.Y = i + r.Height / 4 - lBubble.Height / 2
+                                    lBubble.X = j + DrawWidth / 4 - lBubble.Width / 2
+                                    lBubble.Y = i + DrawHeight / 4 - lBubble.Height / 2
                                 Case 3
-                                    lBubble.X = j + c.Width - c.Width / 4 - lBubble.Width / 2
-                                    lBubble.Y = i + r.Height / 4 - lBubble.Height / 2
+                                    lBubble.X = j + DrawWidth - DrawWidth / 4 - lBubble.Width / 2
+                                    lBubble.Y = i + DrawHeight / 4 - lBubble.Height / 2
                                 Case 4
-                                    lBubble.X = j + c.Width / 4 - lBubble.Width / 2
-                                    lBubble.Y = i + r.Height - r.Height / 4 - lBubble.Height / 2
+                                    lBubble.X = j + DrawWidth / 4 - lBubble.Width / 2
+                                    lBubble.Y = i + DrawHeight - DrawHeight / 4 - lBubble.Height / 2
                                 Case 5
-                                    lBubble.X = j + c.Width - c.Width / 4 - lBubble.Width / 2
-                                    lBubble.Y = i + r.Height - r.Height / 4 - lBubble.Height / 2
+                                    lBubble.X = j + DrawWidth - DrawWidth / 4 - lBubble.Width / 2
+                                    lBubble.Y = i + DrawHeight - DrawHeight / 4 - lBubble.Height / 2
                             End Select
                         End If
                         ' The gradient runs diagonally from the bubble's top-left corner to its
                         ' bottom-right corner.
-                        Dim lgbrush As Drawing2D.LinearGradientBrush = New Drawing2D.LinearGradientBrush(New Point(lBubble.X, lBubble.Y), New Point(lBubble.X + lBubble.Width, lBubble.Y + lBubble.Height), lBubble.Color1, lBubble.Color2)
-                        Graphics.FillEllipse(lgbrush, lBubble.X, lBubble.Y, lBubble.Width, lBubble.Height)
-                        Graphics.DrawEllipse(New Pen(lBubble.BorderColor, 2), lBubble.X, lBubble.Y, lBubble.Width, lBubble.Height)
+                        Using lgbrush As Drawing2D.LinearGradientBrush = New Drawing2D.LinearGradientBrush(New Point(lBubble.X, lBubble.Y), New Point(lBubble.X + lBubble.Width, lBubble.Y + lBubble.Height), lBubble.Color1, lBubble.Color2)
+                            Graphics.FillEllipse(lgbrush, lBubble.X, lBubble.Y, lBubble.Width, lBubble.Height)
+                        End Using
+                        Using lBubblePen As New Pen(lBubble.BorderColor, 2)
+                            Graphics.DrawEllipse(lBubblePen, lBubble.X, lBubble.Y, lBubble.Width, lBubble.Height)
+                        End Using
                         ' The text's top-left corner sits 20 px left of and 5 px above the
                         ' bubble's centre. The string is not measured, so longer text runs off
                         ' centre.
