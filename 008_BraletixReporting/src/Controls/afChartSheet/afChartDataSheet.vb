@@ -33,6 +33,9 @@ Namespace Controls.afChartSheet
         <Description("The chart to retrieve data from")> _
         Public Property Chart() As DevExpress.XtraReports.UI.XRChart
             Set(ByVal value As DevExpress.XtraReports.UI.XRChart)
+                If Not _chart Is Nothing Then
+                    RemoveHandler _chart.Draw, AddressOf OnChartCustomDrawSeries
+                End If
                 _chart = value
                 If Not _chart Is Nothing Then
                     ' Draw fires whenever the chart renders. The handler recalculates the stored
@@ -339,7 +342,8 @@ Namespace Controls.afChartSheet
                         ' A series without an explicit colour is drawn with its palette entry, so
                         ' the swatch uses entry i of the chart's current palette.
                         If color = Drawing.Color.Empty Then
-                            color = Chart.PaletteRepository(Chart.PaletteName)(i).Color
+                            Dim palette As Palette = Chart.PaletteRepository(Chart.PaletteName)
+                            color = palette(i Mod palette.Count).Color
                         End If
                         colorBrick.BackColor = color
                         newbrick.Bricks.Add(colorBrick)
@@ -350,9 +354,8 @@ Namespace Controls.afChartSheet
         End Sub
 
         Private Function GetCellValue(ByVal serie As DevExpress.XtraCharts.Series, ByVal columnIndex As Integer) As Nullable(Of Double)
-            If serie.Points.Count > 0 Then
-                ' columnIndex must be less than Points.Count. An empty series returns Nothing,
-                ' which leaves its cells blank.
+            If columnIndex < serie.Points.Count Then
+                ' A column past the last point returns Nothing, which leaves its cell blank.
                 Dim chartPoint As DevExpress.XtraCharts.SeriesPoint = serie.Points(columnIndex)
                 If chartPoint.Values.Length > 1 Then
                     ' Multi-value points such as range bars show their span, last value minus
