@@ -269,6 +269,8 @@ Namespace Controls.afGantt
         ' The end moves to the same day in the last month of its quarter, clamped to that month's
         ' length. For example, the 31st of July becomes the 30th of September.
         pEndDate = New Date(pEndDate.Year, lEndQuarter, Math.Min(pEndDate.Day, Date.DaysInMonth(pEndDate.Year, lEndQuarter)))
+      Else
+        pStartDate = New Date(pStartDate.Year, pStartDate.Month, 1)
       End If
 
       While pStartDate <= pEndDate
@@ -365,6 +367,7 @@ Namespace Controls.afGantt
       lLastYear = ""
 
       lYearArray.Add("Years")
+      pStartDate = New Date(pStartDate.Year, pStartDate.Month, 1)
 
       While pStartDate <= pEndDate
         Try
@@ -424,6 +427,9 @@ Namespace Controls.afGantt
 
     Protected Overrides Sub BeforeReportPrint()
       MyBase.BeforeReportPrint()
+      gMajorTickDates.Clear()
+      gStartDate = Date.MinValue
+      gEndDate = Date.MinValue
 
       ' Nothing is drawn unless there is a data source and a first series with both start and
       ' finish field names. Only the first series sets the fields used for the date range.
@@ -437,7 +443,7 @@ Namespace Controls.afGantt
       gEndField = gFirstSeries.FinishField
 
       ' Any source that is not a DataTable is treated as a DataSet, and its first table is used.
-      If Report.DataSource.GetType Is GetType(DataTable) Then
+      If TypeOf Report.DataSource Is DataTable Then
         vDataTable = CType(Report.DataSource, DataTable)
       Else
         vDataTable = CType(Report.DataSource, DataSet).Tables(0)
@@ -685,7 +691,7 @@ Namespace Controls.afGantt
       Dim lcount As Integer = 0
 
       ' The milestone is capped at the row height less 4 so it fits inside the row.
-      lHeight = If(pPanel.Rect.Height - 4 < pSeries.MilestoneHeight, pPanel.Rect.Height - 4, gMilestoneHeight)
+      lHeight = If(pPanel.Rect.Height - 4 < gMilestoneHeight, pPanel.Rect.Height - 4, gMilestoneHeight)
 
       lMilestoneDimension = lHeight
       lTop = If(pSeries.Top = 0, 2, pSeries.Top)
@@ -732,6 +738,7 @@ Namespace Controls.afGantt
       'Set the bar end to the selected week start date
       If DateDiff(DateInterval.Day, lEndDate, gEndDate) < 0 Then
         lEndDate = gEndDate
+        lEndSymbol = GetSymbolTimeSlice(gStartDate, gEndDate, lEndDate)
       End If
 
       Dim lBarProgress As Decimal = Nothing
@@ -822,9 +829,10 @@ Namespace Controls.afGantt
         If gMajorTicks(0).ToString.Equals("Weeks") Then
           While lBarIndex < gMinorTicks.Count
             Dim lCurrentMinorTick() As String = gMinorTicks(lBarIndex).ToString.Split("-")
-            ' Day ticks carry no year, so the date is rebuilt in gStartDate's year as
-            ' day-month-year.
-            Dim lDateToCheck As Date = CType(lCurrentMinorTick(1).ToString + "-" + lCurrentMinorTick(0).ToString + "-" + gStartDate.Year.ToString, Date)
+            ' Day ticks carry no year, so the date is rebuilt in gStartDate's year from its
+            ' month and day, and moved to the next year when that date falls before the start.
+            Dim lDateToCheck As Date = New Date(gStartDate.Year, CInt(lCurrentMinorTick(0)), CInt(lCurrentMinorTick(1)))
+            If lDateToCheck < gStartDate.Date Then lDateToCheck = lDateToCheck.AddYears(1)
             Dim lThisDateWeekNumber As Integer = GetWeekNumber(lDateToCheck)
 
             If Not gMajorTicks(i).ToString.StartsWith("Week-" + lThisDateWeekNumber.ToString) Then
