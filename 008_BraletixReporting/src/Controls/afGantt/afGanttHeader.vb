@@ -330,6 +330,7 @@ Namespace Controls.afGantt
             Dim lYear, lYearTemp As String
             lYear = ""
             lYearTemp = ""
+            pStartDate = New Date(pStartDate.Year, pStartDate.Month, 1)
 
             Do Until pStartDate > pEndDate
                 Try
@@ -383,10 +384,13 @@ Namespace Controls.afGantt
         Protected Overloads Overrides Sub BeforeReportPrint()
             MyBase.BeforeReportPrint()
             If Report.DataSource Is Nothing Then Exit Sub
-            ' Only an exact DataTable is used directly. Any other source is cast to DataSet and
+            ' A DataTable, including a derived one, is used directly, and a DataView is read
+            ' through a copy of its rows. Any other source is cast to DataSet and
             ' its first table is read, and a cast failure throws.
-            If Report.DataSource.GetType() Is GetType(DataTable) Then
+            If TypeOf Report.DataSource Is DataTable Then
                 vDataTable = Report.DataSource
+            ElseIf TypeOf Report.DataSource Is DataView Then
+                vDataTable = CType(Report.DataSource, DataView).ToTable()
             Else
                 vDataTable = CType(Report.DataSource, DataSet).Tables(0)
             End If
@@ -423,6 +427,7 @@ Namespace Controls.afGantt
             If gStartDate = Date.MinValue Then Exit Sub
             If gEndDate = Date.MinValue Then Exit Sub
             gMinorTicks = GetMinorTimeSlice(gStartDate, gEndDate)
+            gMajorTickDates.Clear()
             gMajorTicks = GetMajorTimeSlice(gStartDate, gEndDate)
         End Sub
 
@@ -438,6 +443,7 @@ Namespace Controls.afGantt
 
             MyBase.PutStateToBrick(brick, ps)
             If gStartDate = Date.MinValue Then Exit Sub
+            If gMinorTicks Is Nothing OrElse gMajorTicks Is Nothing Then Exit Sub
 
             Dim lPanelBrick As PanelBrick = TryCast(brick, PanelBrick)
             With Me
@@ -472,7 +478,7 @@ Namespace Controls.afGantt
                     lTickBrick.Font = lPanelBrick.Style.Font
 
                     If lPanelBrick.Style.Sides <> BorderSide.None Then
-                        lTickBrick.Sides = lPanelBrick.BorderStyle
+                        lTickBrick.Sides = lPanelBrick.Style.Sides
                     Else
                         lTickBrick.Sides = BorderSide.None
                     End If
@@ -485,10 +491,11 @@ Namespace Controls.afGantt
                         While (lMinorTickPosition < gMinorTicks.Count - 1)
 
                             lStringDate = CStr(gMinorTicks(lMinorTickPosition)).Split("-")
-                            ' Minor labels are "M-D" (see GetDays). They are rebuilt as "D-M-yyyy"
-                            ' with the start date's year and parsed by CDate under the current
-                            ' culture.
-                            lDate = CDate(lStringDate(1).ToString + "-" + lStringDate(0).ToString + "-" + gStartDate.Year.ToString)
+                            ' Minor labels are "M-D" (see GetDays). They are rebuilt as a date in
+                            ' the start date's year, moved to the next year when that date falls
+                            ' before the start.
+                            lDate = New Date(gStartDate.Year, CInt(lStringDate(0)), CInt(lStringDate(1)))
+                            If lDate < gStartDate.Date Then lDate = lDate.AddYears(1)
 
                             lCurrentMinorFirstDayOfWeek = GetWeekNumber(lDate)
 
@@ -500,9 +507,9 @@ Namespace Controls.afGantt
                             lMinorTickPosition += 1
                         End While
                         ' The loop stops before the last minor cell, which is added here to the
-                        ' bar that is open when the cursor reaches the end. Example: 10 days over
+                        ' last week bar. Example: 10 days over
                         ' weeks 5 (3 days) and 6 (7 days) give 3 and 6+1 cells.
-                        If lMinorTickPosition + 1 = gMinorTicks.Count Then
+                        If lMinorTickPosition + 1 = gMinorTicks.Count AndAlso lPtrMajorTick + 1 = gMajorTicks.Count Then
                             lMajorBarWidth += gMinorBarWidth
                         End If
 
@@ -570,10 +577,10 @@ Namespace Controls.afGantt
                                 ' week. DayOfWeek numbers Sunday 0 while the VB FirstDayOfWeek
                                 ' enum numbers it 1, hence the +1.
                                 lCurrentMinorLastDayOfWeek = Weekday(lPreviousDate, CType(CInt(GanttCultureInfo.DateTimeFormat.FirstDayOfWeek) + 1, FirstDayOfWeek))
-                                ' The current month keeps width - width/weekday of the split week
+                                ' The current month keeps width * weekday / 7 of the split week
                                 ' cell, and the rest carries into the next bar. Example: width 70
-                                ' and a last day of weekday 4 give 52.5 here and 17.5 carried.
-                                lCurrentMinorXPosition = gMinorBarWidth - (gMinorBarWidth / lCurrentMinorLastDayOfWeek)
+                                ' and a last day of weekday 4 give 40 here and 30 carried.
+                                lCurrentMinorXPosition = gMinorBarWidth * lCurrentMinorLastDayOfWeek / 7
                                 lMajorBarWidth += lCurrentMinorXPosition
                                 lCurrentMinorXPosition = gMinorBarWidth - lCurrentMinorXPosition
                             End If
