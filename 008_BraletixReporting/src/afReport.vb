@@ -217,11 +217,11 @@ Public Class afReport
                     Case ParameterType.Int32
                         gReportDataObject.ReportRecordSources(0).WhereClause = gReportDataObject.ReportRecordSources(0).WhereClause.Replace("'?" & Parameter.Name & "'", If(Not String.IsNullOrEmpty(Parameter.Value), Convert.ToInt32(Parameter.Value).ToString(CultureInfo.InvariantCulture), "null"))
                     Case ParameterType.DateTime
-                        gReportDataObject.ReportRecordSources(0).WhereClause = gReportDataObject.ReportRecordSources(0).WhereClause.Replace("'?" & Parameter.Name & "'", IIf(Not String.IsNullOrEmpty(Parameter.Value), "'" & Date.Parse(Parameter.Value).ToString("s") & "'", "null"))
+                        gReportDataObject.ReportRecordSources(0).WhereClause = gReportDataObject.ReportRecordSources(0).WhereClause.Replace("'?" & Parameter.Name & "'", If(Not String.IsNullOrEmpty(Parameter.Value), "'" & Date.Parse(Parameter.Value).ToString("s") & "'", "null"))
                     Case ParameterType.Float
                         gReportDataObject.ReportRecordSources(0).WhereClause = gReportDataObject.ReportRecordSources(0).WhereClause.Replace("'?" & Parameter.Name & "'", If(Not String.IsNullOrEmpty(Parameter.Value), Convert.ToDouble(Parameter.Value).ToString("R", CultureInfo.InvariantCulture), "null"))
                     Case ParameterType.Boolean
-                        gReportDataObject.ReportRecordSources(0).WhereClause = gReportDataObject.ReportRecordSources(0).WhereClause.Replace("'?" & Parameter.Name & "'", IIf(Not String.IsNullOrEmpty(Parameter.Value), IIf(Parameter.Value = True, True, False), "null"))
+                        gReportDataObject.ReportRecordSources(0).WhereClause = gReportDataObject.ReportRecordSources(0).WhereClause.Replace("'?" & Parameter.Name & "'", If(Not String.IsNullOrEmpty(Parameter.Value), If(CBool(Parameter.Value), "1", "0"), "null"))
                 End Select
             Next
         ElseIf Me.Parameters.Count > 0 AndAlso gReportDataObject.ReportRecordSources(0).WhereClause.Contains("'?") Then
@@ -371,7 +371,16 @@ Public Class afReport
         Next
 
         ' add script references
-        AddScriptReferences(pReportID)
+        If pSubReport AndAlso Me.ScriptReferences IsNot Nothing Then
+            Dim parentRefs As New List(Of String)(Me.ScriptReferences)
+            AddScriptReferences(pReportID)
+            For Each ref As String In Me.ScriptReferences
+                If Not parentRefs.Contains(ref) Then parentRefs.Add(ref)
+            Next
+            Me.ScriptReferences = parentRefs.ToArray
+        Else
+            AddScriptReferences(pReportID)
+        End If
 
         If Not pSubReport Then
             Me.gDisableActivityLog = dsXtraReport.Tables(0).Rows(0).Item("DisableActivityLog")
@@ -393,7 +402,7 @@ Public Class afReport
             If rpt.MaxRecords = 0 Then rpt.MaxRecords = -1
         Next
 
-        If Not gProcedureCall Is Nothing Then
+        If Not pSubReport AndAlso Not gProcedureCall Is Nothing Then
             pReportDataObject.ProcedureCall = gProcedureCall
         End If
 
@@ -421,7 +430,7 @@ Public Class afReport
         Dim FieldName As String = m.Groups("FieldName").Value
 
         If Me.GetCurrentColumnValue(FieldName) IsNot Nothing Then
-            Return Me.GetCurrentColumnValue(FieldName).ToString
+            Return Me.GetCurrentColumnValue(FieldName).ToString.Replace("'", "''")
         Else
             Return String.Empty
         End If
