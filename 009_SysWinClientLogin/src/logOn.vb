@@ -171,8 +171,7 @@ Partial Public Class LogOn
                     Common.UserSession.User.Password = newPassword
                     Common.UserSession.User.PasswordExpired = False
 
-                    InitAccessLayer(pUseRemoting)
-                    Return True
+                    Return InitAccessLayer(pUseRemoting)
                 End If
             End If
             Common.Data.afAccessLayer.Initialized = False
@@ -225,6 +224,7 @@ Partial Public Class LogOn
         Dim proxyServerAndPort As String
         Dim proxyPort As String
         Try
+            CUserProxy.Close()
             CUserProxy = Registry.CurrentUser.CreateSubKey("Software\Omega AS\VelrevanR3")
 
             ' With no stored proxy, the system default proxy seeds it as "host:port", for example
@@ -523,7 +523,7 @@ Partial Public Class LogOn
         If cServices.Text.Equals(My.Resources.Localization_Login.ManualServiceText, StringComparison.OrdinalIgnoreCase) = False Then
             Dim serviceNodes As XmlNodeList
             Try
-                If Not Me.cServices.SelectedItem().Equals(Common.UserSession.Service().Name) Then
+                If Me.cServices.SelectedItem() IsNot Nothing AndAlso Not Me.cServices.SelectedItem().Equals(Common.UserSession.Service().Name) Then
                     Using rk As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Omega AS\VelrevanR3\" & My.Application.Info.ProductName)
                         rk.SetValue("Service", Me.cServices.SelectedItem().ToString())
                     End Using
@@ -535,7 +535,7 @@ Partial Public Class LogOn
             For Each service As XmlElement In serviceNodes
                 ' Server, Database, WebUrl and RemotingHost must exist in the entry. DocHost is
                 ' optional, and MainProjectName falls back to DefaultMainProject.
-                If service.SelectSingleNode("Name") IsNot Nothing AndAlso service.SelectSingleNode("Name").InnerText.Equals(Me.cServices.SelectedItem().ToString) Then
+                If Me.cServices.SelectedItem() IsNot Nothing AndAlso service.SelectSingleNode("Name") IsNot Nothing AndAlso service.SelectSingleNode("Name").InnerText.Equals(Me.cServices.SelectedItem().ToString) Then
                     cServer.Text = service.SelectSingleNode("Server").InnerText
                     cDatabase.Text = service.SelectSingleNode("Database").InnerText
                     cWebUIUrl.Text = service.SelectSingleNode("WebUrl").InnerText
@@ -605,7 +605,7 @@ Partial Public Class LogOn
         Try
             Dim serverName As String = Me.cServer.Text
 
-            Dim client As TcpClient = New TcpClient
+            Using client As TcpClient = New TcpClient
             client.BeginConnect(serverName, 1433, AddressOf AsynchConnectionCheck, Nothing)
             For i As Integer = 0 To 20
                 If client.Connected Then
@@ -616,6 +616,7 @@ Partial Public Class LogOn
                     Thread.Sleep(100)
                 End If
             Next
+            End Using
         Catch ex As Exception
             MessageBox.Show(ex.Message, My.Resources.Localization_Login.CheckingConnectionToDataBaseServer, MessageBoxButtons.OK, MessageBoxIcon.Information)
         End Try
