@@ -1835,12 +1835,15 @@ Namespace Controls
                     Dim i As Integer = 0
 
                     For Each lRowhandle As Integer In lRowHandles
-                        ' Grid row handles are used directly as DataTable row indexes, so the
-                        ' handles must follow the table's own row order for the intended rows to
-                        ' be picked.
-                        lRows(i) = CType(CType(MainView.DataSource, afDataObject).DataSource, DataTable).Rows(lRowhandle)
-                        i += 1
+                        ' Each row handle is mapped to its DataRow by the view, and group rows are
+                        ' skipped.
+                        Dim lRow As DataRow = CType(MainView, Object).GetDataRow(lRowhandle)
+                        If lRow IsNot Nothing Then
+                            lRows(i) = lRow
+                            i += 1
+                        End If
                     Next
+                    ReDim Preserve lRows(i - 1)
 
                     Dim recSource As afRecordSource = CType(MainView.DataSource, afDataObject).RecordSource
                     CType(MainView.DataSource, afDataObject).IgnoreChanges = True

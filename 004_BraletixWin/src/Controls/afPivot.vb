@@ -138,7 +138,7 @@ Namespace Controls
                 Case "ExportPDF"
 
                     Dim sfd As New SaveFileDialog
-                    sfd.Filter = "*.pdf|.pdf"
+                    sfd.Filter = "*.pdf|*.pdf"
                     If sfd.ShowDialog = Windows.Forms.DialogResult.OK Then
                         ExportToPdf(sfd.FileName)
                     End If
@@ -146,7 +146,7 @@ Namespace Controls
                 Case "ExportHTML"
 
                     Dim sfd As New SaveFileDialog
-                    sfd.Filter = "*.html|.html"
+                    sfd.Filter = "*.html|*.html"
                     If sfd.ShowDialog = Windows.Forms.DialogResult.OK Then
                         ExportToHtml(sfd.FileName)
                     End If
@@ -154,7 +154,7 @@ Namespace Controls
                 Case "ExportMHT"
 
                     Dim sfd As New SaveFileDialog
-                    sfd.Filter = "*.mht|.mht"
+                    sfd.Filter = "*.mht|*.mht"
                     If sfd.ShowDialog = Windows.Forms.DialogResult.OK Then
                         ExportToMht(sfd.FileName)
                     End If
@@ -162,7 +162,7 @@ Namespace Controls
                 Case "ExportTXT"
 
                     Dim sfd As New SaveFileDialog
-                    sfd.Filter = "*.txt|.txt"
+                    sfd.Filter = "*.txt|*.txt"
                     If sfd.ShowDialog = Windows.Forms.DialogResult.OK Then
                         ExportToText(sfd.FileName)
                     End If
@@ -358,8 +358,10 @@ Namespace Controls
                                 If c < Cells.GetCellInfo(rowsIndexes(hj), 0).GetColumnFields().Length - 1 Then
                                     Row.Add(GetFieldValue(Cells.GetCellInfo(rowsIndexes(hj), 0).GetColumnFields()(c), rowsIndexes(hj)))
 
-                                Else
+                                ElseIf colArray.Length > 0 Then
                                     Row.Add(GetFieldValue(Cells.GetCellInfo(rowsIndexes(hj), 0).GetColumnFields()(Cells.GetCellInfo(rowsIndexes(hj), 0).GetColumnFields().Length - 1), rowsIndexes(hj)))
+                                Else
+                                    Row.Add(Nothing)
                                 End If
                             Next hj
 
@@ -376,8 +378,10 @@ Namespace Controls
                                 Dim rowArray As PivotGridField() = Cells.GetCellInfo(0, columnsIndexes(r)).GetRowFields()
                                 If rj < Cells.GetCellInfo(0, columnsIndexes(r)).GetRowFields().Length - 1 Then
                                     Row.Add(GetFieldValue(Cells.GetCellInfo(0, columnsIndexes(r)).GetRowFields()(rj), columnsIndexes(r)))
-                                Else
+                                ElseIf rowArray.Length > 0 Then
                                     Row.Add(GetFieldValue(Cells.GetCellInfo(0, columnsIndexes(r)).GetRowFields()(Cells.GetCellInfo(0, columnsIndexes(r)).GetRowFields().Length - 1), columnsIndexes(r)))
+                                Else
+                                    Row.Add(Nothing)
                                 End If
 
                             Next rj

@@ -49,8 +49,8 @@ Public Class afPivotToolbar
                 Dim cmd As New afProcedureCall("sstp_WinClient_PivotLayoutSave")
                 ' Project and pivot names come from the first selected row of the dropdown view,
                 ' so a row must be selected there.
-                cmd.Parameters.Add("ProjectName", sviw_WinClient_PivotsLayouts.DataSource.Rows(AfGridLookupEdit1View.GetSelectedRows()(0))("ProjectName"))
-                cmd.Parameters.Add("PivotName", sviw_WinClient_PivotsLayouts.DataSource.Rows(AfGridLookupEdit1View.GetSelectedRows()(0))("PivotName"))
+                cmd.Parameters.Add("ProjectName", AfGridLookupEdit1View.GetDataRow(AfGridLookupEdit1View.GetSelectedRows()(0))("ProjectName"))
+                cmd.Parameters.Add("PivotName", AfGridLookupEdit1View.GetDataRow(AfGridLookupEdit1View.GetSelectedRows()(0))("PivotName"))
                 cmd.Parameters.Add("LayoutName", cLookupLayouts.EditValue)
                 cmd.Parameters.Add("Layout", strm.ToArray())
                 cmd.Timeout = 1200
@@ -108,14 +108,14 @@ Public Class afPivotToolbar
             Dim cmd As New afProcedureCall("sstp_WinClient_PivotsColumnsDelete")
 
             cmd.Parameters.Add("LayoutName", cLookupLayouts.EditValue)
-            cmd.Parameters.Add("ProjectName", sviw_WinClient_PivotsLayouts.DataSource.Rows(AfGridLookupEdit1View.GetSelectedRows()(0))("ProjectName").ToString())
-            cmd.Parameters.Add("PivotName", sviw_WinClient_PivotsLayouts.DataSource.Rows(AfGridLookupEdit1View.GetSelectedRows()(0))("PivotName").ToString())
+            cmd.Parameters.Add("ProjectName", AfGridLookupEdit1View.GetDataRow(AfGridLookupEdit1View.GetSelectedRows()(0))("ProjectName").ToString())
+            cmd.Parameters.Add("PivotName", AfGridLookupEdit1View.GetDataRow(AfGridLookupEdit1View.GetSelectedRows()(0))("PivotName").ToString())
             afAccessLayer.ExecProcedure(cmd)
             For Each col As DevExpress.XtraPivotGrid.PivotGridField In Me.afPivot.Fields
                 Dim cmd1 As New afProcedureCall("sstp_WinClient_PivotsColumnsSave")
                 cmd1.Parameters.Add("LayoutName", cLookupLayouts.EditValue)
-                cmd1.Parameters.Add("ProjectName", sviw_WinClient_PivotsLayouts.DataSource.Rows(AfGridLookupEdit1View.GetSelectedRows()(0))("ProjectName").ToString())
-                cmd1.Parameters.Add("PivotName", sviw_WinClient_PivotsLayouts.DataSource.Rows(AfGridLookupEdit1View.GetSelectedRows()(0))("PivotName").ToString())
+                cmd1.Parameters.Add("ProjectName", AfGridLookupEdit1View.GetDataRow(AfGridLookupEdit1View.GetSelectedRows()(0))("ProjectName").ToString())
+                cmd1.Parameters.Add("PivotName", AfGridLookupEdit1View.GetDataRow(AfGridLookupEdit1View.GetSelectedRows()(0))("PivotName").ToString())
                 cmd1.Parameters.Add("FieldName", col.FieldName)
                 cmd1.Parameters.Add("ColumnWidth", col.Width)
                 cmd1.Parameters.Add("PivotLocation", col.Area.ToString())
@@ -132,8 +132,8 @@ Public Class afPivotToolbar
         rs.SelectColumns.Add("ColumnWidth")
         rs.SelectColumns.Add("PivotLocation")
         rs.WhereClause = _
-            "LayoutName='" & Replace(Convert.ToString(pLayoutName), "'", "''") & "' AND ProjectName = '" & Replace(sviw_WinClient_PivotsLayouts.DataSource.Rows(AfGridLookupEdit1View.GetSelectedRows()(0))("ProjectName").ToString(), "'", "''") & _
-            "' AND PivotName = '" & Replace(sviw_WinClient_PivotsLayouts.DataSource.Rows(AfGridLookupEdit1View.GetSelectedRows()(0))("PivotName").ToString(), "'", "''") & "'"
+            "LayoutName='" & Replace(Convert.ToString(pLayoutName), "'", "''") & "' AND ProjectName = '" & Replace(AfGridLookupEdit1View.GetDataRow(AfGridLookupEdit1View.GetSelectedRows()(0))("ProjectName").ToString(), "'", "''") & _
+            "' AND PivotName = '" & Replace(AfGridLookupEdit1View.GetDataRow(AfGridLookupEdit1View.GetSelectedRows()(0))("PivotName").ToString(), "'", "''") & "'"
         Dim dt As DataTable = Nothing
         Try
             ' BeginUpdate and EndUpdate bracket the field changes so the pivot applies them as one
@@ -176,8 +176,8 @@ Public Class afPivotToolbar
         rs.SelectColumns.Add("Layout")
         rs.WhereClause = _
             "Name='" & Replace(Convert.ToString(cLookupLayouts.EditValue), "'", "''") & _
-            "' AND ProjectName = '" & Replace(sviw_WinClient_PivotsLayouts.DataSource.Rows(AfGridLookupEdit1View.GetSelectedRows()(0))("ProjectName").ToString(), "'", "''") & _
-            "' AND PivotName = '" & Replace(sviw_WinClient_PivotsLayouts.DataSource.Rows(AfGridLookupEdit1View.GetSelectedRows()(0))("PivotName").ToString(), "'", "''") & "' AND Layout IS NOT NULL"
+            "' AND ProjectName = '" & Replace(AfGridLookupEdit1View.GetDataRow(AfGridLookupEdit1View.GetSelectedRows()(0))("ProjectName").ToString(), "'", "''") & _
+            "' AND PivotName = '" & Replace(AfGridLookupEdit1View.GetDataRow(AfGridLookupEdit1View.GetSelectedRows()(0))("PivotName").ToString(), "'", "''") & "' AND Layout IS NOT NULL"
         Dim dt As DataTable = Nothing
         Try
             dt = afAccessLayer.GetData(rs)
@@ -202,11 +202,11 @@ Public Class afPivotToolbar
                                              ByVal e As DevExpress.XtraGrid.Views.Base.FocusedColumnChangedEventArgs) Handles AfGridLookupEdit1View.FocusedColumnChanged
 
         If e.FocusedColumn.Name = colDelete.Name Then
-            If DevExpress.XtraEditors.XtraMessageBox.Show("Do you want to delete the layout " & sviw_WinClient_PivotsLayouts.DataSource.Rows(AfGridLookupEdit1View.GetSelectedRows()(0))("Name").ToString() & " ?", "Delete layout", MessageBoxButtons.YesNo) = DialogResult.Yes Then
+            If DevExpress.XtraEditors.XtraMessageBox.Show("Do you want to delete the layout " & AfGridLookupEdit1View.GetDataRow(AfGridLookupEdit1View.GetSelectedRows()(0))("Name").ToString() & " ?", "Delete layout", MessageBoxButtons.YesNo) = DialogResult.Yes Then
                 Try
                     Dim cmd As New afProcedureCall("sstp_WinClient_PivotsLayoutsDelete")
                     ' Deletion is by the PrimKey of the selected row, not by its name.
-                    cmd.Parameters.Add("PrimKey", sviw_WinClient_PivotsLayouts.DataSource.Rows(AfGridLookupEdit1View.GetSelectedRows()(0))("PrimKey").ToString)
+                    cmd.Parameters.Add("PrimKey", AfGridLookupEdit1View.GetDataRow(AfGridLookupEdit1View.GetSelectedRows()(0))("PrimKey").ToString)
                     cmd.Timeout = 1200
                     cmd.UseTransaction = False
                     afAccessLayer.ExecProcedure(cmd)
@@ -217,12 +217,12 @@ Public Class afPivotToolbar
             End If
         ElseIf e.FocusedColumn.Name = colEdit.Name Then
             Dim fdlg As New SaveLayoutDlg(Me.ParentForm.ProductName, gafPivot.Name)
-            fdlg.cLayoutName.EditValue = sviw_WinClient_PivotsLayouts.DataSource.Rows(AfGridLookupEdit1View.GetSelectedRows()(0))("Name").ToString()
+            fdlg.cLayoutName.EditValue = AfGridLookupEdit1View.GetDataRow(AfGridLookupEdit1View.GetSelectedRows()(0))("Name").ToString()
             fdlg.ShowDialog()
         ElseIf e.FocusedColumn.Name = colShare.Name Then
 
-            Dim uname As String = CStr(sviw_WinClient_PivotsLayouts.DataSource.Rows(AfGridLookupEdit1View.GetSelectedRows()(0))("ProjectName"))
-            Dim shForm As New SharingDlg(uname, CStr(sviw_WinClient_PivotsLayouts.DataSource.Rows(AfGridLookupEdit1View.GetSelectedRows()(0))("PivotName")))
+            Dim uname As String = CStr(AfGridLookupEdit1View.GetDataRow(AfGridLookupEdit1View.GetSelectedRows()(0))("ProjectName"))
+            Dim shForm As New SharingDlg(uname, CStr(AfGridLookupEdit1View.GetDataRow(AfGridLookupEdit1View.GetSelectedRows()(0))("PivotName")))
             shForm.ShowDialog()
         End If
         ' Focus goes back to the name column so that clicking the same link again is another

@@ -162,7 +162,6 @@ Public Class afGridLookupDesigner
 
     Private Sub cOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cOk.Click
         RecordSource = afRecordSourceControl.GetRecordSourceWithValues
-        ' cPopupWidth must hold a number here. CInt throws on empty or non-numeric text.
         Try
             gRows = CInt(cRows.Text)
         Catch ex As Exception
@@ -186,7 +185,12 @@ Public Class afGridLookupDesigner
                 ValueMember = RecordSource.SelectColumns(cValueMember.Text).FieldAlias
             End If
         End If
-        PopUpWidth = CInt(cPopupWidth.Text)
+        Try
+            PopUpWidth = CInt(cPopupWidth.Text)
+        Catch ex As Exception
+            XtraMessageBox.Show("The popup width must be a number")
+            Exit Sub
+        End Try
         gForcePopupReload = cForceReload.Checked
         ' A binding is built only when a data object is chosen. Choosing "(none)" clears the
         ' binding.

@@ -113,9 +113,11 @@ Namespace Controls.Utils.afGridLookupEdit
                     ' Only the grid's first view is hooked, and only when it is one of the
                     ' framework's views. If anything here throws, MyBase.Connect is not reached.
                     If TypeOf GridCtrl.Views(0) Is afGridView Then
+                        RemoveHandler DirectCast(CType(GridCtrl, Braletix.Win.Controls.afGrid).Views(0), afGridView).CustomRowCellEdit, New DevExpress.XtraGrid.Views.Grid.CustomRowCellEditEventHandler(AddressOf OnDataBindGridControl)
                         AddHandler DirectCast(CType(GridCtrl, Braletix.Win.Controls.afGrid).Views(0), afGridView).CustomRowCellEdit, New DevExpress.XtraGrid.Views.Grid.CustomRowCellEditEventHandler(AddressOf OnDataBindGridControl)
 
                     ElseIf TypeOf GridCtrl.Views(0) Is afBandedGridView Then
+                        RemoveHandler DirectCast(CType(GridCtrl, Braletix.Win.Controls.afGrid).Views(0), afBandedGridView).CustomRowCellEdit, New DevExpress.XtraGrid.Views.Grid.CustomRowCellEditEventHandler(AddressOf OnDataBindGridControl)
                         AddHandler DirectCast(CType(GridCtrl, Braletix.Win.Controls.afGrid).Views(0), afBandedGridView).CustomRowCellEdit, New DevExpress.XtraGrid.Views.Grid.CustomRowCellEditEventHandler(AddressOf OnDataBindGridControl)
                     End If
                 End If
@@ -130,10 +132,10 @@ Namespace Controls.Utils.afGridLookupEdit
             Try
                 ' Negative row handles are skipped. The handle is then used directly as an index
                 ' into the rows of the first view's underlying table.
-                If e.Column.Name.Equals(Me.gGridColumn.Name, StringComparison.InvariantCultureIgnoreCase) AndAlso Me.DataSource IsNot Nothing AndAlso e.RowHandle > -1 AndAlso Not String.IsNullOrEmpty(Me.ValueMember) AndAlso Not String.IsNullOrEmpty(Me.DisplayMember) AndAlso e.Column.View.GridControl.Views(0).DataSource.DataSource.Rows.Count > 0 Then
+                If (e.Column.ColumnEdit Is Me OrElse e.Column.Name.Equals(Me.gGridColumn.Name, StringComparison.InvariantCultureIgnoreCase)) AndAlso Me.DataSource IsNot Nothing AndAlso e.RowHandle > -1 AndAlso Not String.IsNullOrEmpty(Me.ValueMember) AndAlso Not String.IsNullOrEmpty(Me.DisplayMember) AndAlso e.Column.View.GridControl.Views(0).DataSource.DataSource.Rows.Count > 0 Then
                     ' A DBNull cell has nothing to match, so it is left as it is.
-                    If Not TypeOf e.Column.View.GridControl.Views(0).DataSource.DataSource.Rows(e.RowHandle)(e.Column.FieldName) Is DBNull Then
-                        Dim RowIndex As DataRow() = CType(CType(Me.DataSource, afDataObject).DataSource, DataTable).Select(Me.ValueMember & " = '" & e.Column.View.GridControl.Views(0).DataSource.DataSource.Rows(e.RowHandle)(e.Column.FieldName).ToString().Replace("'", "''") & "'")
+                    If Not TypeOf CType(e.Column.View.GridControl.Views(0), Object).GetRowCellValue(e.RowHandle, e.Column) Is DBNull Then
+                        Dim RowIndex As DataRow() = CType(CType(Me.DataSource, afDataObject).DataSource, DataTable).Select(Me.ValueMember & " = '" & CType(e.Column.View.GridControl.Views(0), Object).GetRowCellValue(e.RowHandle, e.Column).ToString().Replace("'", "''") & "'")
                         ' Same casing rule as for the edit value: the stored lookup value is
                         ' written back only when the cell text differs in case.
                         If RowIndex.Length > 0 AndAlso Not String.IsNullOrEmpty(Convert.ToString(e.CellValue)) AndAlso Not Convert.ToString(e.CellValue).Equals(Convert.ToString(RowIndex(0)(Me.ValueMember)), StringComparison.InvariantCulture) Then
