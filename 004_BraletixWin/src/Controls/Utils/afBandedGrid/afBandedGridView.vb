@@ -840,7 +840,7 @@ Namespace Controls.Utils.afBandedGrid
             Select Case pType
                 Case "ExportXLS"
                     lvSaveDialog = New SaveFileDialog
-                    lvSaveDialog.Filter = "*.xls|.xls"
+                    lvSaveDialog.Filter = "*.xls|*.xls"
 
                     If lvSaveDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
                         Me.ExportToXls(lvSaveDialog.FileName)
@@ -848,28 +848,28 @@ Namespace Controls.Utils.afBandedGrid
                 Case "ExportPDF"
 
                     lvSaveDialog = New SaveFileDialog
-                    lvSaveDialog.Filter = "*.pdf|.pdf"
+                    lvSaveDialog.Filter = "*.pdf|*.pdf"
                     If lvSaveDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
                         Me.ExportToPdf(lvSaveDialog.FileName)
                     End If
 
                 Case "ExportHTML"
                     lvSaveDialog = New SaveFileDialog
-                    lvSaveDialog.Filter = "*.html|.html"
+                    lvSaveDialog.Filter = "*.html|*.html"
                     If lvSaveDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
                         Me.ExportToHtml(lvSaveDialog.FileName)
                     End If
 
                 Case "ExportMHT"
                     lvSaveDialog = New SaveFileDialog
-                    lvSaveDialog.Filter = "*.mht|.mht"
+                    lvSaveDialog.Filter = "*.mht|*.mht"
                     If lvSaveDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
                         Me.ExportToMht(lvSaveDialog.FileName)
                     End If
 
                 Case "ExportTXT"
                     lvSaveDialog = New SaveFileDialog
-                    lvSaveDialog.Filter = "*.txt|.txt"
+                    lvSaveDialog.Filter = "*.txt|*.txt"
                     If lvSaveDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
                         Me.ExportToText(lvSaveDialog.FileName)
                     End If

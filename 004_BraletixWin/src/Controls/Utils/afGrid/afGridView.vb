@@ -1052,7 +1052,7 @@ Namespace Controls.Utils.afGrid
             Select Case pType
                 Case "ExportXLS"
                     Dim dlg As New SaveFileDialog
-                    dlg.Filter = "*.xls|.xls"
+                    dlg.Filter = "*.xls|*.xls"
 
                     If dlg.ShowDialog = DialogResult.OK Then
                         Me.ExportToXls(dlg.FileName)
@@ -1060,7 +1060,7 @@ Namespace Controls.Utils.afGrid
 
                 Case "ExportPDF"
                     Dim dlg As New SaveFileDialog
-                    dlg.Filter = "*.pdf|.pdf"
+                    dlg.Filter = "*.pdf|*.pdf"
 
                     If dlg.ShowDialog = DialogResult.OK Then
                         Me.ExportToPdf(dlg.FileName)
@@ -1068,21 +1068,21 @@ Namespace Controls.Utils.afGrid
 
                 Case "ExportHTML"
                     Dim dlg As New SaveFileDialog
-                    dlg.Filter = "*.html|.html"
+                    dlg.Filter = "*.html|*.html"
 
                     If dlg.ShowDialog = DialogResult.OK Then
                         Me.ExportToHtml(dlg.FileName)
                     End If
                 Case "ExportMHT"
                     Dim dlg As New SaveFileDialog
-                    dlg.Filter = "*.mht|.mht"
+                    dlg.Filter = "*.mht|*.mht"
 
                     If dlg.ShowDialog = DialogResult.OK Then
                         Me.ExportToMht(dlg.FileName)
                     End If
                 Case "ExportTXT"
                     Dim dlg As New SaveFileDialog
-                    dlg.Filter = "*.txt|.txt"
+                    dlg.Filter = "*.txt|*.txt"
 
                     If dlg.ShowDialog = DialogResult.OK Then
                         Me.ExportToText(dlg.FileName)
