@@ -363,7 +363,7 @@ Public Class CriteriaValidator
             gPosition += lMatch.Length
             gState = ValidatorState.ClosingBracket
         Else
-            Throw New ArgumentException(String.Format("Right value expected at position {0}", gCriteria.Length), "criteria")
+            Throw New ArgumentException(String.Format("Right value expected at position {0}", gPosition), "criteria")
         End If
     End Sub
 

@@ -38,6 +38,7 @@ Public Class afFileRemotingLoader
     Private Shared gAppDomainAssembly As Assembly
     Private Shared gFileRemotingLoader As Object
     Private Shared gFileRemotingLoaderType As System.Type
+    Private Shared ReadOnly gInitLock As New Object()
 
     ''' <summary>
     ''' This flag is Shared, so each construction rewrites the mode for every instance in this
@@ -69,8 +70,9 @@ Public Class afFileRemotingLoader
     End Function
 
     Public Sub InitializeDMZRemoting()
+        SyncLock gInitLock
         ' Setup is skipped only when all four Shared fields are filled. If any one is Nothing,
-        ' a new domain is created and all four are replaced.
+        ' the existing domain is reused (or a fresh one created) and the other fields are reassigned.
         If Not gAppDomain Is Nothing Then
             If Not gAppDomainAssembly Is Nothing Then
                 If Not gFileRemotingLoader Is Nothing Then
@@ -83,7 +85,7 @@ Public Class afFileRemotingLoader
         'Launch the new AppDomain
         Dim libPath As AppDomainSetup = New AppDomainSetup()
         libPath.ApplicationBase = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "bin") & IO.Path.DirectorySeparatorChar
-        gAppDomain = AppDomain.CreateDomain("RemotingFileLoader", Nothing, libPath)
+        If gAppDomain Is Nothing Then gAppDomain = AppDomain.CreateDomain("RemotingFileLoader", Nothing, libPath)
         Dim assemblypath As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "bin", "Braletix.Common.Remoting2.dll")
         If File.Exists(assemblypath) Then
             ' The assembly is loaded here only to read its full name, which identifies it for
@@ -101,6 +103,7 @@ Public Class afFileRemotingLoader
             gAppDomain = Nothing
             Throw New Exception("afRemoteFilestoreLayer2 does not exist at: " & assemblypath)
         End If
+        End SyncLock
     End Sub
 
     Overloads Function InsertFile(ByVal Filename As String, ByVal Viewname As String, ByVal PrimKey As String, ByVal ConnectionString As String) As FileStoreFileData

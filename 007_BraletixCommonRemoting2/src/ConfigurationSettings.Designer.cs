@@ -26,11 +26,13 @@ namespace Braletix.Common.Remoting2
 
                 try
                 {
-                    XmlTextReader xtr = new XmlTextReader(xmlFile);
-                    xtr.XmlResolver = null;
                     XmlDocument doc = new XmlDocument();
                     doc.XmlResolver = null;
-                    doc.Load(xtr);
+                    using (XmlTextReader xtr = new XmlTextReader(xmlFile))
+                    {
+                        xtr.XmlResolver = null;
+                        doc.Load(xtr);
+                    }
                     //access config-definition with configuration-element
                     configNode = doc.SelectSingleNode("configuration");
 

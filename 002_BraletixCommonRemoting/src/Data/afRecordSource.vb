@@ -90,9 +90,17 @@ Namespace Global.Braletix.Common.Data
             End Using
         End Function
 
+        Private Shared ReadOnly gXmlSerializers As New Dictionary(Of Type, XmlSerializer)
         Public Function ToXML() As String
             Using lWriter As New StringWriter
-                Dim lSerializer As New XmlSerializer(Me.GetType(), New Type() {GetType(String())})
+                ' A serializer made with extra types is not cached by the framework, so one is kept per type.
+                Dim lSerializer As XmlSerializer = Nothing
+                SyncLock gXmlSerializers
+                    If Not gXmlSerializers.TryGetValue(Me.GetType(), lSerializer) Then
+                        lSerializer = New XmlSerializer(Me.GetType(), New Type() {GetType(String())})
+                        gXmlSerializers.Add(Me.GetType(), lSerializer)
+                    End If
+                End SyncLock
                 lSerializer.Serialize(lWriter, Me)
                 Return lWriter.ToString()
             End Using
