@@ -308,7 +308,7 @@ Public Class afFileTransferDialog
 
 	Private Sub cCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cCancel.Click
 		gCanceled = True
-		gThread.Abort()
+		If gThread IsNot Nothing Then gThread.Abort()
 	End Sub
 
 	Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cCloser.Tick

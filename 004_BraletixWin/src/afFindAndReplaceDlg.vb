@@ -399,9 +399,9 @@ Public Class afFindAndReplaceDlg
         gGrid.DefaultView.CloseEditor()
 
         If TypeOf pRow(pColumn) Is String Then
-            ' String cells keep their text, and every case-sensitive occurrence of the find text
-            ' is swapped. For example, "abab" with find "ab" and replace "x" becomes "xx".
-            pRow(pColumn) = pRow(pColumn).ToString.Replace(Me.cFindBox.Text, Me.cReplaceBox.Text)
+            ' String cells keep their text, and every occurrence of the find text, in any case,
+            ' is swapped. For example, "abAB" with find "ab" and replace "x" becomes "xx".
+            pRow(pColumn) = Strings.Replace(pRow(pColumn).ToString, Me.cFindBox.Text, Me.cReplaceBox.Text, 1, -1, CompareMethod.Text)
         ElseIf Me.cReplaceBox.EditValue Is Nothing Then
             pRow(pColumn) = Me.cReplaceBox.EditValue
         ElseIf TypeOf pRow(pColumn) Is DateTime Then

@@ -392,12 +392,12 @@ Public Class afDataForm
                     ' field name included.
                     tTempSb.Replace(",", ".")
                 Case DbType.Decimal
-                    tTempSb.Append(DirectCast(pValue, Decimal))
+                    tTempSb.Append(CDec(pValue))
                     tTempSb.Replace(",", ".")
                 Case DbType.Boolean
                     ' Booleans are written as 1 or 0. DbTypes not listed here append no value
                     ' after the symbol.
-                    tTempSb.Append(IIf(DirectCast(pValue, Boolean), 1, 0))
+                    tTempSb.Append(IIf(CBool(pValue), 1, 0))
             End Select
         End If
         Return tTempSb.ToString

@@ -159,7 +159,7 @@ Public Class NorwegianLocalizer
 			Case VelrevanString.afFileTransferDialog_UploadingFileOf
 				Return "Laster opp fil {0} av {1}"
 			Case VelrevanString.afFileTransferDialog_FileNotFound
-				Return "Ingen filer valgt"
+				Return "Finner ikke filen"
 			Case VelrevanString.afExceptionHandler_UnexpectedErrorOccured
 				Return "En uventet feil oppstod."
 			Case VelrevanString.afExceptionHandler_ApplicationError

@@ -88,7 +88,7 @@ Public Class Address
     Private Sub cValue_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles cValue.Leave
         If cValue.Properties.ReadOnly Then cValue.BackColor = cText.BackColor : Exit Sub
         cPanelButtons.Visible = False
-        Dim AddressCols As String() = FormatFilter(cValue.Text).Split(";")
+        Dim AddressCols As String() = FormatFilter((cValue.Text)).Split(";")
         Dim Ok_AddressCollection As Boolean = True
         ' The collection is rebuilt from scratch. Pieces that fail to parse are dropped, and the
         ' host is notified only when no piece failed with both a name and an address present.

@@ -220,13 +220,14 @@ Public Class AddressBook
         Dim lEmailAddressColumnName As String
         Dim lMailAddress As MailAddress
 
-        ' These are row handles from the active tab's grid view, used as indexes into the same
-        ' tab's DataTable. GetActiveView and GetActiveDataSource must always resolve to the same
-        ' tab.
-        lSelectedRowNumbers = GetActiveView().GetSelectedRows
+        ' These are row handles from the active tab's grid view, resolved to data rows by that
+        ' view. Group rows have no data row and are skipped.
+        Dim lGridView As DevExpress.XtraGrid.Views.Grid.GridView = GetActiveView()
+        lSelectedRowNumbers = lGridView.GetSelectedRows
 
         For Each lLoopCounter In lSelectedRowNumbers
-            lDataRow = GetActiveDataSource.Rows(lLoopCounter)
+            lDataRow = lGridView.GetDataRow(lLoopCounter)
+            If lDataRow Is Nothing Then Continue For
             ' The TD contact-list view exposes the address as "EMail". DataTable column lookup
             ' falls back to a case-insensitive match, so "Email" finds it. The other tabs use
             ' "EmailAddress".
