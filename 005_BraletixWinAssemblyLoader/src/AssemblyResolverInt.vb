@@ -191,7 +191,13 @@ Public Class AssemblyResolverInt
                 ' "New.dll".
                 fwAssemblyPath = Path.Combine(Application.StartupPath, fwAssemblyName)
                 If File.Exists(fwAssemblyPath) Then
-                    assembly = System.Reflection.Assembly.Load(System.Reflection.AssemblyName.GetAssemblyName(fwAssemblyPath))
+                    Try
+                        assembly = System.Reflection.Assembly.Load(System.Reflection.AssemblyName.GetAssemblyName(fwAssemblyPath))
+                    Catch
+                        gResolverHeap.Remove(fullClassName)
+                        ClearStatus()
+                        Throw
+                    End Try
                 End If
 
             ElseIf ApplicationDeployment.IsNetworkDeployed AndAlso Me.gClickOnceMapping.ContainsKey(assemblyName) Then

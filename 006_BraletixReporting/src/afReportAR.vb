@@ -295,8 +295,7 @@ Public Class afReportAR
             If CType(lReportRecordSource, afRecordSource).MaxRecords = 0 Then CType(lReportRecordSource, afRecordSource).MaxRecords = -1
         Next
 
-        ' When set, the procedure call is also given to every subreport's data object.
-        If gProcedureCall IsNot Nothing Then
+        If Not pSubReport AndAlso gProcedureCall IsNot Nothing Then
             pReportDataObject.ProcedureCall = gProcedureCall
         End If
 
@@ -366,7 +365,7 @@ Public Class afReportAR
     Private Function ReplaceFieldValue(ByVal m As Match) As String
         Dim lFieldName As String = m.Groups("FieldName").Value
         If gFieldReport.Fields(lFieldName).Value IsNot Nothing Then
-            Return CStr(gFieldReport.Fields(lFieldName).Value)
+            Return CStr(gFieldReport.Fields(lFieldName).Value).Replace("'", "''")
         Else
             Return String.Empty
         End If

@@ -442,9 +442,12 @@ Namespace Controls.afGantt
       gStartField = gFirstSeries.StartField
       gEndField = gFirstSeries.FinishField
 
-      ' Any source that is not a DataTable is treated as a DataSet, and its first table is used.
+      ' A DataTable is used directly and a DataView through a copy of its rows. Any other source
+      ' is treated as a DataSet, and its first table is used.
       If TypeOf Report.DataSource Is DataTable Then
         vDataTable = CType(Report.DataSource, DataTable)
+      ElseIf TypeOf Report.DataSource Is DataView Then
+        vDataTable = CType(Report.DataSource, DataView).ToTable()
       Else
         vDataTable = CType(Report.DataSource, DataSet).Tables(0)
       End If
@@ -502,6 +505,7 @@ Namespace Controls.afGantt
 
       ' Date.MinValue here means BeforeReportPrint found no dates, so the row stays empty.
       If gStartDate = Date.MinValue Then Exit Sub
+      If gMinorTicks Is Nothing OrElse gMajorTicks Is Nothing Then Exit Sub
 
       ' This cast holds because CreateBrick always returns a PanelBrick.
       Dim lPanelBrick As PanelBrick = CType(brick, PanelBrick)

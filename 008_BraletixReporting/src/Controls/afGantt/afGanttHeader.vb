@@ -236,6 +236,8 @@ Namespace Controls.afGantt
                 ' Extends the end to its quarter's last month, keeping the day within that month:
                 ' 31 Jan → 31 Mar, 30 Nov → 30 Dec.
                 pEndDate = New Date(pEndDate.Year, lEndMonth, Math.Min(pEndDate.Day, Date.DaysInMonth(pEndDate.Year, lEndMonth)))
+            Else
+                pStartDate = New Date(pStartDate.Year, pStartDate.Month, 1)
             End If
 
             Do Until pStartDate > pEndDate
