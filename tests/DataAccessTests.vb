@@ -25,6 +25,8 @@ Public Class DataAccessTests
         Try
             Dim lError = Assert.ThrowsAny(Of Exception)(Sub() afAccessLayer.InitAccessLayerSql(UserSession.ConnectionString))
             Assert.Contains("Login failed for user 'velrevan'", lError.Message)
+            ' A failed log-on leaves the layer uninitialised, so the next one authenticates again.
+            Assert.False(afAccessLayer.Initialized)
         Finally
             afAccessLayer.Initialized = False
             TestSession.LogOn()

@@ -212,10 +212,11 @@ Public Class WinDataTests
 
     <Fact>
     Public Sub GridMenuSwitchesTheSelectionModeAndDeletesTheRowsOfTheIndicator()
-        For Each lFirstName In {"Gone", "Went", "Left"}
+        For Each lFirstName In {"Gone", "Went", "Left", "Fled", "Quit"}
             afAccessLayer.AddData("stbv_Example_Persons", New List(Of KeyValuePair(Of String, Object)) From {New KeyValuePair(Of String, Object)("FirstName", lFirstName), New KeyValuePair(Of String, Object)("LastName", "Zed")}, Nothing, "stbl_Example_Persons")
         Next
-        Dim lGrid = Grid(DataObject("stbv_Example_Persons", "LastName", "FirstName", "LastName"))
+        Dim lPersons = DataObject("stbv_Example_Persons", "LastName", "FirstName", "LastName")
+        Dim lGrid = Grid(lPersons)
         Dim lView = CType(lGrid.MainView, afGridView)
         Dim lItems = lGrid.afGridPopupMenu.Manager.Items
         Dim lSurface = lGrid.Controls.OfType(Of DataGridView)().First()
@@ -225,6 +226,20 @@ Public Class WinDataTests
                      End Sub
         lItems("EnableRowSelection" & lGrid.Name).PerformClick()
         Assert.Equal(DevExpress.XtraGrid.Views.Grid.GridMultiSelectMode.RowSelect, lView.OptionsSelection.MultiSelectMode)
+
+        ' Sorted the other way, the view's first row is a Zed while the table's is Berg: the Delete key, then the menu's Delete, take the selected row.
+        lPersons.Sort = "LastName DESC"
+        Pump()
+        gAnswer = DialogResult.Yes
+        For Each lDelete In New Action() {Sub() GetType(DevExpress.XtraGrid.Views.Base.BaseView).GetMethod("RaiseKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(lView, {New KeyEventArgs(Keys.Delete)}), Sub() lItems("Delete" & lGrid.Name).PerformClick()}
+            lView.ClearSelection()
+            lView.SelectRow(0)
+            lDelete()
+        Next
+        Assert.Equal(3, Read("LastName = 'Zed'", "FirstName").Length)
+        Assert.Equal(4, Read("LastName <> 'Zed'", "FirstName").Length)
+        lPersons.Sort = "LastName ASC"
+        Pump()
 
         ' Two rows that the surface selected stay selected on a right click on a cell of one of them; Delete takes both.
         lView.ClearSelection()
