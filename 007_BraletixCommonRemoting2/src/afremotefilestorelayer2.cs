@@ -30,10 +30,10 @@ namespace Braletix.Common.Remoting2
                     throw new Exception(Environment.MachineName + ": InternalRemotingHost is not set in web.config");
                 }
 
-                IDictionary Dino = new Hashtable();
-                Dino["name"] = "VelrevanRemoteFileChannel";
+                IDictionary channelProperties = new Hashtable();
+                channelProperties["name"] = "VelrevanRemoteFileChannel";
 
-                Dino["clientConnectionLimit"] = 25; //set the client connection limit to 25
+                channelProperties["clientConnectionLimit"] = 25; //set the client connection limit to 25
 
 
                 if (ChannelServices.GetChannel("VelrevanRemoteFileChannel") == null)
@@ -42,7 +42,7 @@ namespace Braletix.Common.Remoting2
                     var objBinaryClientFormatterSink = new BinaryClientFormatterSinkProvider();
                     objBinaryClientFormatterSink.Next = new afResponseClosingSinkProvider();
 
-                    var objBinaryChannel = new HttpChannel(Dino, objBinaryClientFormatterSink, lbServer);
+                    var objBinaryChannel = new HttpChannel(channelProperties, objBinaryClientFormatterSink, lbServer);
                     // register the channel with the channel services
                     ChannelServices.RegisterChannel(objBinaryChannel, false);
                 }

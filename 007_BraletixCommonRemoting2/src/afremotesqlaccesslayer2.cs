@@ -42,10 +42,10 @@ namespace Braletix.Common.Remoting2
                 }
 
 
-                System.Collections.IDictionary Dino = new System.Collections.Hashtable();
-                Dino["name"] = "VelrevanRemoteDataChannel";
+                System.Collections.IDictionary channelProperties = new System.Collections.Hashtable();
+                channelProperties["name"] = "VelrevanRemoteDataChannel";
 
-                Dino["clientConnectionLimit"] = 25; //set the client connection limit to 25
+                channelProperties["clientConnectionLimit"] = 25; //set the client connection limit to 25
 
 
                 if (System.Runtime.Remoting.Channels.ChannelServices.GetChannel("VelrevanRemoteDataChannel") == null)
@@ -54,7 +54,7 @@ namespace Braletix.Common.Remoting2
                     var lbClient = new System.Runtime.Remoting.Channels.BinaryClientFormatterSinkProvider();
                     lbClient.Next = new afResponseClosingSinkProvider();
 
-                    var hc = new System.Runtime.Remoting.Channels.Http.HttpChannel(Dino, lbClient, lbServer);
+                    var hc = new System.Runtime.Remoting.Channels.Http.HttpChannel(channelProperties, lbClient, lbServer);
 
 
                     System.Runtime.Remoting.Channels.ChannelServices.RegisterChannel(hc, false);

@@ -117,24 +117,22 @@ Public Class afReportDataObject
     End Sub
 
     Private Sub AddRelations()
-        Dim lParentIDs As List(Of DataColumn)
-        Dim lChildIDs As List(Of DataColumn)
+        Dim lChildColumns As List(Of DataColumn)
+        Dim lParentColumns As List(Of DataColumn)
         Dim lRelationName As String
         For Each lrrs As afReportRecordSource In ReportRecordSources
             If Not String.IsNullOrEmpty(lrrs.ParentReportRecordSource) Then
-                lParentIDs = New List(Of DataColumn)
-                lChildIDs = New List(Of DataColumn)
+                lChildColumns = New List(Of DataColumn)
+                lParentColumns = New List(Of DataColumn)
                 For Each llf As afReportRecordSourceLinkField In lrrs.ParentReportLinkFields
-                    lParentIDs.Add(DataSource.Tables(lrrs.ID).Columns(llf.ChildField))
-                    lChildIDs.Add(DataSource.Tables(lrrs.ParentReportRecordSource).Columns(llf.ParentField))
+                    lChildColumns.Add(DataSource.Tables(lrrs.ID).Columns(llf.ChildField))
+                    lParentColumns.Add(DataSource.Tables(lrrs.ParentReportRecordSource).Columns(llf.ParentField))
                 Next
                 lRelationName = "Relation_" & lrrs.ID
                 Try
-                    ' Relations.Add takes the parent columns first. Here lChildIDs holds the
-                    ' parent source's columns and lParentIDs the child's, so the relation runs
-                    ' from ParentReportRecordSource to lrrs. A relation that cannot be built is
-                    ' dropped, and loading goes on without it.
-                    DataSource.Relations.Add(lRelationName, lChildIDs.ToArray, lParentIDs.ToArray)
+                    ' The relation runs from ParentReportRecordSource to lrrs. A relation that
+                    ' cannot be built is dropped, and loading goes on without it.
+                    DataSource.Relations.Add(lRelationName, lParentColumns.ToArray, lChildColumns.ToArray)
                 Catch ex As Exception
                 End Try
             End If

@@ -250,7 +250,7 @@ Namespace Controls.afGantt
     Private Function GetMonths(ByVal pStartDate As DateTime, _
                                ByVal pEndDate As DateTime, _
                                ByVal pSuffix As Boolean) As ArrayList
-      Dim lThisMonthNumber, lLastMonthNumber, lQuarter, lEndQuarter As Integer
+      Dim lThisMonthNumber, lLastMonthNumber, lQuarter, lEndMonth As Integer
       Dim lMonthArray As New ArrayList
 
       ' Add "Months" then the list of months
@@ -262,13 +262,13 @@ Namespace Controls.afGantt
 
       If Not pSuffix Then
         lQuarter = GetQuarter(pStartDate.Month)
-        lEndQuarter = GetQuarter(pEndDate.Month) * 3
+        lEndMonth = GetQuarter(pEndDate.Month) * 3
 
         'Ensure the quarter ends with the last month for the quarter
         pStartDate = New Date(pStartDate.Year, pStartDate.Month, 1)
         ' The end moves to the same day in the last month of its quarter, clamped to that month's
         ' length. For example, the 31st of July becomes the 30th of September.
-        pEndDate = New Date(pEndDate.Year, lEndQuarter, Math.Min(pEndDate.Day, Date.DaysInMonth(pEndDate.Year, lEndQuarter)))
+        pEndDate = New Date(pEndDate.Year, lEndMonth, Math.Min(pEndDate.Day, Date.DaysInMonth(pEndDate.Year, lEndMonth)))
       Else
         pStartDate = New Date(pStartDate.Year, pStartDate.Month, 1)
       End If
@@ -855,37 +855,37 @@ Namespace Controls.afGantt
             Dim lStartWeekNumber As Integer = GetWeekNumber(lEndDate)
             Dim lEndWeekNumber As Integer = GetWeekNumber(lStartDate)
             ' In this band the minor ticks are "year-week", so element 1 is a week number.
-            Dim lCurrentDay As Integer = gMinorTicks(lBarIndex).ToString.Split("-")(1)
+            Dim lCurrentWeek As Integer = gMinorTicks(lBarIndex).ToString.Split("-")(1)
 
             If Not lStartWeekNumber = lEndWeekNumber Then
               ' The first day of the month falls in a different week
               ' Find the number of days that remains
-              While lCurrentDay <= lEndWeekNumber
+              While lCurrentWeek <= lEndWeekNumber
                 'if lEndOfWeekNUmber falls in the same month add the bar length of that day
-                If lStartWeekNumber < lEndWeekNumber AndAlso lCurrentDay = lStartWeekNumber Then
+                If lStartWeekNumber < lEndWeekNumber AndAlso lCurrentWeek = lStartWeekNumber Then
                   lBarWidth += gMinorBarWidth
                   Exit While
                 Else
                   lBarWidth += gMinorBarWidth
                 End If
                 lBarIndex += 1
-                lCurrentDay = gMinorTicks(lBarIndex).ToString.Split("-")(1)
+                lCurrentWeek = gMinorTicks(lBarIndex).ToString.Split("-")(1)
               End While
 
               'Calculate the left position of the next bar
               lRollOverDay = 0.0F
             Else
               If lEndWeekNumber = 1 Then
-                While lCurrentDay <> 1
+                While lCurrentWeek <> 1
                   lBarWidth += gMinorBarWidth
                   lBarIndex += 1
-                  lCurrentDay = gMinorTicks(lBarIndex).ToString.Split("-")(1)
+                  lCurrentWeek = gMinorTicks(lBarIndex).ToString.Split("-")(1)
                 End While
               Else
-                While lCurrentDay < lEndWeekNumber
+                While lCurrentWeek < lEndWeekNumber
                   lBarWidth += gMinorBarWidth
                   lBarIndex += 1
-                  lCurrentDay = gMinorTicks(lBarIndex).ToString.Split("-")(1)
+                  lCurrentWeek = gMinorTicks(lBarIndex).ToString.Split("-")(1)
                 End While
               End If
             End If
