@@ -15,7 +15,7 @@ Public Class DataUtilities
         'Create help table
         Using mergeHelpDs As New DataSet
             'The meregehelp table is used to place the data before merging it into the gui dataset.
-            Dim ParentRow As DataRow = CType(Relation.ParentTable, DataTable).Rows(pParentRowIndex)
+            Dim ParentRow As DataRow = Relation.ParentTable.Rows(pParentRowIndex)
             Dim ChildRows As DataRow() = ParentRow.GetChildRows(Relation)
             If ChildRows.Length = 0 Then
                 Return Relation.ChildTable.Clone()

@@ -56,7 +56,7 @@ Public Class CriteriaValidator
         ' state name. Renaming such a method silently drops its state, and Validate then
         ' throws ArgumentOutOfRangeException on reaching it.
         For Each lState As ValidatorState In [Enum].GetValues(GetType(ValidatorState))
-            lMatchMethodInfo = GetType(CriteriaValidator).GetMethod("Match" & CType(lState, ValidatorState).ToString(), Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+            lMatchMethodInfo = GetType(CriteriaValidator).GetMethod("Match" & lState.ToString(), Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
             If lMatchMethodInfo IsNot Nothing Then gMatchMethodInfos.Add(lState, lMatchMethodInfo)
         Next
     End Sub

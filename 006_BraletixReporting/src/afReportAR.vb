@@ -171,12 +171,12 @@ Public Class afReportAR
 
         ' Filter never returns Nothing, so only the empty check has any effect.
         If Filter <> "" And Filter IsNot Nothing Then
-            CType(gReportDataObject.ReportRecordSources(0), afRecordSource).FilterString = Filter
+            gReportDataObject.ReportRecordSources(0).FilterString = Filter
         End If
         If OrderByColumns IsNot Nothing Then
-            CType(gReportDataObject.ReportRecordSources(0), afRecordSource).OrderByColumns = OrderByColumns
+            gReportDataObject.ReportRecordSources(0).OrderByColumns = OrderByColumns
         End If
-        CType(gReportDataObject.ReportRecordSources(0), afRecordSource).MaxRecords = gMaxRecords
+        gReportDataObject.ReportRecordSources(0).MaxRecords = gMaxRecords
         gReportDataObject.RefreshDataSource()
 
         Me.DataSource = gReportDataObject.DataSource
@@ -266,9 +266,9 @@ Public Class afReportAR
                 ElseIf TypeOf lControl Is SubReport Then 'Load subreports
                     ' The SubReport control's ReportName doubles as the stored report ID.
                     ' Section_Format looks the subreport up again by that same name.
-                    Dim lField As New afSubReportAR(CType(lControl, SubReport).ReportName)
-                    LoadLayoutFromDB(lField.ReportID, lField, lField.ReportDataObject, False, True)
-                    gSubReports.Add(lField)
+                    Dim lAfSubReport As New afSubReportAR(CType(lControl, SubReport).ReportName)
+                    LoadLayoutFromDB(lAfSubReport.ReportID, lAfSubReport, lAfSubReport.ReportDataObject, False, True)
+                    gSubReports.Add(lAfSubReport)
                 End If
             Next
             'Auto hide report footer
@@ -292,7 +292,7 @@ Public Class afReportAR
         pReportDataObject.ReportRecordSources = CType(DeSerializeObject(lRecordSource, GetType(afReportRecordSourceCollection)), afReportRecordSourceCollection)
         'Set MaxRecords to unlimited if it is 0 (to maintain backward compatibility)
         For Each lReportRecordSource As afReportRecordSource In pReportDataObject.ReportRecordSources
-            If CType(lReportRecordSource, afRecordSource).MaxRecords = 0 Then CType(lReportRecordSource, afRecordSource).MaxRecords = -1
+            If lReportRecordSource.MaxRecords = 0 Then lReportRecordSource.MaxRecords = -1
         Next
 
         If Not pSubReport AndAlso gProcedureCall IsNot Nothing Then
@@ -315,26 +315,26 @@ Public Class afReportAR
                 'Replace FieldTokens
                 Dim lFilterString As String
                 '1. Test filterstring in lControl.Tag
-                Dim lFilterStringDefault As String = CType(lAfSubReport.ReportDataObject.ReportRecordSources(0), afRecordSource).FilterString
+                Dim lFilterStringDefault As String = lAfSubReport.ReportDataObject.ReportRecordSources(0).FilterString
                 ' A non-empty Tag on the SubReport control replaces the stored filter as the token
                 ' template.
                 If Not String.IsNullOrEmpty(CStr(lControl.Tag)) Then
                     lFilterString = CStr(lControl.Tag)
                 Else
-                    lFilterString = CType(lAfSubReport.ReportDataObject.ReportRecordSources(0), afRecordSource).FilterString
+                    lFilterString = lAfSubReport.ReportDataObject.ReportRecordSources(0).FilterString
                 End If
 
                 ' Each <%Field%> token takes the current row's value. Example: "CustomerID=<%ID%>"
                 ' becomes "CustomerID=42" when the field ID is 42.
                 gFieldReport = gSectionReports(CType(sender, Section))
-                CType(lAfSubReport.ReportDataObject.ReportRecordSources(0), afRecordSource).FilterString = Regex.Replace(lFilterString, "<%(?<FieldName>[a-zA-Z0-9_]+)%>", AddressOf ReplaceFieldValue)
+                lAfSubReport.ReportDataObject.ReportRecordSources(0).FilterString = Regex.Replace(lFilterString, "<%(?<FieldName>[a-zA-Z0-9_]+)%>", AddressOf ReplaceFieldValue)
 
                 lAfSubReport.ReportDataObject.RefreshDataSource()
                 lAfSubReport.DataSource = Nothing
                 lAfSubReport.DataSource = lAfSubReport.ReportDataObject.DataSource
                 ' The template is put back so that the next section's formatting substitutes
                 ' tokens again. Without this, later rows would reuse the first row's values.
-                CType(lAfSubReport.ReportDataObject.ReportRecordSources(0), afRecordSource).FilterString = lFilterStringDefault
+                lAfSubReport.ReportDataObject.ReportRecordSources(0).FilterString = lFilterStringDefault
 
                 'Populate visible subreports
                 lSubReport.Report = lAfSubReport

@@ -358,7 +358,7 @@ Public Class afReport
                     End Select
 
                 ElseIf TypeOf ctrl Is XRPictureBox Then
-                    If DirectCast(ctrl, XRControl).Name.Equals("cLogo", StringComparison.InvariantCultureIgnoreCase) Then
+                    If ctrl.Name.Equals("cLogo", StringComparison.InvariantCultureIgnoreCase) Then
                         DirectCast(ctrl, XRPictureBox).Image = GetLogo()
                     End If
                 End If

@@ -150,7 +150,6 @@ Namespace Data
 	Public Sub InsertFile(ByVal FileStream As Stream, ByVal FileName As String, ByVal ViewName As String, ByVal PrimKey As String, ByVal ConnectionString As String)
 		Dim buffer(BufferSize - 1) As Byte
 		Dim i As Integer = -1
-		Dim file As String
 		Dim intTicks As Integer
 		Dim fsd As FileStoreFileData
 		Dim fileSize As Long
@@ -158,13 +157,12 @@ Namespace Data
 		Dim cancel As Boolean
 		Dim fse As RemotingLoader.afFileRemotingLoader
 
-		file = FileName
 		fileSize = FileStream.Length
 		totalBytes = 0
 		cancel = False
 
 		fse = New RemotingLoader.afFileRemotingLoader
-		fsd = fse.InsertFile(file, ViewName, PrimKey, ConnectionString)
+		fsd = fse.InsertFile(FileName, ViewName, PrimKey, ConnectionString)
 		Try
 			RaiseEvent ProgressUpdated(0, String.Format(Localization.VelrevanLocalizer.Active.GetLocalizedString(Localization.VelrevanString.afFileStoreLayer_Sizeof), GetFormattedSize(0), GetFormattedSize(fileSize)), GetFormattedSize(BufferSize / ((Environment.TickCount - intTicks) / 1000)), cancel)
 			If cancel Then Exit Sub
@@ -233,7 +231,7 @@ Namespace Data
 		End If
 
 		Dim i As Integer = -1
-		Dim byteBlockSize As Long = 0
+		Dim offset As Long = 0
 		Dim dw As Integer = 0
 		Dim intTicks As Integer
 		Dim Cancel As Boolean = False
@@ -252,7 +250,7 @@ Namespace Data
 
 		Do
 			intTicks = Environment.TickCount
-			data = fse.GetFileData(fsd, byteBlockSize, BufferSize)
+			data = fse.GetFileData(fsd, offset, BufferSize)
 
 			dw += BufferSize
 			Try
@@ -262,7 +260,7 @@ Namespace Data
 			End Try
 
 			i = data.Length
-			byteBlockSize += i
+			offset += i
 			Stream.Write(data, 0, i)
 		Loop While (i = BufferSize)
 
