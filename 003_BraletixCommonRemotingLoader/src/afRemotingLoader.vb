@@ -242,7 +242,7 @@ Public Class afRemotingLoader
             Return mbinfo.Invoke(gRemotingLoader, inputs)
         Else
             Dim oAFRemoteSQLAccessLayer As New afRemoteSqlAccessLayer
-            Return CType(oAFRemoteSQLAccessLayer.SqlGetDataScalar(RecordSource, ConnectionString), Object)
+            Return oAFRemoteSQLAccessLayer.SqlGetDataScalar(RecordSource, ConnectionString)
         End If
     End Function
 
@@ -332,7 +332,7 @@ Public Class afRemotingLoader
             Return CType(mbinfo.Invoke(gRemotingLoader, inputs), DataTableSurrogate)
         Else
             Dim oAFRemoteSQLAccessLayer As New afRemoteSqlAccessLayer
-            Return CType(oAFRemoteSQLAccessLayer.SqlPutData(RecordSource, SetFields, PrimKey, TimeStamp, ConnectionString, ColumnsToRetrieve, UniqueViewName), DataTableSurrogate)
+            Return oAFRemoteSQLAccessLayer.SqlPutData(RecordSource, SetFields, PrimKey, TimeStamp, ConnectionString, ColumnsToRetrieve, UniqueViewName)
         End If
     End Function
 

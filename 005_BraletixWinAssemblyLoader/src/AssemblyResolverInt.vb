@@ -135,7 +135,7 @@ Public Class AssemblyResolverInt
     ''' </summary>
     Public Overridable Function Resolve(ByVal pSender As Object, ByVal pArgs As System.ResolveEventArgs) As System.Reflection.Assembly
         If pArgs Is Nothing Then Return Nothing
-        Dim fullClassName As String = pArgs.Name
+        Dim fullAssemblyName As String = pArgs.Name
 
 
         Dim assembly As System.Reflection.Assembly = Nothing
@@ -146,13 +146,13 @@ Public Class AssemblyResolverInt
         Dim groupName As String
 
         SyncLock gResolverHeap
-            If gResolverHeap.Contains(fullClassName) Then
+            If gResolverHeap.Contains(fullAssemblyName) Then
                 'Stop recursive calls.
                 Return Nothing
             End If
 
             'Entered the resolver. There is a 3 phase process. You can stop at any stage.
-            gResolverHeap.Add(fullClassName)
+            gResolverHeap.Add(fullAssemblyName)
 
             'Determine the DLL name.
             assemblyName = pArgs.Name.Split(","c)(0)
@@ -178,7 +178,7 @@ Public Class AssemblyResolverInt
                 Try
                     assembly = System.Reflection.Assembly.Load(System.Reflection.AssemblyName.GetAssemblyName(assemblyFileName))
                 Catch
-                    gResolverHeap.Remove(fullClassName)
+                    gResolverHeap.Remove(fullAssemblyName)
                     ClearStatus()
                     Throw
                 End Try
@@ -194,7 +194,7 @@ Public Class AssemblyResolverInt
                     Try
                         assembly = System.Reflection.Assembly.Load(System.Reflection.AssemblyName.GetAssemblyName(fwAssemblyPath))
                     Catch
-                        gResolverHeap.Remove(fullClassName)
+                        gResolverHeap.Remove(fullAssemblyName)
                         ClearStatus()
                         Throw
                     End Try
@@ -222,7 +222,7 @@ Public Class AssemblyResolverInt
                 Try
                     ' Any exception from the store counts as not found. The full requested name is
                     ' passed, not the short one.
-                    assembly = AssemblyStore.GetLibrary(fullClassName)
+                    assembly = AssemblyStore.GetLibrary(fullAssemblyName)
                 Catch
                     assembly = Nothing
                 End Try
@@ -236,7 +236,7 @@ Public Class AssemblyResolverInt
             End If
 
             ' Removing the name lets a later request for the same assembly try again.
-            gResolverHeap.Remove(fullClassName)
+            gResolverHeap.Remove(fullAssemblyName)
         End SyncLock
         ClearStatus()
         Return assembly

@@ -174,9 +174,9 @@ Public Class EngineInt
   Private Shared Sub SetProperty(ByVal pObject As Object, ByVal pType As Type, ByVal pPropertyName As String, ByVal pValue As Object)
     ' Only public instance properties are found; a setter that is missing or has the wrong type
     ' makes SetValue throw.
-    Dim lCR3ProjectNameProperty As Reflection.PropertyInfo = pType.GetProperty(pPropertyName, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public)
-    If lCR3ProjectNameProperty IsNot Nothing Then
-      lCR3ProjectNameProperty.SetValue(pObject, pValue, Nothing)
+    Dim lProperty As Reflection.PropertyInfo = pType.GetProperty(pPropertyName, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public)
+    If lProperty IsNot Nothing Then
+      lProperty.SetValue(pObject, pValue, Nothing)
     End If
   End Sub
   Private Shared Sub LogActivity(ByVal Parameters As Object())

@@ -511,39 +511,39 @@ Namespace Controls.afGantt
       Dim lPanelBrick As PanelBrick = CType(brick, PanelBrick)
       Dim lRowView As System.Data.DataRowView = CType(Report.GetCurrentRow(), System.Data.DataRowView)
 
-      For Each gfxGanttSeries As afGanttSeries In Me.GanttSeriesCollection
+      For Each lSeries As afGanttSeries In Me.GanttSeriesCollection
 
-        If gfxGanttSeries.SeriesType = afGanttSeriesType.Bar OrElse gfxGanttSeries.SeriesType = afGanttSeriesType.ProgressBar Then
+        If lSeries.SeriesType = afGanttSeriesType.Bar OrElse lSeries.SeriesType = afGanttSeriesType.ProgressBar Then
           ' The divider background is added once per bar or summary series, before that series'
           ' bar.
           DrawGanttDividerBar(lPanelBrick)
-          If Not String.IsNullOrEmpty(gfxGanttSeries.StartField) AndAlso lRowView.Item(gStartField) IsNot DBNull.Value AndAlso _
-              Not String.IsNullOrEmpty(gfxGanttSeries.FinishField) AndAlso lRowView.Item(gEndField) IsNot DBNull.Value Then
-            DrawGanttBar(lPanelBrick, gfxGanttSeries, lRowView)
+          If Not String.IsNullOrEmpty(lSeries.StartField) AndAlso lRowView.Item(gStartField) IsNot DBNull.Value AndAlso _
+              Not String.IsNullOrEmpty(lSeries.FinishField) AndAlso lRowView.Item(gEndField) IsNot DBNull.Value Then
+            DrawGanttBar(lPanelBrick, lSeries, lRowView)
           Else
-            Dim lHasStart As Integer = If(String.IsNullOrEmpty(gfxGanttSeries.StartField) OrElse lRowView.Item(gfxGanttSeries.StartField) Is DBNull.Value OrElse lRowView.Item(gfxGanttSeries.StartField).ToString.Length = 0, 0, 1)
-            Dim lHasFinish As Integer = If(String.IsNullOrEmpty(gfxGanttSeries.FinishField) OrElse lRowView.Item(gfxGanttSeries.FinishField) Is DBNull.Value OrElse lRowView.Item(gfxGanttSeries.FinishField).ToString.Length = 0, 0, 1)
+            Dim lHasStart As Integer = If(String.IsNullOrEmpty(lSeries.StartField) OrElse lRowView.Item(lSeries.StartField) Is DBNull.Value OrElse lRowView.Item(lSeries.StartField).ToString.Length = 0, 0, 1)
+            Dim lHasFinish As Integer = If(String.IsNullOrEmpty(lSeries.FinishField) OrElse lRowView.Item(lSeries.FinishField) Is DBNull.Value OrElse lRowView.Item(lSeries.FinishField).ToString.Length = 0, 0, 1)
             ' Both flags are 0 or 1, so Or is nonzero when either date is present. A row with only
             ' one date gets a milestone instead of a bar.
             If lHasStart Or lHasFinish Then
-              DrawGanttSymbol(lPanelBrick, gfxGanttSeries, lRowView)
+              DrawGanttSymbol(lPanelBrick, lSeries, lRowView)
             End If
           End If
-        ElseIf gfxGanttSeries.SeriesType = afGanttSeriesType.TimeNow Then
+        ElseIf lSeries.SeriesType = afGanttSeriesType.TimeNow Then
           If lRowView.Item(gStartField) IsNot Nothing AndAlso lRowView.Item(gStartField) IsNot DBNull.Value AndAlso lRowView.Item(gEndField) IsNot Nothing Then
             ' The today line is drawn only on rows that have a start value.
-            DrawGanttTimeLine(lPanelBrick, gfxGanttSeries, Today)
+            DrawGanttTimeLine(lPanelBrick, lSeries, Today)
           End If
-        ElseIf gfxGanttSeries.SeriesType = afGanttSeriesType.TimeLine Then
-          If lRowView.Item(gStartField) IsNot Nothing AndAlso lRowView.Item(gStartField) IsNot DBNull.Value AndAlso lRowView.Item(gEndField) IsNot Nothing AndAlso IsDate(lRowView.Item(gfxGanttSeries.StartField)) Then
+        ElseIf lSeries.SeriesType = afGanttSeriesType.TimeLine Then
+          If lRowView.Item(gStartField) IsNot Nothing AndAlso lRowView.Item(gStartField) IsNot DBNull.Value AndAlso lRowView.Item(gEndField) IsNot Nothing AndAlso IsDate(lRowView.Item(lSeries.StartField)) Then
             ' The line sits at this series' own start value, which must parse as a date.
-            DrawGanttTimeLine(lPanelBrick, gfxGanttSeries, CDate(lRowView.Item(gfxGanttSeries.StartField)))
+            DrawGanttTimeLine(lPanelBrick, lSeries, CDate(lRowView.Item(lSeries.StartField)))
           End If
-        ElseIf gfxGanttSeries.SeriesType = afGanttSeriesType.SummaryBar Then
+        ElseIf lSeries.SeriesType = afGanttSeriesType.SummaryBar Then
           DrawGanttDividerBar(lPanelBrick)
           If lRowView.Item(gStartField) IsNot Nothing AndAlso lRowView.Item(gStartField) IsNot DBNull.Value AndAlso _
             lRowView.Item(gEndField) IsNot Nothing AndAlso lRowView.Item(gEndField) IsNot DBNull.Value Then
-            DrawGanttSummaryBar(lPanelBrick, gfxGanttSeries, lRowView)
+            DrawGanttSummaryBar(lPanelBrick, lSeries, lRowView)
           End If
         End If
       Next
