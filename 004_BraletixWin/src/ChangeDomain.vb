@@ -125,7 +125,7 @@ Public Class ChangeDomain
 
                 ' If no row matches the current domain, focus stays where it is and SelectedDomain
                 ' keeps the current domain.
-                If CStr(CType(Me.cDomainsGrid.Views(0).GetRow(i), DataRowView)("Domain").ToString) = Me.SelectedDomain Then
+                If CType(Me.cDomainsGrid.Views(0).GetRow(i), DataRowView)("Domain").ToString = Me.SelectedDomain Then
                     Me.cDomainsGridView.FocusedRowHandle = i
                     Exit For
                 End If

@@ -135,7 +135,7 @@ Public Class afFindAndReplaceDlg
                 End If
             ElseIf Me.gBandedView IsNot Nothing Then
                 Me.gBandedView.FocusedRowHandle = Me.gBandedView.GetRowHandle(Me.gSearchResults.Item(0).Key)
-                Me.gBandedView.FocusedColumn = DirectCast(Me.gBandedView.Columns.ColumnByFieldName(Me.gSearchResults.Item(0).Value), GridColumn)
+                Me.gBandedView.FocusedColumn = Me.gBandedView.Columns.ColumnByFieldName(Me.gSearchResults.Item(0).Value)
                 If cReplaceArea.EditValue = False Then
                     Me.gBandedView.ClearSelection()
                     Me.gBandedView.SelectCell(Me.gBandedView.FocusedRowHandle, Me.gBandedView.FocusedColumn)
@@ -425,7 +425,7 @@ Public Class afFindAndReplaceDlg
                     ' handle replace when find is for blank values
                     Try
                         If String.Equals(CType(Me.gDataObject.DataSource, DataTable).Columns(pColumn).DataType.Name, "String", StringComparison.InvariantCultureIgnoreCase) Then
-                            pRow(pColumn) = CStr(Me.cReplaceBox.Text)
+                            pRow(pColumn) = Me.cReplaceBox.Text
                         ElseIf String.Equals(CType(Me.gDataObject.DataSource, DataTable).Columns(pColumn).DataType.Name, "DateTime", StringComparison.InvariantCultureIgnoreCase) Then
                             pRow(pColumn) = CDate(Me.cReplaceBox.EditValue)
                         ElseIf Not pReplaceIsDate Then

@@ -690,7 +690,7 @@ Public Class afDataNavigatorControl
                     DataSource.RecordSource.IsFilterChanging = True
                     ' The grid's filter is set to the same SQL text while IsFilterChanging is
                     ' True.
-                    CType(control, DevExpress.XtraGrid.Views.Base.ColumnView).ActiveFilterString = filterString
+                    control.ActiveFilterString = filterString
                     control.gAfIsFiltering = False
                     DataSource.RecordSource.IsFilterChanging = False
 

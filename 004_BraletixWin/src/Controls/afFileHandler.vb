@@ -2302,7 +2302,7 @@ Partial Public Class afFileHandler
                         gIconColumn = vGridColumn
 
                         If gIconRepository Is Nothing Then
-                            gIconRepository = TryCast(CType(gAfGrid, DevExpress.XtraGrid.GridControl).RepositoryItems.Add("ImageComboBoxEdit"), RepositoryItemImageComboBox)
+                            gIconRepository = TryCast(gAfGrid.RepositoryItems.Add("ImageComboBoxEdit"), RepositoryItemImageComboBox)
                             vGridColumn.ColumnEdit = gIconRepository
 
                         End If

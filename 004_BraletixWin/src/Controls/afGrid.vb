@@ -1893,7 +1893,7 @@ Namespace Controls
 
             ' RowCount covers visible rows only, and each cell is added to the existing selection.
             For i = 0 To CType(pColumn.View, GridView).RowCount - 1
-                CType(pColumn.View, GridView).SelectCell(i, CType(pColumn, GridColumn))
+                CType(pColumn.View, GridView).SelectCell(i, pColumn)
             Next i
         End Sub
 

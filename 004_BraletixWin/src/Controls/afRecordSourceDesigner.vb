@@ -43,7 +43,7 @@ Partial Public Class afRecordSourceDesigner
             lSelectColumn.Size = CType(lDataRowView.Row("max_length"), Double)
             lSelectColumn.Nullable = CType(lDataRowView.Row("is_nullable"), Boolean)
             lSelectColumn.FieldAlias = lDataRowView.Row("Alias").ToString()
-            lSelectColumn.Aggregate = CInt(Global.Braletix.Common.Data.Utils.afAggregates.GetAggregateNumeric(lDataRowView.Row("Aggregates").ToString()))
+            lSelectColumn.Aggregate = Global.Braletix.Common.Data.Utils.afAggregates.GetAggregateNumeric(lDataRowView.Row("Aggregates").ToString())
             gRecordSource.SelectColumns.Add(lSelectColumn)
         Next
 
@@ -63,7 +63,7 @@ Partial Public Class afRecordSourceDesigner
             lSelectColumn.Size = CType(lDataRowView.Row("max_length"), Double)
             lSelectColumn.Nullable = CType(lDataRowView.Row("is_nullable"), Boolean)
             lSelectColumn.FieldAlias = lDataRowView.Row("Alias").ToString()
-            lSelectColumn.Aggregate = CInt(Global.Braletix.Common.Data.Utils.afAggregates.GetAggregateNumeric(lDataRowView.Row("Aggregates").ToString()))
+            lSelectColumn.Aggregate = Global.Braletix.Common.Data.Utils.afAggregates.GetAggregateNumeric(lDataRowView.Row("Aggregates").ToString())
             gRecordSource.SelectColumns.Add(lSelectColumn)
 
         End If
@@ -318,7 +318,7 @@ Partial Public Class afRecordSourceDesigner
                     ' Settings are only restored when the stored record source is for this same
                     ' view, so picking another view starts with blank settings. SortOrder is
                     ' 1-based, so the third order-by column gets 3.
-                    If CType(RecordSource.OrderByColumns(i), Global.Braletix.Common.Data.Columns.afColumn).Name = lDataRow("name").ToString() AndAlso RecordSource.ViewName = pViewName Then
+                    If RecordSource.OrderByColumns(i).Name = lDataRow("name").ToString() AndAlso RecordSource.ViewName = pViewName Then
                         lDataRow("SortOrder") = i + 1
                         If RecordSource.OrderByColumns(i).Direction = Global.Braletix.Common.Data.Utils.eDescAsc.Asc Then
                             lDataRow("SortType") = "Asc"
@@ -342,7 +342,7 @@ Partial Public Class afRecordSourceDesigner
                 Dim lFound As Boolean = False
                 For i As Integer = 0 To RecordSource.SelectColumns.Count() - 1
 
-                    If CType(RecordSource.SelectColumns(i), Global.Braletix.Common.Data.Columns.afColumn).Name = lDataRow("name").ToString() AndAlso RecordSource.ViewName = pViewName Then
+                    If RecordSource.SelectColumns(i).Name = lDataRow("name").ToString() AndAlso RecordSource.ViewName = pViewName Then
                         lDataRow("Select") = True
                         lDataRow("Alias") = RecordSource.SelectColumns(i).FieldAlias
 
@@ -371,7 +371,7 @@ Partial Public Class afRecordSourceDesigner
 
                 Dim lFound As Boolean = False
                 For i As Integer = 0 To RecordSource.GroupByColumns.Count() - 1
-                    If CType(RecordSource.GroupByColumns(i), Global.Braletix.Common.Data.Columns.afColumn).Name = lDataRow("name").ToString() AndAlso RecordSource.ViewName = pViewName Then
+                    If RecordSource.GroupByColumns(i).Name = lDataRow("name").ToString() AndAlso RecordSource.ViewName = pViewName Then
                         lDataRow("GroupBy") = i + 1
                     End If
                 Next

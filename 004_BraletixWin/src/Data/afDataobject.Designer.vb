@@ -279,7 +279,7 @@ Namespace Data
 #Region " AssignDataSource "
         Private Sub afDataObject_MasterBindingSourceChanged(ByVal sender As Object, ByVal e As System.EventArgs)
 
-            Dim vMaster As afDataObject = CType(Me.MasterDataSource, afDataObject)
+            Dim vMaster As afDataObject = Me.MasterDataSource
             If vMaster.IsBindingSuspended Then Exit Sub
 
             If Not gInitMode And Not gDisableAutoLoad AndAlso Not vMaster.IsApplyingGridFilter Then
@@ -673,7 +673,7 @@ Namespace Data
 
                     Dim vEventArgs As New BeforeSaveEventArgs
                     RaiseEvent BeforeSave(Me, vEventArgs)
-                    If CBool(vEventArgs.Cancel) Then
+                    If vEventArgs.Cancel Then
                         e.Row.RowError = "Cancel Update"
                         Exit Sub
                     End If

@@ -502,7 +502,7 @@ Public Class afDataForm
 
                     If Me.gEnableDirtyIndicator Then
                         If TypeOf tBaseEdit Is BaseEdit Then
-                            AddHandler DirectCast(tBaseEdit, Control).Validating, AddressOf TextEdit_Validating
+                            AddHandler tBaseEdit.Validating, AddressOf TextEdit_Validating
                         End If
 
                         AddHandler tBaseEdit.EditValueChanged, AddressOf BaseEdit_EditValueChanged
@@ -513,7 +513,7 @@ Public Class afDataForm
                 ' navigator's source.
                 If tControl.DataBindings IsNot Nothing AndAlso tControl.DataBindings.Count > 0 Then
                     If TypeOf tControl.DataBindings.Item(0).DataSource Is afDataObject AndAlso tControl.DataBindings.Item(0).DataSource.DataSource IsNot Nothing Then
-                        tDataColumn = DirectCast(tControl.DataBindings.Item(0).DataSource.DataSource, Object).Columns(tControl.DataBindings(0).BindingMemberInfo.BindingMember)
+                        tDataColumn = tControl.DataBindings.Item(0).DataSource.DataSource.Columns(tControl.DataBindings(0).BindingMemberInfo.BindingMember)
 
                         'Übernehmen, dass die Spalte für die Property readonly=true markiert ist vom Control
                         If tDataColumn.ReadOnly = True Then

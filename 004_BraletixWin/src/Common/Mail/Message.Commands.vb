@@ -812,8 +812,8 @@ Namespace Common.Mail
                     ' it. The index is kept between the first and last items.
                     vValidationControl.pChoisen = True
 
-                    If vValidationControl.cList.Items.Count - 1 > CType(vValidationControl.cList, DevExpress.XtraEditors.BaseListBoxControl).SelectedIndex Then
-                        CType(vValidationControl.cList, DevExpress.XtraEditors.BaseListBoxControl).SelectedIndex = CType(vValidationControl.cList, DevExpress.XtraEditors.BaseListBoxControl).SelectedIndex + 1
+                    If vValidationControl.cList.Items.Count - 1 > vValidationControl.cList.SelectedIndex Then
+                        vValidationControl.cList.SelectedIndex = vValidationControl.cList.SelectedIndex + 1
                     End If
 
                 End If
@@ -829,8 +829,8 @@ Namespace Common.Mail
 
                     vValidationControl.pChoisen = True
 
-                    If CType(vValidationControl.cList, DevExpress.XtraEditors.BaseListBoxControl).SelectedIndex > 0 Then
-                        CType(vValidationControl.cList, DevExpress.XtraEditors.BaseListBoxControl).SelectedIndex = CType(vValidationControl.cList, DevExpress.XtraEditors.BaseListBoxControl).SelectedIndex - 1
+                    If vValidationControl.cList.SelectedIndex > 0 Then
+                        vValidationControl.cList.SelectedIndex = vValidationControl.cList.SelectedIndex - 1
                     End If
 
                 End If

@@ -174,7 +174,7 @@ Partial Public Class Message
                     Dim newFilter_ As String = ""
                     ' Only the entry being typed is replaced by the list selection. Earlier
                     ' entries are kept in their order and joined again with ";".
-                    aMessage(aMessage.Length - 1) = CType(wValidate_Window.cList, DevExpress.XtraEditors.BaseListBoxControl).Text
+                    aMessage(aMessage.Length - 1) = wValidate_Window.cList.Text
                     For Each tmp As String In aMessage
                         If newFilter_ = "" Then
                             newFilter_ = tmp
@@ -185,7 +185,7 @@ Partial Public Class Message
                     CType(wValidate_Window.pOwner, DevExpress.XtraEditors.TextEdit).Text = newFilter_
                 Else
                     ' With a single entry, the selected list text replaces the whole box.
-                    CType(wValidate_Window.pOwner, DevExpress.XtraEditors.TextEdit).Text = CType(wValidate_Window.cList, DevExpress.XtraEditors.BaseListBoxControl).Text
+                    CType(wValidate_Window.pOwner, DevExpress.XtraEditors.TextEdit).Text = wValidate_Window.cList.Text
                 End If
                 ' Moves the caret to the end so typing continues after the inserted entry.
                 CType(wValidate_Window.pOwner, DevExpress.XtraEditors.TextEdit).Select(CType(wValidate_Window.pOwner, DevExpress.XtraEditors.TextEdit).Text.Length, 0)
@@ -315,7 +315,7 @@ Partial Public Class Message
         ' ExecCommand font sizes run 1 to 7. "Large" maps to 5, so size 4 is never chosen, and
         ' unknown text falls back to 3.
         Dim size As Integer = 3  'Default Font Size
-        Select Case CStr(cComboFontSize.Text)
+        Select Case cComboFontSize.Text
             Case "X-Small"
                 size = 1
             Case "Small"

@@ -70,9 +70,9 @@ Public Class OpenSaveFileDialog
     End Sub
 
     Private Sub Localization()
-        CType(cSave, DevExpress.XtraEditors.SimpleButton).Text = Braletix.Win.Localization.VelrevanLocalizer.Active.GetLocalizedString(Braletix.Win.Localization.VelrevanString.af_Save)
-        CType(cCancel, DevExpress.XtraEditors.SimpleButton).Text = Braletix.Win.Localization.VelrevanLocalizer.Active.GetLocalizedString(Braletix.Win.Localization.VelrevanString.af_Cancel)
-        CType(cOpen, DevExpress.XtraEditors.SimpleButton).Text = Braletix.Win.Localization.VelrevanLocalizer.Active.GetLocalizedString(Braletix.Win.Localization.VelrevanString.af_Mail_Open)
+        cSave.Text = Braletix.Win.Localization.VelrevanLocalizer.Active.GetLocalizedString(Braletix.Win.Localization.VelrevanString.af_Save)
+        cCancel.Text = Braletix.Win.Localization.VelrevanLocalizer.Active.GetLocalizedString(Braletix.Win.Localization.VelrevanString.af_Cancel)
+        cOpen.Text = Braletix.Win.Localization.VelrevanLocalizer.Active.GetLocalizedString(Braletix.Win.Localization.VelrevanString.af_Mail_Open)
         LabelControl1.Text = Braletix.Win.Localization.VelrevanLocalizer.Active.GetLocalizedString(Braletix.Win.Localization.VelrevanString.af_Mail_SaveFileStr)
         LabelControl2.Text = Braletix.Win.Localization.VelrevanLocalizer.Active.GetLocalizedString(Braletix.Win.Localization.VelrevanString.af_Mail_Name)
         LabelControl3.Text = Braletix.Win.Localization.VelrevanLocalizer.Active.GetLocalizedString(Braletix.Win.Localization.VelrevanString.af_Mail_Type)

@@ -227,7 +227,7 @@ Public Class MessageWindow : Inherits Braletix.Win.Forms.afForm
 
 
             'Create a stylesheet
-            Dim stylesheet As onlyconnect.IHTMLStyleSheet = CType(dom.CreateStyleSheet("", 0), onlyconnect.IHTMLStyleSheet)
+            Dim stylesheet As onlyconnect.IHTMLStyleSheet = dom.CreateStyleSheet("", 0)
 
 
             'Add new style rules 
@@ -722,7 +722,7 @@ Public Class MessageWindow : Inherits Braletix.Win.Forms.afForm
     Private Sub cComboFontSize_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cComboFontSize.SelectedIndexChanged
 
         Dim vFS As Integer = 3
-        Select Case CStr(cComboFontSize.Text)
+        Select Case cComboFontSize.Text
             Case "X-Small"
                 vFS = 1
             Case "Small"

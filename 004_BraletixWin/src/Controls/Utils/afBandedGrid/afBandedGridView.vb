@@ -111,12 +111,12 @@ Namespace Controls.Utils.afBandedGrid
 
 
         Private Sub afGridView_InvalidRowException(ByVal sender As Object, ByVal e As InvalidRowExceptionEventArgs) Handles MyBase.InvalidRowException
-            If XtraMessageBox.Show(String.Format(Localization.VelrevanLocalizer.Active.GetLocalizedString(Localization.VelrevanString.afForm_SaveCurrentRecord), CType(e, DevExpress.XtraEditors.Controls.ExceptionEventArgs).ErrorText), Localization.VelrevanLocalizer.Active.GetLocalizedString(Localization.VelrevanString.afForm_SaveCurrentRecordTitle), MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.Yes Then
-                CType(e, DevExpress.XtraEditors.Controls.ExceptionEventArgs).ExceptionMode = DevExpress.XtraEditors.Controls.ExceptionMode.Ignore
+            If XtraMessageBox.Show(String.Format(Localization.VelrevanLocalizer.Active.GetLocalizedString(Localization.VelrevanString.afForm_SaveCurrentRecord), e.ErrorText), Localization.VelrevanLocalizer.Active.GetLocalizedString(Localization.VelrevanString.afForm_SaveCurrentRecordTitle), MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.Yes Then
+                e.ExceptionMode = DevExpress.XtraEditors.Controls.ExceptionMode.Ignore
                 Return
 
             End If
-            CType(e, DevExpress.XtraEditors.Controls.ExceptionEventArgs).ExceptionMode = DevExpress.XtraEditors.Controls.ExceptionMode.NoAction
+            e.ExceptionMode = DevExpress.XtraEditors.Controls.ExceptionMode.NoAction
             If e.RowHandle >= 0 Then
 
                 CType(Me.DataSource, afDataObject).CurrentRow.BeginEdit()
@@ -320,46 +320,46 @@ Namespace Controls.Utils.afBandedGrid
                             Dim lvColumn As DataColumn = CType(Me.DataSource, afDataObject).DataSource.Columns(lvfieldOperand.PropertyName)
                             If lvColumn IsNot Nothing AndAlso lvColumn.DataType.ToString() = "System.DateTime" Then
                                 If lvOperatorType = DevExpress.Data.Filtering.BinaryOperatorType.Like Then
-                                    lvFilterstring += "(" + lvfieldOperand.PropertyName + " >= '" + (Date.Parse(CType(lvValueOperand.Value.ToString().Replace("%", ""), String))).ToString("yyyyMMdd") + "' AND " + lvfieldOperand.PropertyName + " < '" + (Date.Parse(CType(lvValueOperand.Value.ToString().Replace("%", ""), String))).AddDays(1).ToString("yyyyMMdd") + "')"
+                                    lvFilterstring += "(" + lvfieldOperand.PropertyName + " >= '" + (Date.Parse(lvValueOperand.Value.ToString().Replace("%", ""))).ToString("yyyyMMdd") + "' AND " + lvfieldOperand.PropertyName + " < '" + (Date.Parse(lvValueOperand.Value.ToString().Replace("%", ""))).AddDays(1).ToString("yyyyMMdd") + "')"
                                 Else
-                                    lvFilterstring += lvfieldOperand.PropertyName + GetOperator(lvOperatorType) & "'" + (Date.Parse(CType(lvValueOperand.Value.ToString().Replace("%", ""), String))).ToString("yyyyMMdd") + "'"
+                                    lvFilterstring += lvfieldOperand.PropertyName + GetOperator(lvOperatorType) & "'" + (Date.Parse(lvValueOperand.Value.ToString().Replace("%", ""))).ToString("yyyyMMdd") + "'"
                                 End If
                             ElseIf lvColumn IsNot Nothing AndAlso lvColumn.DataType.ToString() = "System.Boolean" Then
                                 lvFilterstring &= lvfieldOperand.PropertyName + GetOperator(lvOperatorType) & "'" & Convert.ToString(lvValueOperand.Value).Replace("'", "''") & "'"
                             ElseIf lvColumn IsNot Nothing AndAlso lvColumn.DataType.ToString() = "System.Double" Then
                                 If lvOperatorType = DevExpress.Data.Filtering.BinaryOperatorType.Like Then
-                                    lvFilterstring += (lvfieldOperand.PropertyName + GetOperator(DevExpress.Data.Filtering.BinaryOperatorType.Equal) & Double.Parse(CType(lvValueOperand.Value.ToString().Replace("%", ""), String))).Replace(",", ".")
+                                    lvFilterstring += (lvfieldOperand.PropertyName + GetOperator(DevExpress.Data.Filtering.BinaryOperatorType.Equal) & Double.Parse(lvValueOperand.Value.ToString().Replace("%", ""))).Replace(",", ".")
 
                                 Else
-                                    lvFilterstring += (lvfieldOperand.PropertyName + GetOperator(lvOperatorType) & Double.Parse(CType(lvValueOperand.Value.ToString().Replace("%", ""), String))).Replace(",", ".")
+                                    lvFilterstring += (lvfieldOperand.PropertyName + GetOperator(lvOperatorType) & Double.Parse(lvValueOperand.Value.ToString().Replace("%", ""))).Replace(",", ".")
 
                                 End If
 
                             ElseIf lvColumn IsNot Nothing AndAlso lvColumn.DataType.ToString() = "System.Decimal" Then
                                 If lvOperatorType = DevExpress.Data.Filtering.BinaryOperatorType.Like Then
-                                    lvFilterstring += (lvfieldOperand.PropertyName + GetOperator(DevExpress.Data.Filtering.BinaryOperatorType.Equal) & Decimal.Parse(CType(lvValueOperand.Value.ToString().Replace("%", ""), String))).Replace(",", ".")
+                                    lvFilterstring += (lvfieldOperand.PropertyName + GetOperator(DevExpress.Data.Filtering.BinaryOperatorType.Equal) & Decimal.Parse(lvValueOperand.Value.ToString().Replace("%", ""))).Replace(",", ".")
 
                                 Else
-                                    lvFilterstring += (lvfieldOperand.PropertyName + GetOperator(lvOperatorType) & Decimal.Parse(CType(lvValueOperand.Value.ToString().Replace("%", ""), String))).Replace(",", ".")
+                                    lvFilterstring += (lvfieldOperand.PropertyName + GetOperator(lvOperatorType) & Decimal.Parse(lvValueOperand.Value.ToString().Replace("%", ""))).Replace(",", ".")
 
                                 End If
                             ElseIf lvColumn IsNot Nothing AndAlso lvColumn.DataType.ToString() = "System.Int32" Then
                                 If lvOperatorType = DevExpress.Data.Filtering.BinaryOperatorType.Like Then
-                                    lvFilterstring &= lvfieldOperand.PropertyName + GetOperator(DevExpress.Data.Filtering.BinaryOperatorType.Equal) & Integer.Parse(CType(lvValueOperand.Value.ToString().Replace("%", ""), String))
+                                    lvFilterstring &= lvfieldOperand.PropertyName + GetOperator(DevExpress.Data.Filtering.BinaryOperatorType.Equal) & Integer.Parse(lvValueOperand.Value.ToString().Replace("%", ""))
 
                                 Else
-                                    lvFilterstring &= lvfieldOperand.PropertyName + GetOperator(lvOperatorType) & Integer.Parse(CType(lvValueOperand.Value.ToString().Replace("%", ""), String))
+                                    lvFilterstring &= lvfieldOperand.PropertyName + GetOperator(lvOperatorType) & Integer.Parse(lvValueOperand.Value.ToString().Replace("%", ""))
 
                                 End If
 
                             ElseIf lvColumn IsNot Nothing AndAlso lvColumn.DataType.ToString() = "System.String" Then
                                 If lvOperatorType = DevExpress.Data.Filtering.BinaryOperatorType.Like Or lvOperatorType = DevExpress.Data.Filtering.BinaryOperatorType.Like Then
-                                    lvFilterstring &= New DevExpress.Data.Filtering.BinaryOperator(lvfieldOperand.PropertyName, "%" + CType(lvValueOperand.Value.ToString().Replace(" %", "%").Replace("[%]", "%").Trim(), String), DevExpress.Data.Filtering.BinaryOperatorType.Like).ToString()
+                                    lvFilterstring &= New DevExpress.Data.Filtering.BinaryOperator(lvfieldOperand.PropertyName, "%" + lvValueOperand.Value.ToString().Replace(" %", "%").Replace("[%]", "%").Trim(), DevExpress.Data.Filtering.BinaryOperatorType.Like).ToString()
                                 Else
-                                    lvFilterstring += lvfieldOperand.PropertyName + GetOperator(lvOperatorType) & "'" + CType(lvValueOperand.Value.ToString().Replace(" %", "%").Replace("[%]", "%").Trim(), String).Replace("'", "''") & "'"
+                                    lvFilterstring += lvfieldOperand.PropertyName + GetOperator(lvOperatorType) & "'" + lvValueOperand.Value.ToString().Replace(" %", "%").Replace("[%]", "%").Trim().Replace("'", "''") & "'"
                                 End If
                             Else
-                                lvFilterstring += New DevExpress.Data.Filtering.BinaryOperator(lvfieldOperand.PropertyName, "%" + CType(lvValueOperand.Value.ToString().Replace("%", "").Trim(), String) + "%", DevExpress.Data.Filtering.BinaryOperatorType.Like).ToString()
+                                lvFilterstring += New DevExpress.Data.Filtering.BinaryOperator(lvfieldOperand.PropertyName, "%" + lvValueOperand.Value.ToString().Replace("%", "").Trim() + "%", DevExpress.Data.Filtering.BinaryOperatorType.Like).ToString()
                             End If
 
                             lvOpKeep += 1
@@ -417,13 +417,13 @@ Namespace Controls.Utils.afBandedGrid
                                         Dim lvColumn As DataColumn = CType(Me.DataSource, afDataObject).DataSource.Columns(lvfieldOperand.PropertyName)
                                         If lvColumn IsNot Nothing AndAlso lvColumn.DataType.ToString() = "System.DateTime" Then
                                             If lvOperatorType = DevExpress.Data.Filtering.BinaryOperatorType.Like Then
-                                                lvDateFilter += "(" + lvfieldOperand.PropertyName + " >= '" + (Date.Parse(CType(lvValueOperand.Value.ToString().Replace("%", ""), String))).ToString("yyyyMMdd") + "' AND " + lvfieldOperand.PropertyName + " < '" + (Date.Parse(CType(lvValueOperand.Value.ToString().Replace("%", ""), String))).AddDays(1).ToString("yyyyMMdd") + "')"
+                                                lvDateFilter += "(" + lvfieldOperand.PropertyName + " >= '" + (Date.Parse(lvValueOperand.Value.ToString().Replace("%", ""))).ToString("yyyyMMdd") + "' AND " + lvfieldOperand.PropertyName + " < '" + (Date.Parse(lvValueOperand.Value.ToString().Replace("%", ""))).AddDays(1).ToString("yyyyMMdd") + "')"
                                             Else
-                                                lvDateFilter += lvfieldOperand.PropertyName + GetOperator(lvOperatorType) & "'" + (Date.Parse(CType(lvValueOperand.Value.ToString().Replace("%", ""), String))).ToString("yyyyMMdd") + "'"
+                                                lvDateFilter += lvfieldOperand.PropertyName + GetOperator(lvOperatorType) & "'" + (Date.Parse(lvValueOperand.Value.ToString().Replace("%", ""))).ToString("yyyyMMdd") + "'"
                                             End If
 
                                         Else
-                                            lvDateFilter += New DevExpress.Data.Filtering.BinaryOperator(lvfieldOperand.PropertyName, "%" + CType(lvValueOperand.Value.ToString().Replace("%", "").Trim(), String) + "%", DevExpress.Data.Filtering.BinaryOperatorType.Like).ToString()
+                                            lvDateFilter += New DevExpress.Data.Filtering.BinaryOperator(lvfieldOperand.PropertyName, "%" + lvValueOperand.Value.ToString().Replace("%", "").Trim() + "%", DevExpress.Data.Filtering.BinaryOperatorType.Like).ToString()
                                         End If
 
 
@@ -481,42 +481,42 @@ Namespace Controls.Utils.afBandedGrid
 
                     Dim lvColumn As DataColumn = CType(Me.DataSource, afDataObject).DataSource.Columns(lvfieldOperand.PropertyName)
                     If lvColumn IsNot Nothing AndAlso lvColumn.DataType.ToString() = "System.DateTime" Then
-                        lvFilterstring = lvfieldOperand.PropertyName + " = '" + (Date.Parse(CType(lvValueOperand.Value.ToString().Replace("%", ""), String))).ToString("yyyyMMdd") + "'"
+                        lvFilterstring = lvfieldOperand.PropertyName + " = '" + (Date.Parse(lvValueOperand.Value.ToString().Replace("%", ""))).ToString("yyyyMMdd") + "'"
                     ElseIf lvColumn IsNot Nothing AndAlso lvColumn.DataType.ToString() = "System.Boolean" Then
                         lvFilterstring &= lvfieldOperand.PropertyName + GetOperator(lvOperatorType) & "'" & Convert.ToString(lvValueOperand.Value).Replace("'", "''") & "'"
                     ElseIf lvColumn IsNot Nothing AndAlso lvColumn.DataType.ToString() = "System.Decimal" Then
                         If lvOperatorType = DevExpress.Data.Filtering.BinaryOperatorType.Like Then
-                            lvFilterstring += (lvfieldOperand.PropertyName + GetOperator(DevExpress.Data.Filtering.BinaryOperatorType.Equal) & Decimal.Parse(CType(lvValueOperand.Value.ToString().Replace("%", ""), String), Globalization.NumberStyles.Any)).Replace(",", ".")
+                            lvFilterstring += (lvfieldOperand.PropertyName + GetOperator(DevExpress.Data.Filtering.BinaryOperatorType.Equal) & Decimal.Parse(lvValueOperand.Value.ToString().Replace("%", ""), Globalization.NumberStyles.Any)).Replace(",", ".")
 
                         Else
-                            lvFilterstring += (lvfieldOperand.PropertyName + GetOperator(lvOperatorType) & Decimal.Parse(CType(lvValueOperand.Value.ToString().Replace("%", ""), String), Globalization.NumberStyles.Any)).Replace(",", ".")
+                            lvFilterstring += (lvfieldOperand.PropertyName + GetOperator(lvOperatorType) & Decimal.Parse(lvValueOperand.Value.ToString().Replace("%", ""), Globalization.NumberStyles.Any)).Replace(",", ".")
 
                         End If
                     ElseIf lvColumn IsNot Nothing AndAlso lvColumn.DataType.ToString() = "System.Double" Then
                         If lvOperatorType = DevExpress.Data.Filtering.BinaryOperatorType.Like Then
-                            lvFilterstring += (lvfieldOperand.PropertyName + GetOperator(DevExpress.Data.Filtering.BinaryOperatorType.Equal) & Double.Parse(CType(lvValueOperand.Value.ToString().Replace("%", ""), String))).Replace(",", ".")
+                            lvFilterstring += (lvfieldOperand.PropertyName + GetOperator(DevExpress.Data.Filtering.BinaryOperatorType.Equal) & Double.Parse(lvValueOperand.Value.ToString().Replace("%", ""))).Replace(",", ".")
 
                         Else
-                            lvFilterstring += (lvfieldOperand.PropertyName + GetOperator(lvOperatorType) & Double.Parse(CType(lvValueOperand.Value.ToString().Replace("%", ""), String))).Replace(",", ".")
+                            lvFilterstring += (lvfieldOperand.PropertyName + GetOperator(lvOperatorType) & Double.Parse(lvValueOperand.Value.ToString().Replace("%", ""))).Replace(",", ".")
 
                         End If
                     ElseIf lvColumn IsNot Nothing AndAlso lvColumn.DataType.ToString() = "System.Int32" Then
                         If lvOperatorType = DevExpress.Data.Filtering.BinaryOperatorType.Like Then
-                            lvFilterstring += lvfieldOperand.PropertyName + GetOperator(DevExpress.Data.Filtering.BinaryOperatorType.Equal) & Integer.Parse(CType(lvValueOperand.Value.ToString().Replace("%", ""), String))
+                            lvFilterstring += lvfieldOperand.PropertyName + GetOperator(DevExpress.Data.Filtering.BinaryOperatorType.Equal) & Integer.Parse(lvValueOperand.Value.ToString().Replace("%", ""))
 
                         Else
-                            lvFilterstring += lvfieldOperand.PropertyName + GetOperator(lvOperatorType) & Integer.Parse(CType(lvValueOperand.Value.ToString().Replace("%", ""), String))
+                            lvFilterstring += lvfieldOperand.PropertyName + GetOperator(lvOperatorType) & Integer.Parse(lvValueOperand.Value.ToString().Replace("%", ""))
 
                         End If
 
                     ElseIf lvColumn IsNot Nothing AndAlso lvColumn.DataType.ToString() = "System.String" Then
                         If lvOperatorType = DevExpress.Data.Filtering.BinaryOperatorType.Like Or lvOperatorType = DevExpress.Data.Filtering.BinaryOperatorType.Like Then
-                            lvFilterstring += New DevExpress.Data.Filtering.BinaryOperator(lvfieldOperand.PropertyName, "%" + CType(lvValueOperand.Value.ToString().Replace(" %", "%").Replace("[%]", "%").Trim(), String) + "%", DevExpress.Data.Filtering.BinaryOperatorType.Like).ToString()
+                            lvFilterstring += New DevExpress.Data.Filtering.BinaryOperator(lvfieldOperand.PropertyName, "%" + lvValueOperand.Value.ToString().Replace(" %", "%").Replace("[%]", "%").Trim() + "%", DevExpress.Data.Filtering.BinaryOperatorType.Like).ToString()
                         Else
-                            lvFilterstring += lvfieldOperand.PropertyName + GetOperator(lvOperatorType) & "'" + CType(lvValueOperand.Value.ToString().Replace(" %", "%").Replace("[%]", "%").Trim(), String).Replace("'", "''") & "'"
+                            lvFilterstring += lvfieldOperand.PropertyName + GetOperator(lvOperatorType) & "'" + lvValueOperand.Value.ToString().Replace(" %", "%").Replace("[%]", "%").Trim().Replace("'", "''") & "'"
                         End If
                     Else
-                        lvFilterstring = New DevExpress.Data.Filtering.BinaryOperator(lvfieldOperand.PropertyName, "%" + CType(lvValueOperand.Value.ToString().Replace(" %", "%").Replace("%", "").Trim(), String) + "%", DevExpress.Data.Filtering.BinaryOperatorType.Like).ToString()
+                        lvFilterstring = New DevExpress.Data.Filtering.BinaryOperator(lvfieldOperand.PropertyName, "%" + lvValueOperand.Value.ToString().Replace(" %", "%").Replace("%", "").Trim() + "%", DevExpress.Data.Filtering.BinaryOperatorType.Like).ToString()
 
                     End If
                 End If
@@ -774,7 +774,7 @@ Namespace Controls.Utils.afBandedGrid
         End Sub
 
         Private Function afGetMenuItemByString(ByVal Menu As DevExpress.Utils.Menu.DXPopupMenu, ByVal ID As DevExpress.XtraGrid.Localization.GridStringId) As DevExpress.Utils.Menu.DXMenuItem
-            For Each lvMenuItem As DevExpress.Utils.Menu.DXMenuItem In CType(Menu, DevExpress.Utils.Menu.DXSubMenuItem).Items
+            For Each lvMenuItem As DevExpress.Utils.Menu.DXMenuItem In Menu.Items
                 If lvMenuItem.Caption = DevExpress.XtraGrid.Localization.GridLocalizer.Active.GetLocalizedString(ID) Then
                     Return lvMenuItem
                 End If
@@ -942,9 +942,9 @@ Namespace Controls.Utils.afBandedGrid
             If Me.Columns.Count > 0 Then
                 For i As Integer = 0 To Me.Columns.Count - 1
                     If lvChanged Then
-                        lvColumns += "|" + CType(Columns(i), GridColumn).FieldName
+                        lvColumns += "|" + Columns(i).FieldName
                     Else
-                        lvColumns = CType(Columns(i), GridColumn).FieldName
+                        lvColumns = Columns(i).FieldName
                     End If
                     lvChanged = True
                 Next

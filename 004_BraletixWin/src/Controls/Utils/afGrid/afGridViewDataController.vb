@@ -205,12 +205,12 @@ Namespace Controls.Utils.afGrid
                                     ' Every % is stripped before DateTime.Parse, which parses with
                                     ' the current culture. The date is then compared as quoted
                                     ' yyyyMMdd text.
-                                    rQuery &= rOperandProperty.PropertyName & GetOperator(CType(rBinaryOperatorType, BinaryOperatorType)) & "'" & System.DateTime.Parse(rOperandValue.Value.ToString.Replace("%", "")).ToString("yyyyMMdd") & "'"
+                                    rQuery &= rOperandProperty.PropertyName & GetOperator(rBinaryOperatorType) & "'" & System.DateTime.Parse(rOperandValue.Value.ToString.Replace("%", "")).ToString("yyyyMMdd") & "'"
                                 End If
                             ElseIf Not rField Is Nothing AndAlso rField.DataType.ToString = "System.Boolean" Then
                                 ' Boolean values are compared as quoted text, with single quotes
                                 ' doubled. True gives "Col='True'".
-                                rQuery &= rOperandProperty.PropertyName + GetOperator(CType(rBinaryOperatorType, BinaryOperatorType)) & "'" & Convert.ToString(rOperandValue.Value).Replace("'", "''") & "'"
+                                rQuery &= rOperandProperty.PropertyName + GetOperator(rBinaryOperatorType) & "'" & Convert.ToString(rOperandValue.Value).Replace("'", "''") & "'"
                             ElseIf Not rField Is Nothing AndAlso rField.DataType.ToString = "System.Double" Then
                                 If rBinaryOperatorType = BinaryOperatorType.Like Then
                                     ' A Like on a number becomes an equality. The number is
@@ -219,13 +219,13 @@ Namespace Controls.Utils.afGrid
                                     ' 12.5 first appears as "Col=12,5" and ends as "Col=12.5".
                                     rQuery &= (rOperandProperty.PropertyName & GetOperator(BinaryOperatorType.Equal) & Double.Parse(rOperandValue.Value.ToString.Replace("%", ""))).Replace(",", ".")
                                 Else
-                                    rQuery &= (rOperandProperty.PropertyName & GetOperator(CType(rBinaryOperatorType, BinaryOperatorType)) & Double.Parse(rOperandValue.Value.ToString.Replace("%", ""))).Replace(",", ".")
+                                    rQuery &= (rOperandProperty.PropertyName & GetOperator(rBinaryOperatorType) & Double.Parse(rOperandValue.Value.ToString.Replace("%", ""))).Replace(",", ".")
                                 End If
                             ElseIf Not rField Is Nothing AndAlso rField.DataType.ToString = "System.Decimal" Then
                                 If rBinaryOperatorType = BinaryOperatorType.Like Then
                                     rQuery &= (rOperandProperty.PropertyName & GetOperator(BinaryOperatorType.Equal) & Decimal.Parse(rOperandValue.Value.ToString.Replace("%", ""))).Replace(",", ".")
                                 Else
-                                    rQuery &= (rOperandProperty.PropertyName & GetOperator(CType(rBinaryOperatorType, BinaryOperatorType)) & Decimal.Parse(rOperandValue.Value.ToString.Replace("%", ""))).Replace(",", ".")
+                                    rQuery &= (rOperandProperty.PropertyName & GetOperator(rBinaryOperatorType) & Decimal.Parse(rOperandValue.Value.ToString.Replace("%", ""))).Replace(",", ".")
                                 End If
                             ElseIf Not rField Is Nothing AndAlso rField.DataType.ToString = "System.Int32" Then
                                 If rBinaryOperatorType = BinaryOperatorType.Like Then
@@ -233,7 +233,7 @@ Namespace Controls.Utils.afGrid
                                     ' is applied here.
                                     rQuery &= rOperandProperty.PropertyName & GetOperator(BinaryOperatorType.Equal) & Integer.Parse(rOperandValue.Value.ToString.Replace("%", ""))
                                 Else
-                                    rQuery &= rOperandProperty.PropertyName & GetOperator(CType(rBinaryOperatorType, BinaryOperatorType)) & Integer.Parse(rOperandValue.Value.ToString.Replace("%", ""))
+                                    rQuery &= rOperandProperty.PropertyName & GetOperator(rBinaryOperatorType) & Integer.Parse(rOperandValue.Value.ToString.Replace("%", ""))
                                 End If
                             ElseIf Not rField Is Nothing AndAlso rField.DataType.ToString = "System.String" Then
                                 If rBinaryOperatorType = BinaryOperatorType.Like Or rBinaryOperatorType = BinaryOperatorType.Like Then
@@ -245,7 +245,7 @@ Namespace Controls.Utils.afGrid
                                 Else
                                     ' Other string comparisons are quoted with single quotes
                                     ' doubled, so O'Neil becomes 'O''Neil'.
-                                    rQuery &= rOperandProperty.PropertyName & GetOperator(CType(rBinaryOperatorType, BinaryOperatorType)) & "'" & rOperandValue.Value.ToString.Replace(" %", "%").Replace("[%]", "%").Trim().Replace("'", "''") & "'"
+                                    rQuery &= rOperandProperty.PropertyName & GetOperator(rBinaryOperatorType) & "'" & rOperandValue.Value.ToString.Replace(" %", "%").Replace("[%]", "%").Trim().Replace("'", "''") & "'"
                                 End If
                             Else
                                 ' For any other column type, every % is removed and the value is
@@ -280,9 +280,9 @@ Namespace Controls.Utils.afGrid
                             rQueryTemp = ""
                             For j As Integer = 0 To rOperandsCount2 - 1
                                 If TypeOf CType(rGroupOperator.Operands(i), GroupOperator).Operands(j) Is BinaryOperator Then
-                                    If TypeOf CType(CType(CType(rGroupOperator.Operands(i), GroupOperator).Operands(j), BinaryOperator), BinaryOperator).RightOperand Is FunctionOperator Then
+                                    If TypeOf CType(CType(rGroupOperator.Operands(i), GroupOperator).Operands(j), BinaryOperator).RightOperand Is FunctionOperator Then
                                         ''Tratemiento de FunctionOperators
-                                        Dim rBinaryOperator As BinaryOperator = CType(CType(CType(CType(rGroupOperator.Operands(i), GroupOperator).Operands(j), BinaryOperator), BinaryOperator), BinaryOperator)
+                                        Dim rBinaryOperator As BinaryOperator = CType(CType(rGroupOperator.Operands(i), GroupOperator).Operands(j), BinaryOperator)
                                         Dim rOperandProperty As OperandProperty = CType(rBinaryOperator.LeftOperand, OperandProperty)
                                         Dim rFunctionOperator As FunctionOperator = CType(rBinaryOperator.RightOperand, FunctionOperator)
                                         Dim rBinaryOperatorType As BinaryOperatorType = rBinaryOperator.OperatorType
@@ -302,7 +302,7 @@ Namespace Controls.Utils.afGrid
                                         rMulti2 += 1
                                     Else
                                         ''Tratamiento de BinaryOperator
-                                        Dim rBinaryOperator As BinaryOperator = CType(CType(CType(rGroupOperator.Operands(i), GroupOperator).Operands(j), BinaryOperator), BinaryOperator)
+                                        Dim rBinaryOperator As BinaryOperator = CType(CType(rGroupOperator.Operands(i), GroupOperator).Operands(j), BinaryOperator)
                                         Dim rOperandProperty As OperandProperty = CType(rBinaryOperator.LeftOperand, OperandProperty)
                                         Dim rOperandValue As OperandValue = CType(rBinaryOperator.RightOperand, OperandValue)
                                         Dim rBinaryOperatorType As BinaryOperatorType = rBinaryOperator.OperatorType
@@ -314,7 +314,7 @@ Namespace Controls.Utils.afGrid
                                             If rBinaryOperatorType = BinaryOperatorType.Like Then
                                                 rQueryTemp &= "(" & rOperandProperty.PropertyName & " >= '" & System.DateTime.Parse(rOperandValue.Value.ToString.Replace("%", "")).ToString("yyyyMMdd") & "' AND " & rOperandProperty.PropertyName & " < '" & System.DateTime.Parse(rOperandValue.Value.ToString.Replace("%", "")).AddDays(1).ToString("yyyyMMdd") & "')"
                                             Else
-                                                rQueryTemp &= rOperandProperty.PropertyName & GetOperator(CType(rBinaryOperatorType, BinaryOperatorType)) & "'" & System.DateTime.Parse(rOperandValue.Value.ToString.Replace("%", "")).ToString("yyyyMMdd") & "'"
+                                                rQueryTemp &= rOperandProperty.PropertyName & GetOperator(rBinaryOperatorType) & "'" & System.DateTime.Parse(rOperandValue.Value.ToString.Replace("%", "")).ToString("yyyyMMdd") & "'"
                                             End If
                                         Else
                                             ' Inside a nested group, every non-date comparison
@@ -378,33 +378,33 @@ Namespace Controls.Utils.afGrid
                         ' whatever its operator.
                         rQuery = rOperandProperty.PropertyName & " = '" & System.DateTime.Parse(rOperandValue.Value.ToString.Replace("%", "")).ToString("yyyyMMdd") & "'"
                     ElseIf Not rField Is Nothing AndAlso rField.DataType.ToString = "System.Boolean" Then
-                        rQuery &= rOperandProperty.PropertyName + GetOperator(CType(rBinaryOperatorType, BinaryOperatorType)) & "'" & Convert.ToString(rOperandValue.Value).Replace("'", "''") & "'"
+                        rQuery &= rOperandProperty.PropertyName + GetOperator(rBinaryOperatorType) & "'" & Convert.ToString(rOperandValue.Value).Replace("'", "''") & "'"
                     ElseIf Not rField Is Nothing AndAlso rField.DataType.ToString = "System.Decimal" Then
                         If rBinaryOperatorType = BinaryOperatorType.Like Then
                             ' Here the Decimal parse uses NumberStyles.Any, so currency symbols
                             ' and group separators are accepted before the comma-to-dot step.
                             rQuery &= (rOperandProperty.PropertyName & GetOperator(BinaryOperatorType.Equal) & Decimal.Parse(rOperandValue.Value.ToString.Replace("%", ""), System.Globalization.NumberStyles.Any)).Replace(",", ".")
                         Else
-                            rQuery &= (rOperandProperty.PropertyName & GetOperator(CType(rBinaryOperatorType, BinaryOperatorType)) & Decimal.Parse(rOperandValue.Value.ToString.Replace("%", ""), System.Globalization.NumberStyles.Any)).Replace(",", ".")
+                            rQuery &= (rOperandProperty.PropertyName & GetOperator(rBinaryOperatorType) & Decimal.Parse(rOperandValue.Value.ToString.Replace("%", ""), System.Globalization.NumberStyles.Any)).Replace(",", ".")
                         End If
                     ElseIf Not rField Is Nothing AndAlso rField.DataType.ToString = "System.Double" Then
                         If rBinaryOperatorType = BinaryOperatorType.Like Then
                             rQuery &= (rOperandProperty.PropertyName & GetOperator(BinaryOperatorType.Equal) & Double.Parse(rOperandValue.Value.ToString.Replace("%", ""))).Replace(",", ".")
                         Else
-                            rQuery &= (rOperandProperty.PropertyName & GetOperator(CType(rBinaryOperatorType, BinaryOperatorType)) & Double.Parse(rOperandValue.Value.ToString.Replace("%", ""))).Replace(",", ".")
+                            rQuery &= (rOperandProperty.PropertyName & GetOperator(rBinaryOperatorType) & Double.Parse(rOperandValue.Value.ToString.Replace("%", ""))).Replace(",", ".")
                         End If
                     ElseIf Not rField Is Nothing AndAlso rField.DataType.ToString = "System.Int32" Then
                         If rBinaryOperatorType = BinaryOperatorType.Like Then
                             rQuery &= rOperandProperty.PropertyName & GetOperator(BinaryOperatorType.Equal) & Integer.Parse(rOperandValue.Value.ToString.Replace("%", ""))
                         Else
-                            rQuery &= rOperandProperty.PropertyName & GetOperator(CType(rBinaryOperatorType, BinaryOperatorType)) & Integer.Parse(rOperandValue.Value.ToString.Replace("%", ""))
+                            rQuery &= rOperandProperty.PropertyName & GetOperator(rBinaryOperatorType) & Integer.Parse(rOperandValue.Value.ToString.Replace("%", ""))
                         End If
                     ElseIf Not rField Is Nothing AndAlso rField.DataType.ToString = "System.String" Then
                         If rBinaryOperatorType = BinaryOperatorType.Like Or rBinaryOperatorType = BinaryOperatorType.Like Then
                             ' As a single condition, a Like on a string gets % on both sides.
                             rQuery &= New BinaryOperator(rOperandProperty.PropertyName, "%" & rOperandValue.Value.ToString.Replace(" %", "%").Replace("[%]", "%").Trim() & "%", BinaryOperatorType.Like).ToString()
                         Else
-                            rQuery &= rOperandProperty.PropertyName & GetOperator(CType(rBinaryOperatorType, BinaryOperatorType)) & "'" & rOperandValue.Value.ToString.Replace(" %", "%").Replace("[%]", "%").Trim().Replace("'", "''") & "'"
+                            rQuery &= rOperandProperty.PropertyName & GetOperator(rBinaryOperatorType) & "'" & rOperandValue.Value.ToString.Replace(" %", "%").Replace("[%]", "%").Trim().Replace("'", "''") & "'"
                         End If
                     Else
                         ' Every % is removed and the value is wrapped as a contains Like. Unlike

@@ -313,7 +313,7 @@ Public Class afGridLookupContainer
                     Dim aCnt As Integer = 0
                     For aColumnIndex As Integer = 0 To gRecordSource.SelectColumns.Count - 1
                         ' PrimKey is never searched.
-                        If Not CType(gRecordSource.SelectColumns(aColumnIndex), afColumn).Name.Equals("PrimKey", StringComparison.InvariantCultureIgnoreCase) Then
+                        If Not gRecordSource.SelectColumns(aColumnIndex).Name.Equals("PrimKey", StringComparison.InvariantCultureIgnoreCase) Then
                             If aCnt = 0 Then
                                 lValue += gRecordSource.SelectColumns(aColumnIndex).Name &
                                     " like N'%" & aValue.Replace("'", "''") & "%'"

@@ -292,7 +292,7 @@ Public Class afGridLookupDesigner
                     If Not String.IsNullOrEmpty(RecordSource.SelectColumns(i).FieldAlias) Then
                         cValueMember.Properties.Items.Add(RecordSource.SelectColumns(i).FieldAlias)
                     Else
-                        cValueMember.Properties.Items.Add(CType(RecordSource.SelectColumns(i), afColumn).Name)
+                        cValueMember.Properties.Items.Add(RecordSource.SelectColumns(i).Name)
                     End If
                 Next
             Catch vException As Exception
@@ -377,7 +377,7 @@ Public Class afGridLookupDesigner
                 Dim lItem As afSelectColumn
                 For Each lItem In gTempCollection
                     If String.IsNullOrEmpty(lItem.FieldAlias) Then
-                        lTempTable.Columns.Add(New DataColumn(CType(lItem, afColumn).Name))
+                        lTempTable.Columns.Add(New DataColumn(lItem.Name))
                     Else
                         lTempTable.Columns.Add(New DataColumn(lItem.FieldAlias))
                     End If
@@ -445,15 +445,15 @@ Public Class afGridLookupDesigner
             Dim i As Integer
             For i = 0 To RecordSource.SelectColumns.Count - 1
                 ' Grid columns are keyed by column name, and row 0 holds each stored DisplayWidth.
-                lTable.Columns.Add(CType(RecordSource.SelectColumns(i), afColumn).Name, GetType(String))
-                gTempCollection.Add(New afSelectColumn(CType(RecordSource.SelectColumns(i), afColumn).Name))
+                lTable.Columns.Add(RecordSource.SelectColumns(i).Name, GetType(String))
+                gTempCollection.Add(New afSelectColumn(RecordSource.SelectColumns(i).Name))
                 lItems(i) = RecordSource.SelectColumns(i).DisplayWidth
             Next
             lTable.Rows.Add(lItems)
             cColumnsWidth.DataSource = lTable
             Dim pCount As Integer = 0
             For Each pItem As afSelectColumn In RecordSource.SelectColumns
-                Dim lColumn As DevExpress.XtraGrid.Columns.GridColumn = CType(cColumnsWidth.Views(0), DevExpress.XtraGrid.Views.Grid.GridView).Columns(CType(pItem, afColumn).Name)
+                Dim lColumn As DevExpress.XtraGrid.Columns.GridColumn = CType(cColumnsWidth.Views(0), DevExpress.XtraGrid.Views.Grid.GridView).Columns(pItem.Name)
                 lColumn.Width = pItem.DisplayWidth
 
                 lColumn.View.OptionsBehavior.Editable = False
@@ -538,7 +538,7 @@ Public Class afGridLookupDesigner
                         For Each vField As afSelectColumn In vLatestRecordSourceFromLookup.SelectColumns
                             ' A column is matched by name or by alias against the grid caption,
                             ' because the caption holds the alias when one is set.
-                            If StrComp(CType(vField, afColumn).Name, vColumn.Caption) = 0 _
+                            If StrComp(vField.Name, vColumn.Caption) = 0 _
                              Or StrComp(vField.FieldAlias, vColumn.Caption) = 0 Then
                                 vFieldFound = vField
                                 Exit For
@@ -547,7 +547,7 @@ Public Class afGridLookupDesigner
                         ' With no match, a column is built from the name of the collection item at
                         ' the same position.
                         If vFieldFound Is Nothing Then
-                            vFieldFound = New afSelectColumn(CType(vItem, afColumn).Name)
+                            vFieldFound = New afSelectColumn(vItem.Name)
                         End If
 
                         ' Captions default to the field name in DoChangeCellWidth, so a caption
@@ -589,7 +589,7 @@ Public Class afGridLookupDesigner
         Else
             Dim i As afSelectColumn
             For Each i In gTempCollection
-                If CType(i, afColumn).Name = pDataRow.Item("Name").ToString Then
+                If i.Name = pDataRow.Item("Name").ToString Then
                     ' The loop exits right after Remove, so the modified collection is not
                     ' enumerated further. Only the first column with that name is removed.
                     gTempCollection.Remove(i)

@@ -43,8 +43,8 @@ Namespace Controls.Utils.afGridLookup
 
         Public Sub RecordSourceBuilder()
             Dim fBinding As Binding = Nothing
-            If CType(afLookup, Controls.afGridLookup).DataBindings.Count > 0 Then
-                fBinding = CType(afLookup, Controls.afGridLookup).DataBindings(0)
+            If afLookup.DataBindings.Count > 0 Then
+                fBinding = afLookup.DataBindings(0)
             End If
             ' When RecordSourceXML is set, the dialog works on a separately deserialized record
             ' source rather than the item's RecordSource.
@@ -66,9 +66,9 @@ Namespace Controls.Utils.afGridLookup
                 SetChildProperty("ValueMember", fFrm.ValueMember)
                 ' Bindings are always cleared. A new one is added only when the dialog returns
                 ' one, so a Nothing binding leaves the control unbound.
-                CType(afLookup, Controls.afGridLookup).DataBindings.Clear()
+                afLookup.DataBindings.Clear()
                 If Not fFrm.DataBinding Is Nothing Then
-                    CType(afLookup, Controls.afGridLookup).DataBindings.Add(fFrm.DataBinding)
+                    afLookup.DataBindings.Add(fFrm.DataBinding)
                 End If
                 SetChildProperty("PopUpHeight", fFrm.Rows)
                 ' The control is renamed to the dialog's ControlName and its Text emptied.
