@@ -373,7 +373,7 @@ Public Class afDataFormWithNavGridLocalizable
     End Sub
 
     Private Sub NavGridView_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles NavGridView.KeyDown
-        If e.KeyValue = 13 Then
+        If e.KeyValue = Keys.Enter Then
             If Me.NavGridView.FocusedRowHandle = -999997 Then
                 Me.DataNavigator.cMySavedFilters.EditValue = Nothing
                 Me.DataNavigator.cSearch.EditValue = Nothing

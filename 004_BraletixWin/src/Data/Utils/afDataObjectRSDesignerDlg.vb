@@ -69,11 +69,11 @@ Public Class afDataObjectRSDesignerDlg
     Private Function GetAggregate(ByVal pAggregate As Integer) As String
         Dim retval As String
         Select Case pAggregate
-            Case 1 : retval = "Braletix.Common.Data.Utils.Aggregates.MAX"
-            Case 2 : retval = "Braletix.Common.Data.Utils.Aggregates.MIN"
-            Case 3 : retval = "Braletix.Common.Data.Utils.Aggregates.SUM"
-            Case 4 : retval = "Braletix.Common.Data.Utils.Aggregates.AVG"
-            Case 5 : retval = "Braletix.Common.Data.Utils.Aggregates.COUNT"
+            Case Global.Braletix.Common.Data.Utils.Aggregates.MAX : retval = "Braletix.Common.Data.Utils.Aggregates.MAX"
+            Case Global.Braletix.Common.Data.Utils.Aggregates.MIN : retval = "Braletix.Common.Data.Utils.Aggregates.MIN"
+            Case Global.Braletix.Common.Data.Utils.Aggregates.SUM : retval = "Braletix.Common.Data.Utils.Aggregates.SUM"
+            Case Global.Braletix.Common.Data.Utils.Aggregates.AVG : retval = "Braletix.Common.Data.Utils.Aggregates.AVG"
+            Case Global.Braletix.Common.Data.Utils.Aggregates.COUNT : retval = "Braletix.Common.Data.Utils.Aggregates.COUNT"
             Case Else
                 retval = Nothing
         End Select

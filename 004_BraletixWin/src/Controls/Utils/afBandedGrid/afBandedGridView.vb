@@ -189,9 +189,9 @@ Namespace Controls.Utils.afBandedGrid
 
         Private Sub NewRowEntered(ByVal sender As Object, ByVal e As DevExpress.XtraGrid.Views.Base.FocusedRowChangedEventArgs) Handles MyBase.FocusedRowChanged
             If TypeOf Me.DataSource Is afDataObject Then
-                If e.FocusedRowHandle = -2147483647 Then
+                If e.FocusedRowHandle = DevExpress.XtraGrid.GridControl.NewItemRowHandle Then
                     Me.DataSource.NewRowFocusChanged(True)
-                ElseIf e.PrevFocusedRowHandle = -2147483647 Then
+                ElseIf e.PrevFocusedRowHandle = DevExpress.XtraGrid.GridControl.NewItemRowHandle Then
                     Me.DataSource.NewRowFocusChanged(False)
                 End If
             End If
