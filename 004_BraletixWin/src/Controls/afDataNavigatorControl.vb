@@ -203,14 +203,14 @@ Public Class afDataNavigatorControl
             Dim myView As Braletix.Win.Data.afDataObject = DataSource
             Dim currentRow As DataRowView
             currentRow = myView.Current
-            Dim zoomEventArgs2 As New Utils.afDataNavigator.DataNavigatorEventArgs()
+            Dim lNavigatorEventArgs As New Utils.afDataNavigator.DataNavigatorEventArgs()
             If e.Button.Tag = "SetMaxRecords" Then
                 ValidateDirtyMode()
-                zoomEventArgs2.ButtonType = Utils.afDataNavigator.ButtonType.SetMaxRecords
-                RaiseEvent NavigatorButtonClick(Me, zoomEventArgs2)
+                lNavigatorEventArgs.ButtonType = Utils.afDataNavigator.ButtonType.SetMaxRecords
+                RaiseEvent NavigatorButtonClick(Me, lNavigatorEventArgs)
                 ' Handled lets a subscriber replace the built-in action. NavigatorButtonClicked is
                 ' raised either way.
-                If Not zoomEventArgs2.Handled Then
+                If Not lNavigatorEventArgs.Handled Then
                     Dim lMaxRecords As Integer
                     Dim dlg = New Utils.afDataNavigator.SetMaxRecords()
                     ' A MaxRecords of 0 on the record source means the access-layer default, which
@@ -232,20 +232,20 @@ Public Class afDataNavigatorControl
                         DataSource.IsDataNavigatorFilter = False
                     End If
                 End If
-                RaiseEvent NavigatorButtonClicked(Me, zoomEventArgs2)
+                RaiseEvent NavigatorButtonClicked(Me, lNavigatorEventArgs)
             ElseIf e.Button.Tag = "EditFilter" Then
                 ValidateDirtyMode()
-                zoomEventArgs2.ButtonType = Utils.afDataNavigator.ButtonType.EditFilter
-                RaiseEvent NavigatorButtonClick(Me, zoomEventArgs2)
-                If Not zoomEventArgs2.Handled Then
+                lNavigatorEventArgs.ButtonType = Utils.afDataNavigator.ButtonType.EditFilter
+                RaiseEvent NavigatorButtonClick(Me, lNavigatorEventArgs)
+                If Not lNavigatorEventArgs.Handled Then
                     afEditFilter()
                 End If
-                RaiseEvent NavigatorButtonClicked(Me, zoomEventArgs2)
+                RaiseEvent NavigatorButtonClicked(Me, lNavigatorEventArgs)
             ElseIf e.Button.Tag = "SetSortOrder" Then
                 ValidateDirtyMode()
-                zoomEventArgs2.ButtonType = Utils.afDataNavigator.ButtonType.SetSortOrder
-                RaiseEvent NavigatorButtonClick(Me, zoomEventArgs2)
-                If Not zoomEventArgs2.Handled Then
+                lNavigatorEventArgs.ButtonType = Utils.afDataNavigator.ButtonType.SetSortOrder
+                RaiseEvent NavigatorButtonClick(Me, lNavigatorEventArgs)
+                If Not lNavigatorEventArgs.Handled Then
                     Dim dlg = New Utils.afDataNavigator.SetSortOrder(DataSource)
                     dlg.ShowDialog()
                     If dlg.DialogResult = DialogResult.OK Then
@@ -264,32 +264,32 @@ Public Class afDataNavigatorControl
                     End If
 
                 End If
-                RaiseEvent NavigatorButtonClicked(Me, zoomEventArgs2)
+                RaiseEvent NavigatorButtonClicked(Me, lNavigatorEventArgs)
             ElseIf e.Button.Tag = "Reload" Then
                 ValidateDirtyMode()
-                zoomEventArgs2.ButtonType = Utils.afDataNavigator.ButtonType.Reload
-                RaiseEvent NavigatorButtonClick(Me, zoomEventArgs2)
+                lNavigatorEventArgs.ButtonType = Utils.afDataNavigator.ButtonType.Reload
+                RaiseEvent NavigatorButtonClick(Me, lNavigatorEventArgs)
                 ' Without a data source the reload is skipped, but the counter is still refreshed.
-                If Not zoomEventArgs2.Handled AndAlso Not gDataSource Is Nothing Then
+                If Not lNavigatorEventArgs.Handled AndAlso Not gDataSource Is Nothing Then
                     afReloadData()
                 End If
                 SetRecordCounter()
-                RaiseEvent NavigatorButtonClicked(Me, zoomEventArgs2)
+                RaiseEvent NavigatorButtonClicked(Me, lNavigatorEventArgs)
 
             ElseIf e.Button.Tag = "SetDefaultFilter" Then
                 SetDefaultFilter()
             ElseIf e.Button.Tag = "Info" Then
                 ShowRecordInfo()
             ElseIf e.Button.ButtonType = NavigatorButtonType.Remove Then
-                zoomEventArgs2.ButtonType = Utils.afDataNavigator.ButtonType.Remove
-                RaiseEvent NavigatorButtonClick(Me, zoomEventArgs2)
+                lNavigatorEventArgs.ButtonType = Utils.afDataNavigator.ButtonType.Remove
+                RaiseEvent NavigatorButtonClick(Me, lNavigatorEventArgs)
                 ' The built-in delete is blocked by default. It is released only when the user
                 ' confirms, or when the subscriber cleared ShowDialog, and only if the data object
                 ' allows deletes.
                 e.Handled = True
-                If Not zoomEventArgs2.Handled Then
+                If Not lNavigatorEventArgs.Handled Then
                     If DataSource.AllowDelete Then
-                        If (zoomEventArgs2.ShowDialog = True) Then
+                        If (lNavigatorEventArgs.ShowDialog = True) Then
                             If DevExpress.XtraEditors.XtraMessageBox.Show(Localization.VelrevanLocalizer.Active.GetLocalizedString(Localization.VelrevanString.af_ConfirmDelete), Localization.VelrevanLocalizer.Active.GetLocalizedString(Localization.VelrevanString.af_Confirm), MessageBoxButtons.YesNo) = DialogResult.Yes Then
                                 e.Handled = False
                             End If
@@ -298,23 +298,23 @@ Public Class afDataNavigatorControl
                     Else : DevExpress.XtraEditors.XtraMessageBox.Show(Localization.VelrevanLocalizer.Active.GetLocalizedString(Localization.VelrevanString.afDataNavigator_DisabledDelete), Localization.VelrevanLocalizer.Active.GetLocalizedString(Localization.VelrevanString.afDataNavigator_DisabledDeleteTitle), MessageBoxButtons.OK)
                     End If
                 End If
-                RaiseEvent NavigatorButtonClicked(Me, zoomEventArgs2)
+                RaiseEvent NavigatorButtonClicked(Me, lNavigatorEventArgs)
             ElseIf e.Button.ButtonType = NavigatorButtonType.Append Then
                 SetRecordCounter()
-                zoomEventArgs2.ButtonType = Utils.afDataNavigator.ButtonType.Append
-                RaiseEvent NavigatorButtonClick(Me, zoomEventArgs2)
+                lNavigatorEventArgs.ButtonType = Utils.afDataNavigator.ButtonType.Append
+                RaiseEvent NavigatorButtonClick(Me, lNavigatorEventArgs)
                 ' For Append, a subscriber setting Handled stops the navigator from adding the
                 ' row.
-                e.Handled = zoomEventArgs2.Handled
-                RaiseEvent NavigatorButtonClicked(Me, zoomEventArgs2)
+                e.Handled = lNavigatorEventArgs.Handled
+                RaiseEvent NavigatorButtonClicked(Me, lNavigatorEventArgs)
             ElseIf e.Button.ButtonType = NavigatorButtonType.EndEdit Then
-                zoomEventArgs2.ButtonType = Utils.afDataNavigator.ButtonType.EndEdit
-                RaiseEvent NavigatorButtonClick(Me, zoomEventArgs2)
+                lNavigatorEventArgs.ButtonType = Utils.afDataNavigator.ButtonType.EndEdit
+                RaiseEvent NavigatorButtonClick(Me, lNavigatorEventArgs)
                 ' The navigator's own EndEdit is always suppressed. An afDataForm saves through
                 ' SaveCurrentRecord, a plain afForm only ends the edit, and any other parent does
                 ' nothing.
                 e.Handled = True
-                If Not zoomEventArgs2.Handled Then
+                If Not lNavigatorEventArgs.Handled Then
                     If TypeOf Me.ParentForm Is Forms.afDataForm Then
                         CType(Me.ParentForm, Forms.afDataForm).SaveCurrentRecord()
                     ElseIf TypeOf Me.ParentForm Is Forms.afForm Then
@@ -323,7 +323,7 @@ Public Class afDataNavigatorControl
 
                 End If
                 SetRecordCounter()
-                RaiseEvent NavigatorButtonClicked(Me, zoomEventArgs2)
+                RaiseEvent NavigatorButtonClicked(Me, lNavigatorEventArgs)
             ElseIf e.Button.ButtonType = NavigatorButtonType.Next Then
                 ' Takes a snapshot of the current row's values and position before the navigator
                 ' moves on. NavigatorException writes this snapshot back when the user declines to
@@ -645,16 +645,16 @@ Public Class afDataNavigatorControl
                 ' single LIKE on the whole text. Single quotes are doubled in every term.
                 If InStr(cSearch.Text, " ") > 0 Or InStr(cSearch.Text, "+") > 0 Then
                     Dim searchTerms As New System.Collections.Specialized.StringCollection
-                    Dim isAggreg As Boolean = False
+                    Dim isInsideQuotes As Boolean = False
                     Dim i As Integer = 1
                     Dim k As Integer = 1
                     Dim dx As Boolean = True
                     Dim ch As Char
                     For Each ch In cSearch.Text
                         If ch = """" Then
-                            isAggreg = Not isAggreg
+                            isInsideQuotes = Not isInsideQuotes
                         End If
-                        If isAggreg = False And (ch = " " Or ch = "+") Then
+                        If isInsideQuotes = False And (ch = " " Or ch = "+") Then
                             searchTerms.Add(Trim(Mid(cSearch.Text, k, i - k)))
                             dx = True
                             k = i + 1
@@ -725,16 +725,16 @@ Public Class afDataNavigatorControl
 
     Private Sub cRemoveFilter_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cRemoveFilter.Click
         DataSource.EndEdit()
-        Dim zoomEventArgs2 As New Utils.afDataNavigator.DataNavigatorEventArgs()
-        zoomEventArgs2.ButtonType = Utils.afDataNavigator.ButtonType.RemoveFilter
-        RaiseEvent NavigatorButtonClick(Me, zoomEventArgs2)
+        Dim lNavigatorEventArgs As New Utils.afDataNavigator.DataNavigatorEventArgs()
+        lNavigatorEventArgs.ButtonType = Utils.afDataNavigator.ButtonType.RemoveFilter
+        RaiseEvent NavigatorButtonClick(Me, lNavigatorEventArgs)
 
         ' DBNull clears the box so its NullValuePrompt shows again.
         cSearch.EditValue = DBNull.Value
         ' Subscribers' Handled is not checked here; the filter is always removed.
         SetNewFilter(Nothing, Nothing, True, True)
         cDataNavigator.Focus()
-        RaiseEvent NavigatorButtonClicked(Me, zoomEventArgs2)
+        RaiseEvent NavigatorButtonClicked(Me, lNavigatorEventArgs)
 
     End Sub
 

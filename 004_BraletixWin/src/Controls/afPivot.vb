@@ -35,8 +35,7 @@ Namespace Controls
         ''' </summary>
         Private Sub afPivot_ShowMenu(ByVal sender As Object, ByVal e As PivotGridMenuEventArgs) Handles MyBase.ShowMenu
             Dim mi As DXMenuItem
-            Dim mips As DXSubMenuItem
-            Dim mipp As DXMenuItem
+            Dim miExport As DXSubMenuItem
 
 
             Dim dxm As DXPopupMenu = e.Menu
@@ -58,45 +57,44 @@ Namespace Controls
             dxm.Items.Add(miRestoreLayout)
 
 
-            mips = New DXSubMenuItem
-            mips.BeginGroup = True
-            mips.Caption = VelrevanLocalizer.Active.GetLocalizedString(VelrevanString.afGrid_Export)
-            mips.Tag = "RestoreLayout"
+            miExport = New DXSubMenuItem
+            miExport.BeginGroup = True
+            miExport.Caption = VelrevanLocalizer.Active.GetLocalizedString(VelrevanString.afGrid_Export)
+            miExport.Tag = "RestoreLayout"
 
 
-            mipp = New DXMenuItem
-            mipp.Caption = VelrevanLocalizer.Active.GetLocalizedString(VelrevanString.afGrid_ExportPDF)
-            mipp.Tag = "ExportPDF"
-            AddHandler mipp.Click, AddressOf MenuItem_Click
-            mips.Items.Add(mipp)
+            mi = New DXMenuItem
+            mi.Caption = VelrevanLocalizer.Active.GetLocalizedString(VelrevanString.afGrid_ExportPDF)
+            mi.Tag = "ExportPDF"
+            AddHandler mi.Click, AddressOf MenuItem_Click
+            miExport.Items.Add(mi)
 
             mi = New DXMenuItem
             mi.Caption = VelrevanLocalizer.Active.GetLocalizedString(VelrevanString.afGrid_ExportHTML)
             mi.Tag = "ExportHTML"
             AddHandler mi.Click, AddressOf MenuItem_Click
-            mips.Items.Add(mi)
+            miExport.Items.Add(mi)
 
             mi = New DXMenuItem
             mi.Caption = VelrevanLocalizer.Active.GetLocalizedString(VelrevanString.afGrid_ExportMHT)
             mi.Tag = "ExportMHT"
             AddHandler mi.Click, AddressOf MenuItem_Click
-            mips.Items.Add(mi)
+            miExport.Items.Add(mi)
 
-            Dim mipxls As DXMenuItem
-            mipxls = New DXMenuItem
-            mipxls.Caption = VelrevanLocalizer.Active.GetLocalizedString(VelrevanString.afGrid_ExportXLS)
-            mipxls.Tag = "ExportXLS"
-            AddHandler mipxls.Click, AddressOf MenuItem_Click
-            mips.Items.Add(mipxls)
+            mi = New DXMenuItem
+            mi.Caption = VelrevanLocalizer.Active.GetLocalizedString(VelrevanString.afGrid_ExportXLS)
+            mi.Tag = "ExportXLS"
+            AddHandler mi.Click, AddressOf MenuItem_Click
+            miExport.Items.Add(mi)
 
 
-            mipp = New DXMenuItem
-            mipp.Caption = VelrevanLocalizer.Active.GetLocalizedString(VelrevanString.afGrid_ExportTXT)
-            mipp.Tag = "ExportTXT"
-            AddHandler mipp.Click, AddressOf MenuItem_Click
-            mips.Items.Add(mipp)
+            mi = New DXMenuItem
+            mi.Caption = VelrevanLocalizer.Active.GetLocalizedString(VelrevanString.afGrid_ExportTXT)
+            mi.Tag = "ExportTXT"
+            AddHandler mi.Click, AddressOf MenuItem_Click
+            miExport.Items.Add(mi)
 
-            dxm.Items.Add(mips)
+            dxm.Items.Add(miExport)
 
         End Sub
 
@@ -286,60 +284,59 @@ Namespace Controls
                     Next actualRow
                 Else
 
-                    Dim rowList As New List(Of Integer)()
-                    Dim columnsList As New List(Of Integer)()
-                    ' rowList collects the distinct X values (cell columns) and columnsList the
-                    ' distinct Y values (cell rows), in the order they are first met.
+                    Dim selectedColumns As New List(Of Integer)()
+                    Dim selectedRows As New List(Of Integer)()
+                    ' selectedColumns collects the distinct X values (cell columns) and selectedRows
+                    ' the distinct Y values (cell rows), in the order they are first met.
                     For i As Integer = 0 To isc.Count - 1 Step 1
-                        Dim rowIndex As Integer = isc(i).X
-                        If rowList.Count = 0 Then
-                            rowList.Add(rowIndex)
+                        Dim cellColumn As Integer = isc(i).X
+                        If selectedColumns.Count = 0 Then
+                            selectedColumns.Add(cellColumn)
                         Else
                             Dim contains As Boolean = False
-                            For Each item As Integer In rowList
-                                If item = rowIndex Then
+                            For Each item As Integer In selectedColumns
+                                If item = cellColumn Then
                                     contains = True
                                     Exit For
                                 End If
                             Next
-                            If Not contains Then rowList.Add(rowIndex)
+                            If Not contains Then selectedColumns.Add(cellColumn)
                         End If
 
-                        Dim columnIndex As Integer = isc(i).Y
-                        If columnsList.Count = 0 Then
-                            columnsList.Add(columnIndex)
+                        Dim cellRow As Integer = isc(i).Y
+                        If selectedRows.Count = 0 Then
+                            selectedRows.Add(cellRow)
                         Else
                             Dim contains As Boolean = False
-                            For Each item As Integer In columnsList
-                                If item = columnIndex Then
+                            For Each item As Integer In selectedRows
+                                If item = cellRow Then
                                     contains = True
                                     Exit For
                                 End If
                             Next
-                            If Not contains Then columnsList.Add(columnIndex)
+                            If Not contains Then selectedRows.Add(cellRow)
                         End If
                     Next i
 
                     Dim maxColumnsCount As Integer = 0
                     Dim maxRowsCount As Integer = 0
-                    Dim columnsIndexes As Integer() = columnsList.ToArray()
-                    Dim rowsIndexes As Integer() = rowList.ToArray()
+                    Dim rowOrder As Integer() = selectedRows.ToArray()
+                    Dim columnOrder As Integer() = selectedColumns.ToArray()
 
                     If OptionsBehavior.CopyToClipboardWithFieldValues Then
 
-                        ' columnsIndexes holds rows here, so this measures the row-heading width
-                        ' over the selected rows.
-                        For r As Integer = 0 To columnsIndexes.Length - 1 Step 1
+                        ' This measures the row-heading width over the selected rows.
+                        For r As Integer = 0 To rowOrder.Length - 1 Step 1
 
-                            If maxRowsCount < Cells.GetCellInfo(0, columnsIndexes(r)).GetRowFields().Length Then
-                                maxRowsCount = Cells.GetCellInfo(0, columnsIndexes(r)).GetRowFields().Length
+                            If maxRowsCount < Cells.GetCellInfo(0, rowOrder(r)).GetRowFields().Length Then
+                                maxRowsCount = Cells.GetCellInfo(0, rowOrder(r)).GetRowFields().Length
                             End If
                         Next r
 
 
-                        For r As Integer = 0 To rowsIndexes.Length - 1 Step 1
-                            If maxColumnsCount < Cells.GetCellInfo(rowsIndexes(r), 0).GetColumnFields().Length Then
-                                maxColumnsCount = Cells.GetCellInfo(rowsIndexes(r), 0).GetColumnFields().Length
+                        For r As Integer = 0 To columnOrder.Length - 1 Step 1
+                            If maxColumnsCount < Cells.GetCellInfo(columnOrder(r), 0).GetColumnFields().Length Then
+                                maxColumnsCount = Cells.GetCellInfo(columnOrder(r), 0).GetColumnFields().Length
                             End If
                         Next r
                         For c As Integer = 0 To maxColumnsCount - 1 Step 1
@@ -350,16 +347,16 @@ Namespace Controls
                             Next i_r
                             ' The indexes are sorted only on this path. Without field values, or
                             ' with no column fields, the copy follows selection order instead.
-                            Array.Sort(rowsIndexes)
-                            Array.Sort(columnsIndexes)
-                            For hj As Integer = 0 To rowsIndexes.Length - 1 Step 1
+                            Array.Sort(columnOrder)
+                            Array.Sort(rowOrder)
+                            For hj As Integer = 0 To columnOrder.Length - 1 Step 1
 
-                                Dim colArray As PivotGridField() = Cells.GetCellInfo(rowsIndexes(hj), 0).GetColumnFields()
-                                If c < Cells.GetCellInfo(rowsIndexes(hj), 0).GetColumnFields().Length - 1 Then
-                                    Row.Add(GetFieldValue(Cells.GetCellInfo(rowsIndexes(hj), 0).GetColumnFields()(c), rowsIndexes(hj)))
+                                Dim colArray As PivotGridField() = Cells.GetCellInfo(columnOrder(hj), 0).GetColumnFields()
+                                If c < Cells.GetCellInfo(columnOrder(hj), 0).GetColumnFields().Length - 1 Then
+                                    Row.Add(GetFieldValue(Cells.GetCellInfo(columnOrder(hj), 0).GetColumnFields()(c), columnOrder(hj)))
 
                                 ElseIf colArray.Length > 0 Then
-                                    Row.Add(GetFieldValue(Cells.GetCellInfo(rowsIndexes(hj), 0).GetColumnFields()(Cells.GetCellInfo(rowsIndexes(hj), 0).GetColumnFields().Length - 1), rowsIndexes(hj)))
+                                    Row.Add(GetFieldValue(Cells.GetCellInfo(columnOrder(hj), 0).GetColumnFields()(Cells.GetCellInfo(columnOrder(hj), 0).GetColumnFields().Length - 1), columnOrder(hj)))
                                 Else
                                     Row.Add(Nothing)
                                 End If
@@ -370,16 +367,16 @@ Namespace Controls
                             End If
                         Next c
                     End If
-                    For r As Integer = 0 To columnsIndexes.Length - 1 Step 1
+                    For r As Integer = 0 To rowOrder.Length - 1 Step 1
 
                         Row.Clear()
                         If OptionsBehavior.CopyToClipboardWithFieldValues Then
                             For rj As Integer = 0 To maxRowsCount - 1 Step 1
-                                Dim rowArray As PivotGridField() = Cells.GetCellInfo(0, columnsIndexes(r)).GetRowFields()
-                                If rj < Cells.GetCellInfo(0, columnsIndexes(r)).GetRowFields().Length - 1 Then
-                                    Row.Add(GetFieldValue(Cells.GetCellInfo(0, columnsIndexes(r)).GetRowFields()(rj), columnsIndexes(r)))
+                                Dim rowArray As PivotGridField() = Cells.GetCellInfo(0, rowOrder(r)).GetRowFields()
+                                If rj < Cells.GetCellInfo(0, rowOrder(r)).GetRowFields().Length - 1 Then
+                                    Row.Add(GetFieldValue(Cells.GetCellInfo(0, rowOrder(r)).GetRowFields()(rj), rowOrder(r)))
                                 ElseIf rowArray.Length > 0 Then
-                                    Row.Add(GetFieldValue(Cells.GetCellInfo(0, columnsIndexes(r)).GetRowFields()(Cells.GetCellInfo(0, columnsIndexes(r)).GetRowFields().Length - 1), columnsIndexes(r)))
+                                    Row.Add(GetFieldValue(Cells.GetCellInfo(0, rowOrder(r)).GetRowFields()(Cells.GetCellInfo(0, rowOrder(r)).GetRowFields().Length - 1), rowOrder(r)))
                                 Else
                                     Row.Add(Nothing)
                                 End If
@@ -390,9 +387,9 @@ Namespace Controls
                         ' Output covers every pairing of the selected columns and rows, and
                         ' pairings that were not selected become empty cells. For example,
                         ' selecting (1,1) and (3,2) yields a 2 by 2 block with two blanks.
-                        For Each hj As Integer In rowsIndexes
+                        For Each hj As Integer In columnOrder
 
-                            Dim cellPoint As New Point(hj, columnsIndexes(r))
+                            Dim cellPoint As New Point(hj, rowOrder(r))
                             For jc As Integer = 0 To isc.Count - 1 Step 1
                                 If isc(jc).Equals(cellPoint) Then
                                     foundItem = True
@@ -400,7 +397,7 @@ Namespace Controls
                                 End If
                             Next jc
                             If foundItem Then
-                                Row.Add(Cells.GetCellInfo(hj, columnsIndexes(r)).DisplayText)
+                                Row.Add(Cells.GetCellInfo(hj, rowOrder(r)).DisplayText)
                                 ' Reset so the next column is tested on its own.
                                 foundItem = False
                             Else

@@ -859,18 +859,18 @@ Namespace Common.Mail
             vEnteredText = vEnteredText.TrimEnd(vCharArray)
             vEnteredText = vEnteredText.Replace(";", ",")
 
-            Dim vStartChar As Boolean = False
+            Dim vIsInsideQuotes As Boolean = False
 
             For n As Integer = 0 To vEnteredText.Length - 1
 
                 Dim c As String = vEnteredText.Substring(n, 1)
 
                 If c = Chr(34) Then
-                    vStartChar = Not vStartChar
+                    vIsInsideQuotes = Not vIsInsideQuotes
                 Else
 
                     If c = "," Then
-                        If vStartChar = False Then
+                        If vIsInsideQuotes = False Then
                             ' The Mid statement replaces exactly one character here, because the
                             ' replacement is one character long.
                             Mid(vEnteredText, n + 1, Integer.MaxValue) = ";"

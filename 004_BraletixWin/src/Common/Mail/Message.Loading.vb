@@ -15,12 +15,12 @@ Namespace Common.Mail
         ''' </summary>
         ''' -----------------------------------------------------------------------------
         Private Sub LoadData()
-            Dim aFEH As afProcedureCall = New afProcedureCall("sstp_Mail_Messages_GetMessageContent")
-            aFEH.Parameters.Add("MessageRef", gMessageRef)
+            Dim aContentCall As afProcedureCall = New afProcedureCall("sstp_Mail_Messages_GetMessageContent")
+            aContentCall.Parameters.Add("MessageRef", gMessageRef)
             ' IsFile is true only in ForwardFile mode, where the same reference is kept below as
             ' gForwardFileRef rather than as a message.
-            aFEH.Parameters.Add("IsFile", gMailMessageModes = MailMessageModes.ForwardFile)
-            Dim aTable As DataTable = afAccessLayer.ExecProcedure(aFEH).Tables(0)
+            aContentCall.Parameters.Add("IsFile", gMailMessageModes = MailMessageModes.ForwardFile)
+            Dim aTable As DataTable = afAccessLayer.ExecProcedure(aContentCall).Tables(0)
             ' The procedure must return at least one row; an empty result throws here before any
             ' field is set.
             Dim aDataRow As DataRow = aTable.Rows(0)
@@ -28,9 +28,9 @@ Namespace Common.Mail
             ' In ForwardFile mode no recipients are fetched, so gToRows, gCcRows and gBccRows keep
             ' whatever they held before.
             If gMailMessageModes <> MailMessageModes.ForwardFile Then
-                Dim aFEH1 As New afProcedureCall("sstp_Mail_Messages_GetMessageRecipients")
-                aFEH1.Parameters.Add("MessageRef", gMessageRef)
-                Dim aTable1 As DataTable = afAccessLayer.ExecProcedure(aFEH1).Tables(0)
+                Dim aRecipientsCall As New afProcedureCall("sstp_Mail_Messages_GetMessageRecipients")
+                aRecipientsCall.Parameters.Add("MessageRef", gMessageRef)
+                Dim aTable1 As DataTable = afAccessLayer.ExecProcedure(aRecipientsCall).Tables(0)
 
                 ' Select returns an empty array when no row matches, and rows whose Type is none
                 ' of To, Cc or Bcc land in no list.

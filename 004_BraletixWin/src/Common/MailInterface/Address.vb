@@ -119,15 +119,15 @@ Public Class Address
     Private Sub cValue_EditValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cValue.EditValueChanged
         If cValue.Properties.ReadOnly Then cValue.BackColor = cText.BackColor : Exit Sub
         Dim EMailAddressCollection As String()
-        Dim IsInCorrect As Boolean
+        Dim IsCorrect As Boolean
         Dim AddressCell As String = Nothing
 
         EMailAddressCollection = FormatFilter((cValue.Text)).Split(";")
-        IsInCorrect = True
+        IsCorrect = True
         For Each AddressCell In EMailAddressCollection
             ' The flag stays True only when every piece matches or the box is empty. The pattern
             ' is not anchored, so any piece containing an address counts as valid.
-            If IsValidAddress(AddressCell) = False And cValue.Text <> "" Then IsInCorrect = False
+            If IsValidAddress(AddressCell) = False And cValue.Text <> "" Then IsCorrect = False
         Next
         ' After the loop AddressCell holds the last piece, the one after the final separator.
         ' Suggestions are raised only when it is over two characters and the text is not being set
@@ -138,7 +138,7 @@ Public Class Address
             RaiseEvent Intelisience_Not_Show()
         End If
 
-        If IsInCorrect = True Then
+        If IsCorrect = True Then
             cValue.BackColor = Color.White
         Else
             cValue.BackColor = Color.LightSalmon

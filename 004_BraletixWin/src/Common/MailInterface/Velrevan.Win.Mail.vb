@@ -242,19 +242,19 @@ Public Class MessageWindow : Inherits Braletix.Win.Forms.afForm
             'THIS CODE WILL MAKE AN ELEMENT'S CONTENT EDITABLE
 
 
-            Dim _System_Win_HtmlEditor As onlyconnect.IHTMLElement3 = CType(myWebBrowser.Document.Body.DomElement, onlyconnect.IHTMLElement3)
+            Dim vBody As onlyconnect.IHTMLElement3 = CType(myWebBrowser.Document.Body.DomElement, onlyconnect.IHTMLElement3)
 
             If Me.IsReadOnly Then
 
 
-                _System_Win_HtmlEditor.contentEditable = "false" 'Added Read Only style
+                vBody.contentEditable = "false" 'Added Read Only style
 
 
                 Me.cActions.Visible = False
             Else
 
 
-                _System_Win_HtmlEditor.contentEditable = "true" 'Remove Read only
+                vBody.contentEditable = "true" 'Remove Read only
 
 
                 Me.cActions.Visible = True

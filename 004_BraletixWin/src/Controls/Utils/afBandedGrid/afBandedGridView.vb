@@ -105,8 +105,7 @@ Namespace Controls.Utils.afBandedGrid
         Private Sub ActiveEditorShown(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.ShownEditor
             AddHandler ActiveEditor.MouseUp, AddressOf MyBase_MouseUp
             AddHandler ActiveEditor.MouseDown, AddressOf MyBase_MouseDown
-            Dim lvContextMenu As New ContextMenu
-            ActiveEditor.ContextMenu = lvContextMenu
+            ActiveEditor.ContextMenu = New ContextMenu
         End Sub
 
 
@@ -582,59 +581,31 @@ Namespace Controls.Utils.afBandedGrid
 
             Select Case pFunctionType
                 Case DevExpress.Data.Filtering.FunctionOperatorType.IsOutlookIntervalLaterThisYear
-                    Dim lvDateFilterLastYear As String = ""
-                    lvDateFilterLastYear = "(" + pFieldName + ">'" + Today.ToString("yyyyMMdd").Replace("%", "").Replace("#", "") + "' and " + pFieldName + "< '" + Today.AddYears(1).ToString("yyyy") + "0101')"
-                    Return lvDateFilterLastYear
+                    Return "(" + pFieldName + ">'" + Today.ToString("yyyyMMdd").Replace("%", "").Replace("#", "") + "' and " + pFieldName + "< '" + Today.AddYears(1).ToString("yyyy") + "0101')"
                 Case DevExpress.Data.Filtering.FunctionOperatorType.IsOutlookIntervalEarlierThisYear
-                    Dim lvDateFilterThisYear As String = ""
-                    lvDateFilterThisYear = "(" + pFieldName + ">='" + Today.ToString("yyyy").Replace("%", "").Replace("#", "") + "0101' and " + pFieldName + "< '" + Today.ToString("yyyyMMdd").Replace("%", "").Replace("#", "") + "')"
-
-                    Return lvDateFilterThisYear
+                    Return "(" + pFieldName + ">='" + Today.ToString("yyyy").Replace("%", "").Replace("#", "") + "0101' and " + pFieldName + "< '" + Today.ToString("yyyyMMdd").Replace("%", "").Replace("#", "") + "')"
                 Case DevExpress.Data.Filtering.FunctionOperatorType.IsOutlookIntervalBeyondThisYear
-                    Dim lvDateFilterNextYear As String = ""
-                    lvDateFilterNextYear = pFieldName + ">='" + Today.AddYears(1).ToString("yyyy").Replace("%", "").Replace("#", "") + "0101'"
-                    Return lvDateFilterNextYear
+                    Return pFieldName + ">='" + Today.AddYears(1).ToString("yyyy").Replace("%", "").Replace("#", "") + "0101'"
                 Case DevExpress.Data.Filtering.FunctionOperatorType.IsOutlookIntervalEarlierThisMonth
-                    Dim lvDateFilterLastMonth As String = ""
-                    lvDateFilterLastMonth = "(" + pFieldName + ">='" + Today.ToString("yyyyMM").Replace("%", "").Replace("#", "") + "01' and " + pFieldName + "<'" + Today.ToString("yyyyMMdd").Replace("%", "").Replace("#", "") + "')"
-                    Return lvDateFilterLastMonth
+                    Return "(" + pFieldName + ">='" + Today.ToString("yyyyMM").Replace("%", "").Replace("#", "") + "01' and " + pFieldName + "<'" + Today.ToString("yyyyMMdd").Replace("%", "").Replace("#", "") + "')"
                 Case DevExpress.Data.Filtering.FunctionOperatorType.IsOutlookIntervalEarlierThisWeek
-                    Dim lvDateFilterLastWeek As String = ""
-                    lvDateFilterLastWeek = "(" + pFieldName + ">='" + Today.AddDays(1).AddDays(0 - (Integer.Parse(Today.DayOfWeek))).ToString("yyyyMMdd").Replace("%", "").Replace("#", "") + "' and " + pFieldName + "<'" + Today.ToString("yyyyMMdd").Replace("%", "").Replace("#", "") + "')"
-                    Return lvDateFilterLastWeek
+                    Return "(" + pFieldName + ">='" + Today.AddDays(1).AddDays(0 - (Integer.Parse(Today.DayOfWeek))).ToString("yyyyMMdd").Replace("%", "").Replace("#", "") + "' and " + pFieldName + "<'" + Today.ToString("yyyyMMdd").Replace("%", "").Replace("#", "") + "')"
                 Case DevExpress.Data.Filtering.FunctionOperatorType.IsOutlookIntervalYesterday
-                    Dim lvDateFilterLastDays As String = ""
-                    lvDateFilterLastDays = "(" + pFieldName + ">='" + Today.AddDays(-1).ToString("yyyyMMdd").Replace("%", "").Replace("#", "") + "' and " + pFieldName + "<'" + Today.ToString("yyyyMMdd").Replace("%", "").Replace("#", "") + "')"
-                    Return lvDateFilterLastDays
+                    Return "(" + pFieldName + ">='" + Today.AddDays(-1).ToString("yyyyMMdd").Replace("%", "").Replace("#", "") + "' and " + pFieldName + "<'" + Today.ToString("yyyyMMdd").Replace("%", "").Replace("#", "") + "')"
                 Case DevExpress.Data.Filtering.FunctionOperatorType.IsOutlookIntervalLastWeek
-                    Dim lvDateFilterThisWeek As String = ""
-                    lvDateFilterThisWeek = "(" + pFieldName + ">='" + Today.AddDays(-6).AddDays(0 - (Integer.Parse(Today.DayOfWeek))).ToString("yyyyMMdd").Replace("%", "").Replace("#", "") + "' and " + pFieldName + "<'" + Today.AddDays(1).AddDays(0 - (Integer.Parse(Today.DayOfWeek))).ToString("yyyyMMdd").Replace("%", "").Replace("#", "") + "')"
-
-                    Return lvDateFilterThisWeek
+                    Return "(" + pFieldName + ">='" + Today.AddDays(-6).AddDays(0 - (Integer.Parse(Today.DayOfWeek))).ToString("yyyyMMdd").Replace("%", "").Replace("#", "") + "' and " + pFieldName + "<'" + Today.AddDays(1).AddDays(0 - (Integer.Parse(Today.DayOfWeek))).ToString("yyyyMMdd").Replace("%", "").Replace("#", "") + "')"
                 Case DevExpress.Data.Filtering.FunctionOperatorType.IsOutlookIntervalLaterThisMonth
-                    Dim lvDateFilterThisMonth As String = ""
-                    lvDateFilterThisMonth = "(" + pFieldName + ">'" + Today.ToString("yyyyMMdd").Replace("%", "").Replace("#", "") + "' and " + pFieldName + "<'" + Today.AddMonths(1).ToString("yyyyMM").Replace("%", "").Replace("#", "") + "01')"
-                    Return lvDateFilterThisMonth
+                    Return "(" + pFieldName + ">'" + Today.ToString("yyyyMMdd").Replace("%", "").Replace("#", "") + "' and " + pFieldName + "<'" + Today.AddMonths(1).ToString("yyyyMM").Replace("%", "").Replace("#", "") + "01')"
                 Case DevExpress.Data.Filtering.FunctionOperatorType.IsOutlookIntervalLaterThisWeek
-                    Dim lvDateFilterNextWeek As String = ""
-                    lvDateFilterNextWeek = "(" + pFieldName + ">'" + Today.ToString("yyyyMMdd").Replace("%", "").Replace("#", "") + "' and " + pFieldName + "<'" + Today.AddDays(8).AddDays(0 - (Integer.Parse(Today.DayOfWeek))).ToString("yyyyMMdd").Replace("%", "").Replace("#", "") + "')"
-                    Return lvDateFilterNextWeek
+                    Return "(" + pFieldName + ">'" + Today.ToString("yyyyMMdd").Replace("%", "").Replace("#", "") + "' and " + pFieldName + "<'" + Today.AddDays(8).AddDays(0 - (Integer.Parse(Today.DayOfWeek))).ToString("yyyyMMdd").Replace("%", "").Replace("#", "") + "')"
                 Case DevExpress.Data.Filtering.FunctionOperatorType.IsOutlookIntervalNextWeek
-                    Dim lvDateFilterNextWeek As String = ""
-                    lvDateFilterNextWeek = "(" + pFieldName + ">='" + Today.AddDays(8).AddDays(0 - (Integer.Parse(Today.DayOfWeek))).ToString("yyyyMMdd").Replace("%", "").Replace("#", "") + "' and " + pFieldName + "<'" + Today.AddDays(15).AddDays(0 - (Integer.Parse(Today.DayOfWeek))).ToString("yyyyMMdd").Replace("%", "").Replace("#", "") + "')"
-                    Return lvDateFilterNextWeek
+                    Return "(" + pFieldName + ">='" + Today.AddDays(8).AddDays(0 - (Integer.Parse(Today.DayOfWeek))).ToString("yyyyMMdd").Replace("%", "").Replace("#", "") + "' and " + pFieldName + "<'" + Today.AddDays(15).AddDays(0 - (Integer.Parse(Today.DayOfWeek))).ToString("yyyyMMdd").Replace("%", "").Replace("#", "") + "')"
                 Case DevExpress.Data.Filtering.FunctionOperatorType.IsOutlookIntervalPriorThisYear
-                    Dim lvDateFilterAbsoluteEquals As String = ""
-                    lvDateFilterAbsoluteEquals = pFieldName + "<'" + Today.ToString("yyyy").Replace("%", "").Replace("#", "") + "0101'"
-                    Return lvDateFilterAbsoluteEquals
+                    Return pFieldName + "<'" + Today.ToString("yyyy").Replace("%", "").Replace("#", "") + "0101'"
                 Case DevExpress.Data.Filtering.FunctionOperatorType.IsOutlookIntervalToday
-                    Dim lvDateFilterNextDays As String = ""
-                    lvDateFilterNextDays = "(" + pFieldName + ">='" + Today.ToString("yyyyMMdd").Replace("%", "").Replace("#", "") + "' and " + pFieldName + "<'" + Today.AddDays(1).ToString("yyyyMMdd").Replace("%", "").Replace("#", "") + "')"
-                    Return lvDateFilterNextDays
+                    Return "(" + pFieldName + ">='" + Today.ToString("yyyyMMdd").Replace("%", "").Replace("#", "") + "' and " + pFieldName + "<'" + Today.AddDays(1).ToString("yyyyMMdd").Replace("%", "").Replace("#", "") + "')"
                 Case DevExpress.Data.Filtering.FunctionOperatorType.IsOutlookIntervalTomorrow
-                    Dim lvDateFilterTomorrow As String = ""
-                    lvDateFilterTomorrow = "(" + pFieldName + ">='" + Today.AddDays(1).ToString("yyyyMMdd").Replace("%", "").Replace("#", "") + "' and " + pFieldName + "<'" + Today.AddDays(2).ToString("yyyyMMdd").Replace("%", "").Replace("#", "") + "')"
-                    Return lvDateFilterTomorrow
+                    Return "(" + pFieldName + ">='" + Today.AddDays(1).ToString("yyyyMMdd").Replace("%", "").Replace("#", "") + "' and " + pFieldName + "<'" + Today.AddDays(2).ToString("yyyyMMdd").Replace("%", "").Replace("#", "") + "')"
                 Case Else
                     Throw New NotSupportedException(pFunctionType.ToString)
             End Select

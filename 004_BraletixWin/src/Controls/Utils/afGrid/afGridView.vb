@@ -922,42 +922,42 @@ Namespace Controls.Utils.afGrid
                     End If
                 End If
 
-                Dim item9 As New DXSubMenuItem
-                item9.BeginGroup = True
-                item9.Caption = VelrevanLocalizer.Active.GetLocalizedString(VelrevanString.afGrid_Export)
-                item9.Tag = "RestoreLayout"
+                Dim itemExport As New DXSubMenuItem
+                itemExport.BeginGroup = True
+                itemExport.Caption = VelrevanLocalizer.Active.GetLocalizedString(VelrevanString.afGrid_Export)
+                itemExport.Tag = "RestoreLayout"
 
-                Dim item999 As New DXMenuItem
-                item999.Caption = VelrevanLocalizer.Active.GetLocalizedString(VelrevanString.afGrid_ExportPDF)
-                item999.Tag = "ExportPDF"
-                AddHandler item999.Click, AddressOf MenuItem_Click
-                item9.Items.Add(item999)
+                Dim itemExportPDF As New DXMenuItem
+                itemExportPDF.Caption = VelrevanLocalizer.Active.GetLocalizedString(VelrevanString.afGrid_ExportPDF)
+                itemExportPDF.Tag = "ExportPDF"
+                AddHandler itemExportPDF.Click, AddressOf MenuItem_Click
+                itemExport.Items.Add(itemExportPDF)
 
-                Dim Item99 As New DXMenuItem
-                Item99.Caption = VelrevanLocalizer.Active.GetLocalizedString(VelrevanString.afGrid_ExportHTML)
-                Item99.Tag = "ExportHTML"
-                AddHandler Item99.Click, AddressOf MenuItem_Click
-                item9.Items.Add(Item99)
+                Dim itemExportHTML As New DXMenuItem
+                itemExportHTML.Caption = VelrevanLocalizer.Active.GetLocalizedString(VelrevanString.afGrid_ExportHTML)
+                itemExportHTML.Tag = "ExportHTML"
+                AddHandler itemExportHTML.Click, AddressOf MenuItem_Click
+                itemExport.Items.Add(itemExportHTML)
 
-                Dim item992 As New DXMenuItem
-                item992.Caption = VelrevanLocalizer.Active.GetLocalizedString(VelrevanString.afGrid_ExportMHT)
-                item992.Tag = "ExportMHT"
-                AddHandler item992.Click, AddressOf MenuItem_Click
-                item9.Items.Add(item992)
+                Dim itemExportMHT As New DXMenuItem
+                itemExportMHT.Caption = VelrevanLocalizer.Active.GetLocalizedString(VelrevanString.afGrid_ExportMHT)
+                itemExportMHT.Tag = "ExportMHT"
+                AddHandler itemExportMHT.Click, AddressOf MenuItem_Click
+                itemExport.Items.Add(itemExportMHT)
 
-                Dim item66 As New DXMenuItem
-                item66.Caption = VelrevanLocalizer.Active.GetLocalizedString(VelrevanString.afGrid_ExportXLS)
-                item66.Tag = "ExportXLS"
-                AddHandler item66.Click, AddressOf MenuItem_Click
-                item9.Items.Add(item66)
+                Dim itemExportXLS As New DXMenuItem
+                itemExportXLS.Caption = VelrevanLocalizer.Active.GetLocalizedString(VelrevanString.afGrid_ExportXLS)
+                itemExportXLS.Tag = "ExportXLS"
+                AddHandler itemExportXLS.Click, AddressOf MenuItem_Click
+                itemExport.Items.Add(itemExportXLS)
 
-                Dim item6 As New DXMenuItem
-                item6.Caption = VelrevanLocalizer.Active.GetLocalizedString(VelrevanString.afGrid_ExportTXT)
-                item6.Tag = "ExportTXT"
-                AddHandler item6.Click, AddressOf MenuItem_Click
-                item9.Items.Add(item6)
+                Dim itemExportTXT As New DXMenuItem
+                itemExportTXT.Caption = VelrevanLocalizer.Active.GetLocalizedString(VelrevanString.afGrid_ExportTXT)
+                itemExportTXT.Tag = "ExportTXT"
+                AddHandler itemExportTXT.Click, AddressOf MenuItem_Click
+                itemExport.Items.Add(itemExportTXT)
 
-                Menu.Items.Add(item9)
+                Menu.Items.Add(itemExport)
 
             End If
         End Sub
@@ -1253,8 +1253,7 @@ Namespace Controls.Utils.afGrid
             AddHandler Me.ActiveEditor.MouseUp, AddressOf MyBase_MouseUp
 
             AddHandler Me.ActiveEditor.MouseDown, AddressOf MyBase_MouseDown
-            Dim carctxmenu As New ContextMenu
-            Me.ActiveEditor.ContextMenu = carctxmenu
+            Me.ActiveEditor.ContextMenu = New ContextMenu
 
         End Sub
 #End Region
