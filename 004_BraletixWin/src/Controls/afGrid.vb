@@ -1490,13 +1490,11 @@ Namespace Controls
             Try
                 afGridBarManager.MaxItemId = 1
 
-                Dim obj As System.ComponentModel.ComponentResourceManager
                 Dim lCount As Integer
                 ' MainView must be a GridView; otherwise this conversion throws into the silent
                 ' handler.
                 Dim GridView As GridView = MainView
 
-                obj = New System.ComponentModel.ComponentResourceManager(GetType(afGrid))
                 gImageList = New ImageList()
 
                 lCount = 0

@@ -150,21 +150,21 @@ Namespace Data.Utils
 
     Public Sub ShowFieldList()
       Dim dlg As New afDataObjectDesignerDlgFieldList(afDataObject)
-      Dim drsult As DialogResult = dlg.ShowDialog()
+      dlg.ShowDialog()
     End Sub
     Public Sub BuildSPCall()
       Dim dlg As New afDataObjectSPDesignerDlg
-      Dim drsult As DialogResult = dlg.ShowDialog()
+      dlg.ShowDialog()
     End Sub
 
     Public Sub BuildRecordSource()
       Dim dlg As New afDataObjectRSDesignerDlg
-      Dim drsult As DialogResult = dlg.ShowDialog()
+      dlg.ShowDialog()
     End Sub
 
     Public Sub ConfigureFilterList()
       Dim dlg As New afConfigureFilterListDlg(afDataObject)
-      Dim drsult As DialogResult = dlg.ShowDialog()
+      dlg.ShowDialog()
     End Sub
 
     ''' <summary>

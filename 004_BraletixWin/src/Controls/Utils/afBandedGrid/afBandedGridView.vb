@@ -208,9 +208,7 @@ Namespace Controls.Utils.afBandedGrid
         End Function
 
         Protected Overrides Function CreateFilterPopup(ByVal column As GridColumn, ByVal ownerControl As Control, ByVal creator As Object) As ColumnFilterPopup
-            Dim pu As ColumnFilterPopup = MyBase.CreateFilterPopup(column, ownerControl, creator)
-
-            Return pu
+            Return MyBase.CreateFilterPopup(column, ownerControl, creator)
         End Function
 
         Protected Overrides Function GetFilterPopupValues(ByVal column As GridColumn, ByVal showAll As Boolean) As Object()

@@ -217,9 +217,7 @@ Namespace Controls.Utils.afGrid
         End Function
 
         Protected Overrides Function CreateFilterPopup(ByVal column As GridColumn, ByVal ownerControl As System.Windows.Forms.Control, ByVal creator As Object) As ColumnFilterPopup
-            Dim fp As ColumnFilterPopup = MyBase.CreateFilterPopup(column, ownerControl, creator)
-
-            Return fp
+            Return MyBase.CreateFilterPopup(column, ownerControl, creator)
         End Function
 
         ''' <summary>

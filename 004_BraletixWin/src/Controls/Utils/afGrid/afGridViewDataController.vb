@@ -351,10 +351,9 @@ Namespace Controls.Utils.afGrid
             ElseIf TypeOf pFilterCriteria Is BinaryOperator Then
                 Dim rBinaryOperator As BinaryOperator = CType(pFilterCriteria, BinaryOperator)
                 If TypeOf rBinaryOperator.RightOperand Is FunctionOperator Then
-                    Dim rLocalBinaryOperator As BinaryOperator = rBinaryOperator
-                    Dim rOperandProperty As OperandProperty = CType(rLocalBinaryOperator.LeftOperand, OperandProperty)
-                    Dim rFunctionOperator As FunctionOperator = CType(rLocalBinaryOperator.RightOperand, FunctionOperator)
-                    Dim rBinaryOperatorType As BinaryOperatorType = rLocalBinaryOperator.OperatorType
+                    Dim rOperandProperty As OperandProperty = CType(rBinaryOperator.LeftOperand, OperandProperty)
+                    Dim rFunctionOperator As FunctionOperator = CType(rBinaryOperator.RightOperand, FunctionOperator)
+                    Dim rBinaryOperatorType As BinaryOperatorType = rBinaryOperator.OperatorType
                     ' This returns "" only when pDataSource is Nothing, because of the parameter's
                     ' declared type.
                     If Not TypeOf pDataSource Is afDataObject Then
@@ -365,10 +364,9 @@ Namespace Controls.Utils.afGrid
                         rQuery = GetBinaryFunctionFilter(rOperandProperty.PropertyName, rFunctionOperator.OperatorType, rBinaryOperatorType)
                     End If
                 Else
-                    Dim rLocalBinaryOperator As BinaryOperator = rBinaryOperator
-                    Dim rOperandProperty As OperandProperty = CType(rLocalBinaryOperator.LeftOperand, OperandProperty)
-                    Dim rOperandValue As OperandValue = CType(rLocalBinaryOperator.RightOperand, OperandValue)
-                    Dim rBinaryOperatorType As BinaryOperatorType = rLocalBinaryOperator.OperatorType
+                    Dim rOperandProperty As OperandProperty = CType(rBinaryOperator.LeftOperand, OperandProperty)
+                    Dim rOperandValue As OperandValue = CType(rBinaryOperator.RightOperand, OperandValue)
+                    Dim rBinaryOperatorType As BinaryOperatorType = rBinaryOperator.OperatorType
                     If Not TypeOf pDataSource Is afDataObject Then
                         Return ""
                     End If
@@ -415,10 +413,9 @@ Namespace Controls.Utils.afGrid
             ElseIf TypeOf pFilterCriteria Is FunctionOperator Then
                 ''Tratamiento de FunctionOperators
                 Dim rFunctionOperator As FunctionOperator = CType(pFilterCriteria, FunctionOperator)
-                Dim rffOp As FunctionOperator = rFunctionOperator
-                Dim rField As DataColumn = CType(pDataSource.DataSource.Columns(rffOp.Operands(0).ToString.Replace("[", "").Replace("]", "")), DataColumn)
+                Dim rField As DataColumn = CType(pDataSource.DataSource.Columns(rFunctionOperator.Operands(0).ToString.Replace("[", "").Replace("]", "")), DataColumn)
                 If Not rField Is Nothing AndAlso rField.DataType.ToString = "System.DateTime" Then
-                    rQuery &= "(" & GetDateFilter(rffOp.OperatorType, rffOp.Operands(0).ToString) & ")"
+                    rQuery &= "(" & GetDateFilter(rFunctionOperator.OperatorType, rFunctionOperator.Operands(0).ToString) & ")"
                 End If
             Else
                 rQuery = pFilterExpression
