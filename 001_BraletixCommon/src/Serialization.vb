@@ -14,15 +14,7 @@ Public Class Serialization
 	Public Shared Function SerializeObject(pObject As Object) As String
 
 		Using pStringWriter As New StringWriter
-			Dim posType = pObject.GetType()
-			Dim xs As XmlSerializer
-			SyncLock gHashTable
-				If Not gHashTable.ContainsKey(posType) Then
-					gHashTable.Add(posType, New XmlSerializer(posType, New Type() {GetType(String())}))
-				End If
-				xs = DirectCast(gHashTable(posType), XmlSerializer)
-			End SyncLock
-			xs.Serialize(pStringWriter, pObject)
+			GetSerializer(pObject.GetType()).Serialize(pStringWriter, pObject)
 
 			Return pStringWriter.ToString
 		End Using
@@ -31,17 +23,19 @@ Public Class Serialization
 
 	Public Shared Function DeSerializeObject(pSerializedString As String, pType As Type) As Object
 
-		Dim poSerializer As XmlSerializer
+		Dim poTextReader As New StringReader(pSerializedString)
+		Return GetSerializer(pType).Deserialize(poTextReader)
+
+	End Function
+
+	' A serializer made with extra types is not cached by the framework, so one is kept per type.
+	Private Shared Function GetSerializer(pType As Type) As XmlSerializer
 		SyncLock gHashTable
 			If Not gHashTable.ContainsKey(pType) Then
-				Dim xs = New XmlSerializer(pType, New Type() {GetType(String())})
-				gHashTable.Add(pType, xs)
+				gHashTable.Add(pType, New XmlSerializer(pType, New Type() {GetType(String())}))
 			End If
-			poSerializer = DirectCast(gHashTable(pType), XmlSerializer)
+			Return DirectCast(gHashTable(pType), XmlSerializer)
 		End SyncLock
-		Dim poTextReader As New StringReader(pSerializedString)
-		Return poSerializer.Deserialize(poTextReader)
-
 	End Function
 
 End Class
