@@ -49,6 +49,8 @@ Partial Public Class afFileHandler
     Dim gCheckInAfterReplace As Boolean
     Dim gPrimKey As String
     Dim gWatchedFiles As IDictionary(Of String, String)
+    ' Guards gWatchedFiles, which the polling thread replaces while other threads add and remove.
+    ReadOnly gWatchLock As New Object
     Dim gWatchedThroughEventFiles As IDictionary(Of String, String)
 
     Dim gCancelCheckOutAlwaysEnabled As Boolean
@@ -1255,21 +1257,19 @@ Partial Public Class afFileHandler
     ''' </summary>
     Private Sub FileClosedCheck()
         Dim vFailed As Dictionary(Of String, String)
+        Dim vReleased As Dictionary(Of String, String)
         Do
             Threading.Thread.Sleep(2000)
             vFailed = New Dictionary(Of String, String)
-            SyncLock gWatchedFiles
+            vReleased = New Dictionary(Of String, String)
+            SyncLock gWatchLock
                 For Each vKV As KeyValuePair(Of String, String) In gWatchedFiles
                     Try
 
                         ' Opened only to test the lock; the empty Using block releases it at once.
                         Using fs As System.IO.FileStream = IO.File.Open(vKV.Key, IO.FileMode.Open, IO.FileAccess.Write, IO.FileShare.None)
                         End Using
-                        If DevExpress.XtraEditors.XtraMessageBox.Show(String.Format(My.Resources.FH_FileCheckIn, IO.Path.GetFileName(vKV.Key)), My.Resources.G_Warning, MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.Yes Then
-                            ' The check-in runs through CheckInAfterClose, which moves it onto the
-                            ' UI thread.
-                            CheckInAfterClose(vKV.Key, vKV.Value)
-                        End If
+                        vReleased.Add(vKV.Key, vKV.Value)
                     Catch ex As Exception
                         vFailed.Add(vKV.Key, vKV.Value)
                     End Try
@@ -1279,6 +1279,15 @@ Partial Public Class afFileHandler
                 ' asked about once, whether the answer is Yes or No.
                 gWatchedFiles = vFailed
             End SyncLock
+            ' The user is asked after the lock is released, because the check-in's upload removes
+            ' the file from the map on the UI thread.
+            For Each vKV As KeyValuePair(Of String, String) In vReleased
+                If DevExpress.XtraEditors.XtraMessageBox.Show(String.Format(My.Resources.FH_FileCheckIn, IO.Path.GetFileName(vKV.Key)), My.Resources.G_Warning, MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.Yes Then
+                    ' The check-in runs through CheckInAfterClose, which moves it onto the
+                    ' UI thread.
+                    CheckInAfterClose(vKV.Key, vKV.Value)
+                End If
+            Next
         Loop While vFailed.Count <> 0
     End Sub
     Private Sub cOpenFileDialog_FileOk(ByVal sender As Object, ByVal e As ComponentModel.CancelEventArgs) Handles cOpenFileDialog.FileOk
@@ -1504,7 +1513,7 @@ Partial Public Class afFileHandler
 
                         Catch ex As Exception
                             vFileTransferDialog.Dispose()
-                            MsgBox("File " & gBoundSource(vRow)("FileName") & _
+                            MsgBox("File " & gBoundSource(gGridView.GetDataSourceRowIndex(vRow))("FileName") & _
                                         " is open by another program , please save file and close program which is using it.")
                             Exit Sub
                         End Try
@@ -1650,7 +1659,7 @@ Partial Public Class afFileHandler
             Exit Sub
         End If
         For Each vRow As Integer In pSelected
-            Dim vDRV As DataRowView = CType(gBoundSource(vRow), DataRowView)
+            Dim vDRV As DataRowView = CType(gBoundSource(gGridView.GetDataSourceRowIndex(vRow)), DataRowView)
             Dim vLastupdate As Date
             Try
                 vFileName = vDRV.Item("FileName").ToString
@@ -1929,7 +1938,7 @@ Partial Public Class afFileHandler
                     ' entry.
                     If gWatchedFiles Is Nothing OrElse gWatchedFiles.Count = 0 Then
                         gWatchedFiles = New Dictionary(Of String, String)()
-                        SyncLock gWatchedFiles
+                        SyncLock gWatchLock
                             If Not (gWatchedFiles.ContainsKey(pFilepath)) Then
                                 gWatchedFiles.Add(pFilepath, pPrimkey)
                             End If
@@ -1937,7 +1946,7 @@ Partial Public Class afFileHandler
                         Dim vThread As New System.Threading.Thread(AddressOf FileClosedCheck)
                         vThread.Start()
                     Else
-                        SyncLock (gWatchedFiles)
+                        SyncLock gWatchLock
                             If Not (gWatchedFiles.ContainsKey(pFilepath)) Then
                                 gWatchedFiles.Add(pFilepath, pPrimkey)
                             End If
@@ -1992,7 +2001,7 @@ Partial Public Class afFileHandler
                         If e.FileInfo.Watched Then
                             If gWatchedFiles Is Nothing OrElse gWatchedFiles.Count = 0 Then
                                 gWatchedFiles = New Dictionary(Of String, String)()
-                                SyncLock gWatchedFiles
+                                SyncLock gWatchLock
                                     If Not (gWatchedFiles.ContainsKey(e.FileInfo.Path)) Then
                                         gWatchedFiles.Add(e.FileInfo.Path, gPrimKey)
                                     End If
@@ -2000,7 +2009,7 @@ Partial Public Class afFileHandler
                                 Dim vThread As New System.Threading.Thread(AddressOf FileClosedCheck)
                                 vThread.Start()
                             Else
-                                SyncLock (gWatchedFiles)
+                                SyncLock gWatchLock
                                     If Not (gWatchedFiles.ContainsKey(e.FileInfo.Path)) Then
                                         gWatchedFiles.Add(e.FileInfo.Path, gPrimKey)
                                     End If
@@ -2116,7 +2125,7 @@ Partial Public Class afFileHandler
                 End If
             End If
         ElseIf vRows.Length > 0 Then
-            vFileName = CType(gBoundSource(vRows(0)), DataRowView).Item("FileName")
+            vFileName = CType(gBoundSource(gGridView.GetDataSourceRowIndex(vRows(0))), DataRowView).Item("FileName")
             cSaveFileDialog.AddExtension = True
             cSaveFileDialog.FileName = vFileName
             ' DefaultExt takes everything from the last dot onward.
@@ -2160,7 +2169,6 @@ Partial Public Class afFileHandler
 
         If Not gGridView Is Nothing Then
             Dim vCount As Integer
-            Dim vRowHandle As Integer
             Dim vSelRows As Integer() = gGridView.GetSelectedRows()
             Dim vMessage As String
             If vSelRows.Length > 1 Then
@@ -2176,12 +2184,12 @@ Partial Public Class afFileHandler
                     ' With nothing selected, confirming removes the first row.
                     gBoundSource.RemoveAt(0)
                 Else
-                    For Each vRowHandle In vSelRows
-                        ' Each removal shifts later rows up by one, so every handle is reduced by
-                        ' the number already removed. Example: selected handles 2 and 5 remove
-                        ' index 2, then index 4, which is the row first at 5. This holds only
-                        ' while the handles arrive in ascending order.
-                        gBoundSource.RemoveAt(vRowHandle - vCount)
+                    ' The handles are mapped to data-source indexes, which are removed in ascending
+                    ' order. Each removal shifts later rows up by one, so every index is reduced by
+                    ' the number already removed. Example: indexes 2 and 5 remove index 2, then
+                    ' index 4, which is the row first at 5.
+                    For Each vIndex As Integer In vSelRows.Select(Function(h) gGridView.GetDataSourceRowIndex(h)).OrderBy(Function(i) i)
+                        gBoundSource.RemoveAt(vIndex - vCount)
                         vCount += 1
                     Next
                 End If
@@ -2505,7 +2513,7 @@ Partial Public Class afFileHandler
         Dim vRow As Object
         Dim vFilename As String
         For Each i As Integer In pSelected
-            vRow = gBoundSource(i)
+            vRow = gBoundSource(gGridView.GetDataSourceRowIndex(i))
             vFilename = IO.Path.Combine(IO.Path.Combine(Me.DefaultPath, vRow("PrimKey").ToString), vRow("Filename").ToString)
             ' Removed from watching first, so no check-in prompt appears for a cancelled file.
             Me.RemoveFromWatch(vFilename)
@@ -2533,7 +2541,7 @@ Partial Public Class afFileHandler
 
     Private Sub RemoveFromWatch(ByVal pFilename As String)
         If gWatchedFiles IsNot Nothing Then
-            SyncLock gWatchedFiles
+            SyncLock gWatchLock
                 If gWatchedFiles.ContainsKey(pFilename) Then
                     gWatchedFiles.Remove(pFilename)
                 End If
