@@ -290,7 +290,29 @@ Public Class DataAccessTests
         Dim lStored = afAccessLayer.GetData(lRow).Rows(0)
         Assert.Equal(CLng(lData.Length), CLng(lStored("FileSize")))
         Assert.Equal(New CRC32().GetCrc32(lPath), CInt(lStored("CRC")))
+
+        ' A stream that gives fewer bytes than asked, as a network stream does, is read to its end.
+        lFiles.InsertFile(New ShortReadStream(lData), "filestore-test.bin", "stbv_Example_Files", lKey)
+        lBack.SetLength(0)
+        lFiles.GetFile(lBack, "stbv_Example_Files", lKey)
+        Assert.Equal(lData, lBack.ToArray())
+        ' A download replaces a longer file that is already there.
+        File.WriteAllBytes(lPath, New Byte(400 * 1024) {})
+        lFiles.GetFile(lPath, "stbv_Example_Files", lKey)
+        Assert.Equal(lData, File.ReadAllBytes(lPath))
         File.Delete(lPath)
     End Sub
+
+    Private Class ShortReadStream
+        Inherits MemoryStream
+
+        Public Sub New(ByVal pData As Byte())
+            MyBase.New(pData)
+        End Sub
+
+        Public Overrides Function Read(ByVal buffer() As Byte, ByVal offset As Integer, ByVal count As Integer) As Integer
+            Return MyBase.Read(buffer, offset, Math.Min(count, 1000))
+        End Function
+    End Class
 
 End Class

@@ -129,12 +129,12 @@ Namespace Data
 			i = fs.Read(buffer, 0, BufferSize)
 
 			intTicks = Environment.TickCount
-			fse.InsertFileData(fsd, buffer, i, (i < BufferSize))
+			fse.InsertFileData(fsd, buffer, i, (i = 0))
 
 			totalBytes += i
 			Try : RaiseEvent ProgressUpdated(totalBytes / fileSize * 100, String.Format(Localization.VelrevanLocalizer.Active.GetLocalizedString(Localization.VelrevanString.afFileStoreLayer_Sizeof), GetFormattedSize(totalBytes), GetFormattedSize(fileSize)), GetFormattedSize(BufferSize / ((Environment.TickCount - intTicks) / 1000)), DummyBool) : Catch : End Try
 
-		Loop While (i = BufferSize)
+		Loop While (i > 0)
 		If fileSize < BufferSize Then
 			Try : RaiseEvent ProgressUpdated(100, String.Format(Localization.VelrevanLocalizer.Active.GetLocalizedString(Localization.VelrevanString.afFileStoreLayer_Sizeof), GetFormattedSize(fileSize), GetFormattedSize(fileSize)), GetFormattedSize(fileSize / 1024 / ((Environment.TickCount - intTicks) / 1000)), DummyBool) : Catch : End Try
 		End If
@@ -172,7 +172,7 @@ Namespace Data
 			i = FileStream.Read(buffer, 0, BufferSize)
 
 			intTicks = Environment.TickCount
-			fse.InsertFileData(fsd, buffer, i, (i < BufferSize))
+			fse.InsertFileData(fsd, buffer, i, (i = 0))
 
 			totalBytes += i
 			Try
@@ -180,7 +180,7 @@ Namespace Data
 				If cancel Then Exit Sub
 			Catch
 			End Try
-		Loop While (i = BufferSize)
+		Loop While (i > 0)
 		If fileSize < BufferSize Then
 			Try
 				RaiseEvent ProgressUpdated(100, String.Format(Localization.VelrevanLocalizer.Active.GetLocalizedString(Localization.VelrevanString.afFileStoreLayer_Sizeof), GetFormattedSize(fileSize), GetFormattedSize(fileSize)), GetFormattedSize(fileSize / 1024 / ((Environment.TickCount - intTicks) / 1000)), cancel)
@@ -202,7 +202,7 @@ Namespace Data
 
 		EnsurePath(Path.GetDirectoryName(Filepath))
 
-		fs = File.OpenWrite(Filepath)
+		fs = File.Create(Filepath)
 		Try
 			GetFile(fs, Viewname, PrimKey, UserSession.ConnectionString, True)
 			fs.Close()
