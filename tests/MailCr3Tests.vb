@@ -60,6 +60,11 @@ Public Class MailCr3Tests
             lMessage.Body = "<p>Hello Ada</p>"
             lMessage.Show()
             Application.DoEvents()
+            ' A save refused for a wrong address keeps the stored message's reference for the next.
+            Member(Of DevExpress.XtraEditors.TextEdit)(lMessage, "cTo").EditValue = "ada.lind"
+            Member(Of BarButtonItem)(lMessage, "cSaveAsDraft").PerformClick()
+            Dim lFirstRef = lMessage.MessageRef
+            lBoxes.Clear()
             Member(Of DevExpress.XtraEditors.TextEdit)(lMessage, "cTo").EditValue = """Lind, Ada"" <ada.lind@example.com>"
             Member(Of DevExpress.XtraEditors.TextEdit)(lMessage, "cSubject").EditValue = "Report"
 
@@ -70,6 +75,7 @@ Public Class MailCr3Tests
                 Application.DoEvents()
                 Thread.Sleep(20)
             End While
+            Assert.Equal(lFirstRef, lMessage.MessageRef)
             Dim lWhere = "PrimKey = '" & lMessage.MessageRef & "'"
             Assert.Equal(Drafts, Rows("stbv_Mail_Messages", lWhere, "FolderRef").Rows(0)(0).ToString())
             Dim lFiles = Rows("stbv_Mail_MessagesFiles", "MessageRef = '" & lMessage.MessageRef & "'", "FileName", "FileSize")

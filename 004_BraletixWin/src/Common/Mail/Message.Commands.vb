@@ -144,6 +144,9 @@ Namespace Common.Mail
                 XtraMessageBox.Show(ex.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             End Try
+            ' The message is now stored under gMessageRef, so a save after a failed recipient
+            ' keeps that reference and replaces the recipients stored so far.
+            gDraft = True
 
             'Save recipients
             If Store_Recipients(RecipientType.MailTo) = False Then
