@@ -123,7 +123,7 @@ Namespace Controls.Utils.afBandedGrid
                 If CType(Me.DataSource, afDataObject).BeforeSaveRowValues IsNot Nothing Then
                     CType(Me.DataSource, afDataObject).AllowUpdate = False
                     For i As Integer = 0 To CType(Me.DataSource, afDataObject).BeforeSaveRowValues.Length - 1
-                        If CType(Me.DataSource, afDataObject).BeforeSaveRowIndex > CType(Me.DataSource, afDataObject).BeforeSaveRowIndex Then
+                        If CType(Me.DataSource, afDataObject).BeforeSaveRowIndex > -1 Then
                             CType(CType(Me.DataSource, afDataObject).DataSource, DataTable).Rows(CType(Me.DataSource, afDataObject).BeforeSaveRowIndex).Item(i) = CType(Me.DataSource, afDataObject).BeforeSaveRowValues(i)
                         End If
                     Next

@@ -106,7 +106,7 @@ Namespace Controls.Utils.afGrid
                         CType(Me.DataSource, Data.afDataObject).AllowUpdate = False
 
                         For i As Integer = 0 To CType(Me.DataSource, Data.afDataObject).BeforeSaveRowValues.Length - 1
-                            If CType(Me.DataSource, Data.afDataObject).BeforeSaveRowIndex > CType(Me.DataSource, Data.afDataObject).BeforeSaveRowIndex Then
+                            If CType(Me.DataSource, Data.afDataObject).BeforeSaveRowIndex > -1 Then
                                 CType(CType(Me.DataSource, Data.afDataObject).DataSource, DataTable).Rows(CType(Me.DataSource, Data.afDataObject).BeforeSaveRowIndex).Item(i) = CType(Me.DataSource, Data.afDataObject).BeforeSaveRowValues(i)
                             End If
                         Next i
