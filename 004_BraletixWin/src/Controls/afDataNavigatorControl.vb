@@ -379,7 +379,7 @@ Public Class afDataNavigatorControl
     End Function
 
     Private Sub ValidateDirtyMode()
-        If CType(Me.ParentForm, Forms.afDataForm).DirtyIndicatorVisible Then
+        If Not TypeOf Me.ParentForm Is Forms.afDataForm OrElse CType(Me.ParentForm, Forms.afDataForm).DirtyIndicatorVisible Then
             If TypeOf Me.ParentForm Is Forms.afDataForm Then
                 CType(Me.ParentForm, Forms.afDataForm).SaveCurrentRecord()
             ElseIf TypeOf Me.ParentForm Is Forms.afForm Then
@@ -472,7 +472,7 @@ Public Class afDataNavigatorControl
 
         ' The stored default is applied only when the record source has no filter yet and the user
         ' has a settings row. A filter set in code before Load therefore wins.
-        If Not Me.DataSource Is Nothing AndAlso Not Me.DataSource.RecordSource Is Nothing AndAlso DataSource.RecordSource.FilterString = "" And currentRecord.Rows.Count > 0 Then
+        If Not Me.DataSource Is Nothing AndAlso Not Me.DataSource.RecordSource Is Nothing AndAlso DataSource.RecordSource.FilterString = "" AndAlso currentRecord IsNot Nothing AndAlso currentRecord.Rows.Count > 0 Then
 
 
             DataSource.RecordSource.FilterString = GetNonLocalizedFilter(currentRecord.Rows(0)("DefaultFilter").ToString)
