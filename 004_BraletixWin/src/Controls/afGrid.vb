@@ -180,14 +180,14 @@ Namespace Controls
      Public Property afGridBarManager() As DevExpress.XtraBars.BarManager
             Get
                 ' While MenuManager is Nothing, the manager is resolved again on every read: the
-                ' hosting afDialog's or afForm's BarManager, otherwise a new BarManager. Once set,
-                ' MenuManager must be a BarManager, or this cast throws.
+                ' hosting afDialog's or afForm's BarManager, otherwise the BarManager made on the
+                ' first such read. Once set, MenuManager must be a BarManager, or this cast throws.
                 If MenuManager Is Nothing Then
                     If TypeOf FindForm() Is Forms.afDialog Then
                         gGridBarManager = DirectCast(FindForm(), Forms.afDialog).BarManager
                     ElseIf TypeOf FindForm() Is Forms.afForm Then
                         gGridBarManager = DirectCast(FindForm(), Forms.afForm).BarManager
-                    Else
+                    ElseIf gGridBarManager Is Nothing Then
                         gGridBarManager = New DevExpress.XtraBars.BarManager
                     End If
                 Else
@@ -552,7 +552,7 @@ Namespace Controls
                            AndAlso Not view.FocusedColumn.OptionsColumn.AllowEdit _
                            AndAlso view.GetSelectedRows.Length = 1 Then
                             'Process selected cell value
-                            CellsValue_List.Add(view.GetFocusedRowCellValue(CType(view, afGridView).FocusedColumn))
+                            CellsValue_List.Add(view.GetFocusedRowCellValue(view.FocusedColumn))
                         Else
                             ' Values follow VisibleColumns order, which is the order the paste
                             ' code maps them back in.
