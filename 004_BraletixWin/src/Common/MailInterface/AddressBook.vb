@@ -236,10 +236,13 @@ Public Class AddressBook
             Else
                 lEmailAddressColumnName = "EmailAddress"
             End If
-            ' MailAddress throws FormatException on an empty or malformed address. Nothing here
-            ' catches it, so rows before the bad one stay added and the rest are skipped. The
-            ' display name is built as "LastName, FirstName".
-            lMailAddress = New MailAddress(lDataRow(lEmailAddressColumnName).ToString, lDataRow("LastName").ToString & ", " & lDataRow("FirstName").ToString)
+            ' A row with an empty or malformed address, which MailAddress refuses, is skipped and
+            ' the other rows are added. The display name is built as "LastName, FirstName".
+            Try
+                lMailAddress = New MailAddress(lDataRow(lEmailAddressColumnName).ToString, lDataRow("LastName").ToString & ", " & lDataRow("FirstName").ToString)
+            Catch ex As Exception
+                Continue For
+            End Try
 
             Select Case pRecipient
                 Case "To"
