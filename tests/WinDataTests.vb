@@ -498,6 +498,11 @@ Public Class WinDataTests
         Assert.Equal("", Rule("GetBinaryFunctionFilter", "Born", FunctionOperatorType.Upper, BinaryOperatorType.Equal))
         Assert.Equal("(Born>='" & lMonday.AddDays(-7).ToString("yyyyMMdd") & "' and Born<'" & lMonday.ToString("yyyyMMdd") & "')", Rule("GetDateFilter", FunctionOperatorType.IsOutlookIntervalLastWeek, "Born"))
         Assert.Equal("Born<'" & lToday.ToString("yyyy") & "0101'", Rule("GetDateFilter", FunctionOperatorType.IsOutlookIntervalPriorThisYear, "Born"))
+        ' A single condition on a date column keeps its operator.
+        Dim lPersons = DataObject("stbv_Example_Persons", "Born", "Born")
+        lPersons.RefreshDataSource()
+        Dim lFilterQuery = GetType(afGridViewDataController).GetMethod("FilterQuery", BindingFlags.Static Or BindingFlags.NonPublic)
+        Assert.Equal("Born>'20200101'", lFilterQuery.Invoke(Nothing, {New BinaryOperator("Born", New Date(2020, 1, 1), BinaryOperatorType.Greater), lPersons, ""}))
         Dim lError = Assert.Throws(Of TargetInvocationException)(Function() Rule("GetDateFilter", FunctionOperatorType.Upper, "Born"))
         Assert.IsType(Of NotSupportedException)(lError.InnerException)
     End Sub

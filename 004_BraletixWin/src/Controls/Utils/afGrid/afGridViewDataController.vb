@@ -372,9 +372,9 @@ Namespace Controls.Utils.afGrid
                     End If
                     Dim rField As DataColumn = CType(pDataSource.DataSource.Columns(rOperandProperty.PropertyName), DataColumn)
                     If Not rField Is Nothing AndAlso rField.DataType.ToString = "System.DateTime" Then
-                        ' A single date condition always uses "=" against the yyyyMMdd text,
-                        ' whatever its operator.
-                        rQuery = rOperandProperty.PropertyName & " = '" & System.DateTime.Parse(rOperandValue.Value.ToString.Replace("%", "")).ToString("yyyyMMdd") & "'"
+                        ' A single date condition keeps its operator against the yyyyMMdd text; a
+                        ' Like uses "=".
+                        rQuery = rOperandProperty.PropertyName & GetOperator(If(rBinaryOperatorType = BinaryOperatorType.Like, BinaryOperatorType.Equal, rBinaryOperatorType)) & "'" & System.DateTime.Parse(rOperandValue.Value.ToString.Replace("%", "")).ToString("yyyyMMdd") & "'"
                     ElseIf Not rField Is Nothing AndAlso rField.DataType.ToString = "System.Boolean" Then
                         rQuery &= rOperandProperty.PropertyName + GetOperator(rBinaryOperatorType) & "'" & Convert.ToString(rOperandValue.Value).Replace("'", "''") & "'"
                     ElseIf Not rField Is Nothing AndAlso rField.DataType.ToString = "System.Decimal" Then
