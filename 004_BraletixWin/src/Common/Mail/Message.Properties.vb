@@ -29,11 +29,11 @@ Partial Public Class Message
     Private gShowReadReceipt As Boolean = True
 
 #Region " Properties "
-    Public Property ShowSaveToDraftMessage() As String
+    Public Property ShowSaveToDraftMessage() As Boolean
         Get
             Return gShowSaveToDraft
         End Get
-        Set(ByVal value As String)
+        Set(ByVal value As Boolean)
             gShowSaveToDraft = value
         End Set
     End Property
