@@ -121,23 +121,24 @@ Namespace Controls.Utils.afImageCollection
                     End If
                     Dim vInfo As New FileInfo(vFiles(vIndex))
                     If IO.File.Exists(vFiles(0)) AndAlso vInfo.Length > 0 Then
-                        Dim x As Image
-                        x = Image.FromFile(vFiles(vIndex))
+                        ' The image read from the file is released at End Using, so the list
+                        ' keeps a copy and the file is not held open.
+                        Using x As Image = Image.FromFile(vFiles(vIndex))
 
-                        If x.Width = 16 And cRadioIconSize.SelectedIndex = 0 Then
-                            gImageList16.Images.Add(x)
-                            ' Each item's image index is i, the number of images added so far, so
-                            ' it points at its own entry in the image list being filled. One load
-                            ' fills only the list for the selected size.
-                            ListView1.Items.Add(vInfo.Name, i)
-                            i += 1
-                        ElseIf x.Width = 24 And cRadioIconSize.SelectedIndex = 1 Then
-                            gImageList24.Images.Add(x)
-                            ListView1.Items.Add(vInfo.Name, i)
-                            i += 1
-                        End If
+                            If x.Width = 16 And cRadioIconSize.SelectedIndex = 0 Then
+                                gImageList16.Images.Add(New Bitmap(x))
+                                ' Each item's image index is i, the number of images added so far, so
+                                ' it points at its own entry in the image list being filled. One load
+                                ' fills only the list for the selected size.
+                                ListView1.Items.Add(vInfo.Name, i)
+                                i += 1
+                            ElseIf x.Width = 24 And cRadioIconSize.SelectedIndex = 1 Then
+                                gImageList24.Images.Add(New Bitmap(x))
+                                ListView1.Items.Add(vInfo.Name, i)
+                                i += 1
+                            End If
 
-                        x = Nothing
+                        End Using
                     End If
                 Next
             Catch ex As Exception
