@@ -346,6 +346,14 @@ Public Class ProgramTests
         Dim lCommon = Path.Combine(TestDatabase.RepositoryRoot, "009_SysWinClientLogin", "src", "bin", "Debug", "Braletix.Common.dll")
         Assert.Equal("Braletix.Common", lProgram.ForwardedAssembly("Old.Common", lCommon))
         Quit(lProgram)
+
+        ' The loader's exception keeps its details when it is passed to another domain.
+        Dim lRaised As New Braletix.Win.AssemblyLoader.AssemblyLoaderException(Braletix.Win.AssemblyLoader.ExceptionType.NotPublished, "Resolver.Library")
+        Dim lFormatter As New Runtime.Serialization.Formatters.Binary.BinaryFormatter()
+        Dim lStream As New MemoryStream()
+        lFormatter.Serialize(lStream, lRaised)
+        lStream.Position = 0
+        Assert.Equal(lRaised.Message, CType(lFormatter.Deserialize(lStream), Exception).Message)
     End Sub
 
 End Class

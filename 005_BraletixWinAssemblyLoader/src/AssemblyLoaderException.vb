@@ -93,4 +93,21 @@ Public Class AssemblyLoaderException
         Type = pType
     End Sub
 
+    ''' <summary>
+    ''' Rebuilds the exception in the domain that catches it, with its Type, AssemblyName and Group.
+    ''' </summary>
+    Protected Sub New(ByVal info As System.Runtime.Serialization.SerializationInfo, ByVal context As System.Runtime.Serialization.StreamingContext)
+        MyBase.New(info, context)
+        gAssemblyName = info.GetString("AssemblyName")
+        gGroup = info.GetString("Group")
+        gType = CType(info.GetInt32("Type"), ExceptionType)
+    End Sub
+
+    Public Overrides Sub GetObjectData(ByVal info As System.Runtime.Serialization.SerializationInfo, ByVal context As System.Runtime.Serialization.StreamingContext)
+        MyBase.GetObjectData(info, context)
+        info.AddValue("AssemblyName", gAssemblyName)
+        info.AddValue("Group", gGroup)
+        info.AddValue("Type", CInt(gType))
+    End Sub
+
 End Class
