@@ -226,6 +226,10 @@ Public Class WinDataTests
                      End Sub
         lItems("EnableRowSelection" & lGrid.Name).PerformClick()
         Assert.Equal(DevExpress.XtraGrid.Views.Grid.GridMultiSelectMode.RowSelect, lView.OptionsSelection.MultiSelectMode)
+        ' On a form without a BarManager the menu and its items share the grid's own manager.
+        Dim lPlainGrid As New afGrid With {.Name = "cPlainGrid", .DataSource = DataObject("stbv_Example_Persons", "LastName", "LastName")}
+        Shown(New Form).Controls.Add(lPlainGrid)
+        Assert.NotNull(lPlainGrid.afGridPopupMenu.Manager.Items("Delete" & lPlainGrid.Name))
 
         ' Sorted the other way, the view's first row is a Zed while the table's is Berg: the Delete key, then the menu's Delete, take the selected row.
         lPersons.Sort = "LastName DESC"
@@ -348,6 +352,14 @@ Public Class WinDataTests
             ClickNavigator(lNavigator, "Info")
         End Using
         Assert.Equal("Vera Velrevan", lCreatedBy)
+
+        ' On an afForm that is not an afDataForm, Reload ends the pending edit and reloads.
+        Dim lOnForm As New afDataNavigatorControl With {.DataSource = DataObject("stbv_Example_Persons", "LastName", "FirstName")}
+        Shown(New Braletix.Win.Forms.afForm).Controls.Add(lOnForm)
+        lOnForm.DataSource.RecordSource.WhereClause = "LastName = 'Lind'"
+        ClickNavigator(lOnForm, "Reload")
+        Assert.Equal({"Ada"}, Column(CType(lOnForm.DataSource.DataSource, DataTable), "FirstName"))
+        Assert.Empty(gBoxes)
     End Sub
 
     <Fact>
