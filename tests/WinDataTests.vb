@@ -353,7 +353,7 @@ Public Class WinDataTests
         End Using
         Assert.Equal("Vera Velrevan", lCreatedBy)
 
-        ' On an afForm that is not an afDataForm, Reload ends the pending edit and reloads.
+        ' On an afForm that is not an afDataForm, Reload reloads and shows no error.
         Dim lOnForm As New afDataNavigatorControl With {.DataSource = DataObject("stbv_Example_Persons", "LastName", "FirstName")}
         Shown(New Braletix.Win.Forms.afForm).Controls.Add(lOnForm)
         lOnForm.DataSource.RecordSource.WhereClause = "LastName = 'Lind'"
