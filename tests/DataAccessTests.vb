@@ -301,6 +301,18 @@ Public Class DataAccessTests
         lFiles.GetFile(lPath, "stbv_Example_Files", lKey)
         Assert.Equal(lData, File.ReadAllBytes(lPath))
         File.Delete(lPath)
+        ' A bare file name goes into the working folder.
+        Dim lBare = "filestore-test-" & Guid.NewGuid().ToString("N") & ".bin"
+        lFiles.GetFile(lBare, "stbv_Example_Files", lKey)
+        Assert.Equal(lData, File.ReadAllBytes(lBare))
+        File.Delete(lBare)
+        ' A download that a progress handler cancels keeps no file and does not complete.
+        Dim lCompleted As Boolean
+        AddHandler lFiles.FileCompleted, Sub(pPath As String) lCompleted = True
+        AddHandler lFiles.ProgressUpdated, Sub(pProgress As Integer, pText As String, pRate As String, ByRef pCancel As Boolean) pCancel = pProgress > 0
+        lFiles.GetFile(lPath, "stbv_Example_Files", lKey)
+        Assert.False(File.Exists(lPath))
+        Assert.False(lCompleted)
     End Sub
 
     Private Class ShortReadStream

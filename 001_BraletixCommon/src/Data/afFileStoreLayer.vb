@@ -199,10 +199,14 @@ Namespace Data
 
 	Public Sub GetFile(ByVal Filepath As String, ByVal Viewname As String, ByVal PrimKey As String)
 		Dim fs As FileStream
+		Dim cancelled As Boolean
+		' Added after the caller's handlers, so it sees the Cancel they set.
+		Dim cancelWatch As ProgressUpdatedEventHandler = Sub(pProgress As Integer, pText As String, pRate As String, ByRef pCancel As Boolean) cancelled = pCancel
 
-		EnsurePath(Path.GetDirectoryName(Filepath))
+		EnsurePath(Path.GetDirectoryName(Path.GetFullPath(Filepath)))
 
 		fs = File.Create(Filepath)
+		AddHandler ProgressUpdated, cancelWatch
 		Try
 			GetFile(fs, Viewname, PrimKey, UserSession.ConnectionString, True)
 			fs.Close()
@@ -210,9 +214,16 @@ Namespace Data
 			fs.Dispose()
 			File.Delete(Filepath)
 			Throw ex
+		Finally
+			RemoveHandler ProgressUpdated, cancelWatch
 		End Try
 
-		RaiseEvent FileCompleted(Filepath)
+		' A cancelled download keeps no partial file and does not complete.
+		If cancelled Then
+			File.Delete(Filepath)
+		Else
+			RaiseEvent FileCompleted(Filepath)
+		End If
 	End Sub
 
 	Public Sub GetFile(ByVal Stream As Stream, ByVal Viewname As String, ByVal PrimKey As String)
