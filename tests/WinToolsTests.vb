@@ -175,7 +175,7 @@ Public Class WinToolsTests
 
         Dim lFolder = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(lFolder)
-        Dim lPath = Path.Combine(lFolder, "notes " & Guid.NewGuid().ToString("N").Substring(0, 6) & ".bin")
+        Dim lPath = Path.Combine(lFolder, "notes " & Guid.NewGuid().ToString("N").Substring(0, 6))
         Dim lBytes(300000) As Byte
         Call New Random(7).NextBytes(lBytes)
         File.WriteAllBytes(lPath, lBytes)
@@ -202,11 +202,52 @@ Public Class WinToolsTests
         Pump(Function() lDone)
         Assert.Equal(lBytes, File.ReadAllBytes(Path.Combine(lDownloads, Path.GetFileName(lPath))))
 
+        ' Download asks about the focused file when no row is selected; Save on a selected file
+        ' whose name has no extension opens the save dialog.
+        Dim lView = CType(lHandler.Controls.OfType(Of DevExpress.XtraGrid.GridControl)().First().MainView, DevExpress.XtraGrid.Views.Grid.GridView)
+        lView.OptionsSelection.MultiSelect = True
+        lView.FocusedRowHandle = lRow
+        lView.ClearSelection()
+        Dim lAsked As String = Nothing
+        WhenShown("OpenSavePrompt", Sub(f)
+                                        lAsked = Member(Of LabelControl)(f, "cFileName").Text
+                                        f.DialogResult = DialogResult.Cancel
+                                    End Sub)
+        Member(Of DevExpress.XtraBars.BarButtonItem)(lHandler, "cDAndOButton").PerformClick()
+        Assert.Equal("Name: " & Path.GetFileName(lPath), lAsked)
+        lView.SelectRow(lRow)
+        Dim lSaveShown As Boolean
+        WhenShown("OpenSavePrompt", Sub(f) f.DialogResult = DialogResult.No)
+        WhenShown("DialogForm", Sub(f)
+                                    lSaveShown = True
+                                    f.DialogResult = DialogResult.Cancel
+                                End Sub)
+        Member(Of DevExpress.XtraBars.BarButtonItem)(lHandler, "cDAndOButton").PerformClick()
+        Assert.True(lSaveShown)
+
         Answer(DialogResult.Yes)
         lHandler.DeleteFiles()
         Assert.Equal(0, Rows("stbv_Example_Files", "PrimKey = '" & lKey & "'", "FileName").Rows.Count)
         Directory.Delete(lFolder, True)
+
+        ' In a designer, a plain grid dropped on the handler is bound to BoundSource.
+        Dim lDesigned As New afFileHandler With {.BoundSource = lFiles, .Site = New DesignSite()}
+        Dim lDropped As New DevExpress.XtraGrid.GridControl
+        lDesigned.Controls.Add(lDropped)
+        Assert.Same(lFiles, lDropped.DataSource)
     End Sub
+
+    ''' <summary>The site a designer gives a component it holds.</summary>
+    Private Class DesignSite
+        Implements ComponentModel.ISite
+        Public ReadOnly Property Component As ComponentModel.IComponent Implements ComponentModel.ISite.Component
+        Public ReadOnly Property Container As ComponentModel.IContainer Implements ComponentModel.ISite.Container
+        Public ReadOnly Property DesignMode As Boolean = True Implements ComponentModel.ISite.DesignMode
+        Public Property Name As String Implements ComponentModel.ISite.Name
+        Public Function GetService(ByVal pType As Type) As Object Implements IServiceProvider.GetService
+            Return Nothing
+        End Function
+    End Class
 
     <Fact>
     Public Sub PivotToolbarSavesALayoutLoadsItBackAndDeletesIt()

@@ -1918,12 +1918,12 @@ Partial Public Class afFileHandler
                 If pWatch Then
                     If gWatchedThroughEventFiles Is Nothing Then
                         gWatchedThroughEventFiles = New Dictionary(Of String, String)()
-                        gWatchedThroughEventFiles.Add(pFilepath, gPrimKey)
+                        gWatchedThroughEventFiles.Add(pFilepath, pPrimkey)
 
                     Else
                         SyncLock gWatchedThroughEventFiles
                             If Not (gWatchedThroughEventFiles.ContainsKey(pFilepath)) Then
-                                gWatchedThroughEventFiles.Add(pFilepath, gPrimKey)
+                                gWatchedThroughEventFiles.Add(pFilepath, pPrimkey)
                             Else
                                 DevExpress.XtraEditors.XtraMessageBox.Show(My.Resources.FH_FileSame, My.Resources.G_Warning, MessageBoxButtons.OK)
                             End If
@@ -2128,8 +2128,8 @@ Partial Public Class afFileHandler
             vFileName = CType(gBoundSource(gGridView.GetDataSourceRowIndex(vRows(0))), DataRowView).Item("FileName")
             cSaveFileDialog.AddExtension = True
             cSaveFileDialog.FileName = vFileName
-            ' DefaultExt takes everything from the last dot onward.
-            cSaveFileDialog.DefaultExt = vFileName.Remove(0, vFileName.LastIndexOf("."))
+            ' DefaultExt takes everything from the last dot onward; a name without one gives none.
+            cSaveFileDialog.DefaultExt = System.IO.Path.GetExtension(vFileName)
 
 
             If cSaveFileDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
@@ -2268,8 +2268,8 @@ Partial Public Class afFileHandler
         If gGridView.Columns.Count = 0 Then
             gGridView.OptionsBehavior.AutoPopulateColumns = False
 
-            gAfGrid.DataSource = gBoundSource
-            gAfGrid.Dock = DockStyle.Fill
+            gGridView.GridControl.DataSource = gBoundSource
+            gGridView.GridControl.Dock = DockStyle.Fill
             If TypeOf (gGridView) Is DevExpress.XtraGrid.Views.Grid.GridView Then
                 Dim vGridView As DevExpress.XtraGrid.Views.Grid.GridView = CType(gGridView, DevExpress.XtraGrid.Views.Grid.GridView)
                 With vGridView.OptionsView
@@ -2310,7 +2310,7 @@ Partial Public Class afFileHandler
                         gIconColumn = vGridColumn
 
                         If gIconRepository Is Nothing Then
-                            gIconRepository = TryCast(gAfGrid.RepositoryItems.Add("ImageComboBoxEdit"), RepositoryItemImageComboBox)
+                            gIconRepository = TryCast(gGridView.GridControl.RepositoryItems.Add("ImageComboBoxEdit"), RepositoryItemImageComboBox)
                             vGridColumn.ColumnEdit = gIconRepository
 
                         End If
@@ -2439,7 +2439,7 @@ Partial Public Class afFileHandler
                 vReturn = CType(gBoundSource(gGridView.GetDataSourceRowIndex(gGridView.GetSelectedRows()(0))), DataRowView).Item("FileName")
 
             ElseIf (gGridView.FocusedRowHandle >= 0) Then
-                vReturn = CType(gBoundSource(gGridView.GetDataSourceRowIndex(gGridView.GetSelectedRows()(0))), DataRowView).Item("FileName")
+                vReturn = CType(gBoundSource(gGridView.GetDataSourceRowIndex(gGridView.FocusedRowHandle)), DataRowView).Item("FileName")
             End If
         End If
         Return vReturn
