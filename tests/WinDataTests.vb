@@ -531,6 +531,55 @@ Public Class WinDataTests
         lView.ActiveFilterString = "[SearchColumn] Like 'Lind'"
         Assert.Equal("[SearchColumn] Like '%Lind%'", lPersons.RecordSource.FilterString)
         Assert.Equal(1, lView.RowCount)
+        ' In a nested group a numeric comparison keeps its operator and a date match is the day.
+        lView.ActiveFilterString = "[FirstName] Like 'Ad%' And ([Salary] > 50000.0 Or [Born] Like '1991-11-03')"
+        Assert.Equal("[FirstName] Like '%Ad%' And (Salary>50000.0 Or (Born >= '19911103' AND Born < '19911104'))", lPersons.RecordSource.FilterString)
+        ' The banded view keeps a single date condition's operator.
+        Dim lBanded = CType(Grid(DataObject("stbv_Example_Persons", "LastName", "FirstName", "Born"), "afBandedGridView").MainView, Utils.afBandedGrid.afBandedGridView)
+        lBanded.ActiveFilterString = "[Born] > #1991-01-01#"
+        Assert.Equal("Born>'19910101'", CType(lBanded.DataSource, afDataObject).RecordSource.FilterString)
+
+        ' Both views over a plain table leave the filter to the view.
+        Dim lTable As New DataTable()
+        lTable.Columns.Add("Name", GetType(String))
+        lTable.Columns.Add("Born", GetType(Date))
+        lTable.Rows.Add("Ada", Date.Today)
+        lTable.Rows.Add("Bo", Date.Today.AddYears(-1))
+        For Each lViewName In {"afGridView", "afBandedGridView"}
+            Dim lPlain As New afGrid With {.Name = "cPlain", .Dock = DockStyle.Fill}
+            lPlain.MainView = lPlain.CreateView(lViewName)
+            lPlain.DataSource = lTable
+            Shown(New Form).Controls.Add(lPlain)
+            Dim lPlainView = CType(lPlain.MainView, DevExpress.XtraGrid.Views.Grid.GridView)
+            lPlainView.ActiveFilterString = "[Name] = 'Ada' And [Born] > #2000-01-01#"
+            Assert.Equal(1, lPlainView.RowCount)
+            lPlainView.ActiveFilterString = "IsOutlookIntervalToday([Born])"
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub FilterBySelectionAddsTheFocusedValue()
+        Dim lPersons = DataObject("stbv_Example_Persons", "LastName", "LastName", "DepartmentRef")
+        Dim lGrid = Grid(lPersons)
+        Dim lView = CType(lGrid.MainView, afGridView)
+        lView.FocusedColumn = lView.Columns("LastName")
+        lGrid.afGridPopupMenu.Manager.Items("FilterBySelection" & lGrid.Name).PerformClick()
+        Dim lFilter = lPersons.RecordSource.FilterString
+        Assert.Equal({"Berg"}, Column(CType(lPersons.DataSource, DataTable), "LastName"))
+        ' A Guid value gives no term, so the filter stays as it is.
+        lView.FocusedColumn = lView.Columns("DepartmentRef")
+        lGrid.afGridPopupMenu.Manager.Items("FilterBySelection" & lGrid.Name).PerformClick()
+        Assert.Equal(lFilter, lPersons.RecordSource.FilterString)
+        Assert.Equal(1, lView.RowCount)
+        ' A double is written with a dot whatever the culture.
+        lPersons.RecordSource.SelectColumns.Add("Rate", Nothing, DbType.Double)
+        Dim lCulture = Threading.Thread.CurrentThread.CurrentCulture
+        Try
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("nb-NO")
+            Assert.Equal("Rate= 1.5", GetType(afGrid).GetMethod("BuildFilter", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(lGrid, {"Rate", 1.5, False}))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = lCulture
+        End Try
     End Sub
 
     <Fact>

@@ -752,7 +752,7 @@ Namespace Controls
                                                 ' Text is added at the last cursor position
 
                                                 If Not System.Windows.Forms.Clipboard.GetData(DataFormats.Text.ToString()) Is Nothing Then
-                                                    MainView.ActiveEditor.EditValue = MainView.ActiveEditor.EditValue + System.Windows.Forms.Clipboard.GetData(DataFormats.Text.ToString()).ToString().Trim()
+                                                    MainView.ActiveEditor.EditValue = MainView.ActiveEditor.EditValue.ToString() + System.Windows.Forms.Clipboard.GetData(DataFormats.Text.ToString()).ToString().Trim()
                                                     lTextEditInstance.SelectionStart = MainView.ActiveEditor.EditValue.ToString().Length
                                                     lTextEditInstance.SelectionLength = 0
 
@@ -1945,7 +1945,7 @@ Namespace Controls
                             Filter = pFieldName & sign & " " & CLng(pValue)
 
                         Case DbType.Double
-                            Filter = pFieldName & sign & " " & DirectCast(pValue, Double)
+                            Filter = pFieldName & sign & " " & DirectCast(pValue, Double).ToString(System.Globalization.CultureInfo.InvariantCulture)
 
                         Case DbType.Decimal
                             Filter = pFieldName & sign & " " & DirectCast(pValue, Decimal)
@@ -1974,7 +1974,10 @@ Namespace Controls
             Dim Filter As String = ""
             Dim Ds As afDataObject = DataSource
 
-            If String.IsNullOrEmpty(Ds.RecordSource.FilterString) Then
+            If String.IsNullOrEmpty(pFilterString) Then
+                ' No term (a value of a type that BuildFilter does not write): the filter stays.
+                Filter = Ds.RecordSource.FilterString
+            ElseIf String.IsNullOrEmpty(Ds.RecordSource.FilterString) Then
                 Filter = pFilterString
             Else
                 ' The existing filter is put in parentheses so that an OR inside it cannot absorb

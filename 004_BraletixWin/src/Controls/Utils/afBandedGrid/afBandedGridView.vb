@@ -277,6 +277,11 @@ Namespace Controls.Utils.afBandedGrid
             If TypeOf Me.DataSource Is afDataObject Then
                 CType(Me.DataSource, afDataObject).IsApplyingGridFilter = False
             End If
+            ' Any other source is filtered by the view itself; the translation below reads the
+            ' afDataObject's columns.
+            If TypeOf Me.DataSource Is afDataObject = False Then
+                Exit Sub
+            End If
 
             Dim lvFilterstring As String = ""
             If TypeOf sender.Criteria Is DevExpress.Data.Filtering.GroupOperator Then
@@ -419,6 +424,8 @@ Namespace Controls.Utils.afBandedGrid
                                                 lvDateFilter += lvfieldOperand.PropertyName + GetOperator(lvOperatorType) & "'" + (Date.Parse(lvValueOperand.Value.ToString().Replace("%", ""))).ToString("yyyyMMdd") + "'"
                                             End If
 
+                                        ElseIf lvColumn IsNot Nothing AndAlso lvOperatorType <> DevExpress.Data.Filtering.BinaryOperatorType.Like AndAlso New String() {"System.Double", "System.Decimal", "System.Int32"}.Contains(lvColumn.DataType.ToString()) Then
+                                            lvDateFilter += (lvfieldOperand.PropertyName + GetOperator(lvOperatorType) & lvValueOperand.Value.ToString()).Replace(",", ".")
                                         Else
                                             lvDateFilter += New DevExpress.Data.Filtering.BinaryOperator(lvfieldOperand.PropertyName, "%" + lvValueOperand.Value.ToString().Replace("%", "").Trim() + "%", DevExpress.Data.Filtering.BinaryOperatorType.Like).ToString()
                                         End If
@@ -478,7 +485,11 @@ Namespace Controls.Utils.afBandedGrid
 
                     Dim lvColumn As DataColumn = CType(Me.DataSource, afDataObject).DataSource.Columns(lvfieldOperand.PropertyName)
                     If lvColumn IsNot Nothing AndAlso lvColumn.DataType.ToString() = "System.DateTime" Then
-                        lvFilterstring = lvfieldOperand.PropertyName + " = '" + (Date.Parse(lvValueOperand.Value.ToString().Replace("%", ""))).ToString("yyyyMMdd") + "'"
+                        If lvOperatorType = DevExpress.Data.Filtering.BinaryOperatorType.Like Then
+                            lvFilterstring = "(" + lvfieldOperand.PropertyName + " >= '" + (Date.Parse(lvValueOperand.Value.ToString().Replace("%", ""))).ToString("yyyyMMdd") + "' AND " + lvfieldOperand.PropertyName + " < '" + (Date.Parse(lvValueOperand.Value.ToString().Replace("%", ""))).AddDays(1).ToString("yyyyMMdd") + "')"
+                        Else
+                            lvFilterstring = lvfieldOperand.PropertyName + GetOperator(lvOperatorType) & "'" + (Date.Parse(lvValueOperand.Value.ToString().Replace("%", ""))).ToString("yyyyMMdd") + "'"
+                        End If
                     ElseIf lvColumn IsNot Nothing AndAlso lvColumn.DataType.ToString() = "System.Boolean" Then
                         lvFilterstring &= lvfieldOperand.PropertyName + GetOperator(lvOperatorType) & "'" & Convert.ToString(lvValueOperand.Value).Replace("'", "''") & "'"
                     ElseIf lvColumn IsNot Nothing AndAlso lvColumn.DataType.ToString() = "System.Decimal" Then

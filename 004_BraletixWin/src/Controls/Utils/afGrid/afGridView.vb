@@ -333,6 +333,11 @@ Namespace Controls.Utils.afGrid
             If TypeOf Me.DataSource Is Data.afDataObject Then
                 CType(Me.DataSource, Data.afDataObject).IsApplyingGridFilter = False
             End If
+            ' Any other source is filtered by the view itself; the translation below reads the
+            ' afDataObject's columns.
+            If Not TypeOf Me.DataSource Is Data.afDataObject Then
+                Exit Sub
+            End If
 
             Dim filterString As String = ""
 
@@ -482,17 +487,19 @@ Namespace Controls.Utils.afGrid
                                             Dim filterColumn As DataColumn = CType(Me.DataSource, Data.afDataObject).DataSource.Columns(leftOperand.PropertyName)
                                             If Not filterColumn Is Nothing AndAlso filterColumn.DataType.ToString() = "System.DateTime" Then
                                                 If operatorType = BinaryOperatorType.Like Then
-                                                    ' Unlike the top level, a DateTime Like inside a
-                                                    ' nested group becomes an equality on the day
-                                                    ' string, not a one-day range.
-                                                    innerFilter = innerFilter & leftOperand.PropertyName & " = '" & DateTime.Parse(rightValue.Value.ToString().Replace("%", "")).ToString("yyyyMMdd") & "'"
+                                                    ' As at the top level, a DateTime Like becomes a
+                                                    ' one-day half-open range.
+                                                    innerFilter = innerFilter & "(" & leftOperand.PropertyName & " >= '" & DateTime.Parse(rightValue.Value.ToString().Replace("%", "")).ToString("yyyyMMdd") & "' AND " & leftOperand.PropertyName & " < '" & DateTime.Parse(rightValue.Value.ToString().Replace("%", "")).AddDays(1).ToString("yyyyMMdd") & "')"
                                                 Else
                                                     innerFilter = innerFilter & leftOperand.PropertyName & GetOperator(operatorType) & "'" & DateTime.Parse(rightValue.Value.ToString().Replace("%", "")).ToString("yyyyMMdd") & "'"
                                                 End If
+                                            ElseIf Not filterColumn Is Nothing AndAlso operatorType <> BinaryOperatorType.Like AndAlso New String() {"System.Double", "System.Decimal", "System.Int32"}.Contains(filterColumn.DataType.ToString()) Then
+                                                ' A numeric comparison keeps its operator, with a
+                                                ' decimal comma written as a dot.
+                                                innerFilter &= (leftOperand.PropertyName & GetOperator(operatorType) & rightValue.Value.ToString()).Replace(",", ".")
                                             Else
-                                                ' Inside a nested group, every non-DateTime value
-                                                ' becomes a contains match, whatever its type or
-                                                ' operator.
+                                                ' Inside a nested group, every other value becomes
+                                                ' a contains match, whatever its type or operator.
                                                 innerFilter &= New BinaryOperator(leftOperand.PropertyName, "%" & rightValue.Value.ToString().Replace("%", "").Trim() & "%", BinaryOperatorType.Like).ToString()
                                             End If
                                             innerCounter += 1
