@@ -475,7 +475,7 @@ Public Class WinDataTests
                               GetType(Control).GetMethod(lEvent, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(lEdit, {New MouseEventArgs(MouseButtons.Right, 1, 2, 2, 0)})
                           Next
                           Pump()
-                          lEdit.SelectAll()
+                          If TypeOf lEdit IsNot DevExpress.XtraEditors.LookUpEdit Then lEdit.SelectAll()
                           Return lEdit
                       End Function
         ' Copy and Paste act on the field whose menu it is.
@@ -495,6 +495,11 @@ Public Class WinDataTests
         lForm.afContextMenu.HidePopup()
         Pump()
         Assert.Equal({"Cai"}, Column(CType(lForm.DataNavigator.DataSource.DataSource, DataTable), "FirstName"))
+        ' Filter By Selection on a Guid field gives no term, so the filter stays.
+        Dim lFilter = lForm.DataNavigator.DataSource.RecordSource.FilterString
+        lMenuOf("cDepartment")
+        lItems("cCMFilterBy").PerformClick()
+        Assert.Equal(lFilter, lForm.DataNavigator.DataSource.RecordSource.FilterString)
     End Sub
 
     Private Shared Function Rule(ByVal pName As String, ParamArray pArguments As Object()) As String

@@ -338,7 +338,10 @@ Public Class afDataForm
 
         tDataObjectTmp = DirectCast(Me.gLastActiveEditor.DataBindings(0).DataSource, afDataObject)
 
-        If Not String.IsNullOrEmpty(tDataObjectTmp.RecordSource.FilterString) AndAlso tDataObjectTmp.RecordSource.FilterString.Length > 0 Then
+        If String.IsNullOrEmpty(pFilterString) Then
+            ' No term (a value of a type that BuildFilter does not write): the filter stays.
+            tFilter = tDataObjectTmp.RecordSource.FilterString
+        ElseIf Not String.IsNullOrEmpty(tDataObjectTmp.RecordSource.FilterString) AndAlso tDataObjectTmp.RecordSource.FilterString.Length > 0 Then
             tFilter = "(" & tDataObjectTmp.RecordSource.FilterString & ") AND " & pFilterString
         Else
             tFilter = pFilterString
@@ -395,9 +398,10 @@ Public Class afDataForm
                     tTempSb.Append(CDec(pValue))
                     tTempSb.Replace(",", ".")
                 Case DbType.Boolean
-                    ' Booleans are written as 1 or 0. DbTypes not listed here append no value
-                    ' after the symbol.
+                    ' Booleans are written as 1 or 0. DbTypes not listed here give no term.
                     tTempSb.Append(IIf(CBool(pValue), 1, 0))
+                Case Else
+                    Return ""
             End Select
         End If
         Return tTempSb.ToString
