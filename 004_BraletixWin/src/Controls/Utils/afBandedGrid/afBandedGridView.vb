@@ -298,9 +298,6 @@ Namespace Controls.Utils.afBandedGrid
                             Dim lvFunctionOperand As DevExpress.Data.Filtering.FunctionOperator = lvBinary.RightOperand
                             Dim lvOperatorType As DevExpress.Data.Filtering.BinaryOperatorType = lvBinary.OperatorType
 
-                            If TypeOf Me.DataSource Is afDataObject = False Then
-                                Exit Sub
-                            End If
                             If lvOpKeep > 0 Then
                                 lvFilterstring += " " + sender.Criteria.OperatorType.ToString() + " "
                             End If
@@ -394,9 +391,6 @@ Namespace Controls.Utils.afBandedGrid
                                         Dim lvFunctionOperand As DevExpress.Data.Filtering.FunctionOperator = lvBinary.RightOperand
                                         Dim lvOperatorType As DevExpress.Data.Filtering.BinaryOperatorType = lvBinary.OperatorType
 
-                                        If TypeOf Me.DataSource Is afDataObject = False Then
-                                            Exit Sub
-                                        End If
                                         If lvGroupDate > 0 Then
                                             lvDateFilter += " " + sender.Criteria.Operands(i).OperatorType.ToString() + " "
                                         End If
@@ -466,9 +460,6 @@ Namespace Controls.Utils.afBandedGrid
                     Dim lvFunctionOperand As DevExpress.Data.Filtering.FunctionOperator = lvBinary.RightOperand
                     Dim lvOperatorType As DevExpress.Data.Filtering.BinaryOperatorType = lvBinary.OperatorType
 
-                    If TypeOf Me.DataSource Is afDataObject = False Then
-                        Exit Sub
-                    End If
                     Dim lvColumn As DataColumn = CType(Me.DataSource, afDataObject).DataSource.Columns(lvfieldOperand.PropertyName)
                     If lvColumn IsNot Nothing AndAlso lvColumn.DataType.ToString() = "System.DateTime" Then
                         lvFilterstring = GetBinaryFunctionFilter(lvfieldOperand.PropertyName, lvFunctionOperand.OperatorType, lvOperatorType)
@@ -478,10 +469,6 @@ Namespace Controls.Utils.afBandedGrid
                     Dim lvfieldOperand As DevExpress.Data.Filtering.OperandProperty = lvBinary.LeftOperand
                     Dim lvValueOperand As DevExpress.Data.Filtering.OperandValue = lvBinary.RightOperand
                     Dim lvOperatorType As DevExpress.Data.Filtering.BinaryOperatorType = lvBinary.OperatorType
-
-                    If TypeOf Me.DataSource Is afDataObject = False Then
-                        Exit Sub
-                    End If
 
                     Dim lvColumn As DataColumn = CType(Me.DataSource, afDataObject).DataSource.Columns(lvfieldOperand.PropertyName)
                     If lvColumn IsNot Nothing AndAlso lvColumn.DataType.ToString() = "System.DateTime" Then
@@ -538,13 +525,9 @@ Namespace Controls.Utils.afBandedGrid
                 lvFilterstring = Me.ActiveFilterString
             End If
 
-            If Me.DataSource IsNot Nothing Then
-                If TypeOf Me.DataSource Is afDataObject Then
-                    If CType(Me.DataSource, afDataObject).RecordSource.IsFilterChanging = False AndAlso CType(Me.DataSource, afDataObject).RecordSource.FilterString <> lvFilterstring Then
-                        CType(Me.DataSource, afDataObject).RecordSource.FilterString = lvFilterstring
-                        CType(Me.DataSource, afDataObject).RefreshDataSource()
-                    End If
-                End If
+            If CType(Me.DataSource, afDataObject).RecordSource.IsFilterChanging = False AndAlso CType(Me.DataSource, afDataObject).RecordSource.FilterString <> lvFilterstring Then
+                CType(Me.DataSource, afDataObject).RecordSource.FilterString = lvFilterstring
+                CType(Me.DataSource, afDataObject).RefreshDataSource()
             End If
 
         End Sub

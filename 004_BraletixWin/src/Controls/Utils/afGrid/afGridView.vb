@@ -354,9 +354,6 @@ Namespace Controls.Utils.afGrid
                             Dim leftOperand As OperandProperty = CType(binaryOp.LeftOperand, OperandProperty)
                             Dim rightFunction As FunctionOperator = CType(binaryOp.RightOperand, FunctionOperator)
                             Dim operatorType As BinaryOperatorType = binaryOp.OperatorType
-                            If Not TypeOf Me.DataSource Is Data.afDataObject Then
-                                Exit Sub
-                            End If
                             If counter > 0 Then
                                 filterString &= " " & sender.Criteria.OperatorType.ToString() & " "
                             End If
@@ -465,9 +462,6 @@ Namespace Controls.Utils.afGrid
                                             Dim leftOperand As OperandProperty = CType(binaryOp.LeftOperand, OperandProperty)
                                             Dim rightFunction As FunctionOperator = CType(binaryOp.RightOperand, FunctionOperator)
                                             Dim operatorType As BinaryOperatorType = binaryOp.OperatorType
-                                            If Not TypeOf Me.DataSource Is Data.afDataObject Then
-                                                Exit Sub
-                                            End If
                                             If innerCounter > 0 Then
                                                 innerFilter &= " " & sender.Criteria.Operands(index).OperatorType.ToString() & " "
                                             End If
@@ -537,9 +531,6 @@ Namespace Controls.Utils.afGrid
                     Dim leftOperand As OperandProperty = CType(binaryOp.LeftOperand, OperandProperty)
                     Dim rightFunction As FunctionOperator = CType(binaryOp.RightOperand, FunctionOperator)
                     Dim operatorType As BinaryOperatorType = binaryOp.OperatorType
-                    If Not TypeOf Me.DataSource Is Data.afDataObject Then
-                        Exit Sub
-                    End If
                     Dim filterColumn As DataColumn = CType(Me.DataSource, Data.afDataObject).DataSource.Columns(leftOperand.PropertyName)
                     If Not filterColumn Is Nothing AndAlso filterColumn.DataType.ToString() = "System.DateTime" Then
                         filterString = GetBinaryFunctionFilter(leftOperand.PropertyName, rightFunction.OperatorType, operatorType)
@@ -549,9 +540,6 @@ Namespace Controls.Utils.afGrid
                     Dim leftOperand As OperandProperty = CType(binaryOp.LeftOperand, OperandProperty)
                     Dim rightValue As OperandValue = CType(binaryOp.RightOperand, OperandValue)
                     Dim operatorType As BinaryOperatorType = binaryOp.OperatorType
-                    If Not TypeOf Me.DataSource Is Data.afDataObject Then
-                        Exit Sub
-                    End If
                     Dim filterColumn As DataColumn = CType(Me.DataSource, Data.afDataObject).DataSource.Columns(leftOperand.PropertyName)
                     If Not filterColumn Is Nothing AndAlso filterColumn.DataType.ToString() = "System.DateTime" Then
                         If operatorType = BinaryOperatorType.Like Then
@@ -607,7 +595,7 @@ Namespace Controls.Utils.afGrid
             ' filter for them instead. The IsFilterChanging check stops re-entry while the record
             ' source is changing its own filter. The inequality check skips a refetch when the
             ' string is unchanged.
-            If Me.GroupCount = 0 AndAlso Me.DataSource IsNot Nothing AndAlso TypeOf Me.DataSource Is Data.afDataObject _
+            If Me.GroupCount = 0 _
                 AndAlso Not CType(Me.DataSource, Data.afDataObject).RecordSource.IsFilterChanging _
                 AndAlso CType(Me.DataSource, Data.afDataObject).RecordSource.FilterString <> filterString Then
 
